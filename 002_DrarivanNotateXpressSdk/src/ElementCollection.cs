@@ -1,0 +1,905 @@
+namespace Drarivan.NotateXpressSdk
+{
+	using System;
+	using System.Text;
+	using System.Drawing;
+	using System.Collections;
+	using System.Globalization;
+	using System.Resources;
+	using System.Reflection;
+
+    /// <summary>
+    /// 	<para>
+    /// 		Represents a collection of <see cref='Drarivan.NotateXpressSdk.Element'/>
+    /// 		objects.
+    /// 	</para>
+    /// </summary>
+	public class ElementCollection :	CollectionBase, IDisposable
+	{
+		private bool disposed = false;
+		internal int					LayerId;		// internal Layer ID
+		internal Layer					lclParent;
+		internal IntPtr					NotateId = (System.IntPtr)0;
+
+		#region constructors...
+		internal ElementCollection()
+		{}
+		#endregion
+
+		#region internal functions...
+		internal void SetParent( Layer parent )
+		{
+			int i;
+			int total = this.Count;
+
+			this.lclParent = parent;
+			for (i=0; i<total; i++)
+				this[i].SetParent(this);
+		}
+		
+		internal void SetNotateID( IntPtr NXID)
+		{
+			int i;
+			int total = this.Count;
+
+			this.NotateId = NXID;
+			for (i=0; i<total; i++)
+				this[i].SetNotateID(this.NotateId);
+		}
+
+		internal void ClearNotateID()
+		{
+			int i;
+			int total = this.Count;
+			
+			this.NotateId = (System.IntPtr)0;
+			for (i=0; i<total; i++)
+				this[i].ClearNotateID();
+		}
+
+
+		internal void SetLayerID( int LID )
+		{
+			int i;
+			int total = this.Count;
+
+			this.LayerId = LID;
+			for (i=0; i<total; i++)
+				this[i].SetLayerID(this.LayerId);
+		}
+
+		internal void ClearLayerID()
+		{
+			int i;
+			int total = this.Count;
+			
+			this.LayerId = 0;
+			for (i=0; i<total; i++)
+				this[i].ClearLayerID();
+		}
+		#endregion
+
+		#region internal properties...
+		internal Layer Parent
+		{
+			get
+			{
+				return ( this.lclParent );
+			}
+		}
+		#endregion
+
+		#region public properties...
+		public bool IsSelection
+		{
+			get
+			{
+				int				returnValue;
+				bool			Sel = false;
+
+				if ( this.NotateId != (System.IntPtr)0 )
+				{
+					returnValue = WorkerImports.WrkrGetIsSelection( this.NotateId, this.LayerId, out Sel );
+					if ( returnValue != 0 )
+						ErrorHandler.HandleNotateError(returnValue);
+				}
+				else
+					ErrorHandler.HandleNotateError(3100);
+				return Sel;
+			}
+		}
+
+		public bool IsPasteAvailable
+		{
+			get
+			{
+				int				returnValue;
+				bool			Avail = false;
+
+				if ( this.NotateId != (System.IntPtr)0 )
+				{
+					returnValue = WorkerImports.WrkrIsElementPasteAvailable( this.NotateId, out Avail );
+					if ( returnValue != 0 )
+						ErrorHandler.HandleNotateError(returnValue);
+				}
+				else
+					ErrorHandler.HandleNotateError(3100);
+				return Avail;
+			}
+		}
+		#endregion
+
+		#region public functions...
+		public Element FirstSelected()
+		{
+			if ( this.NotateId != (System.IntPtr)0 )
+			{
+				int retVal, element;
+
+				retVal = WorkerImports.WrkrPrgGetFirstSelected( this.NotateId, this.LayerId, out element );
+				if ( retVal != 0 )	
+					ErrorHandler.HandleNotateError (retVal);
+
+				// Calling FindElementID to match the reference for the child class
+				return ( this.FindElementID(element) );
+			}
+
+			ErrorHandler.HandleNotateError(3100);
+			return (null);
+		}
+
+		public Element NextSelected()
+		{
+			if ( this.NotateId != (System.IntPtr)0 )
+			{
+				int retVal, element;
+				retVal = WorkerImports.WrkrPrgGetNextSelected( this.NotateId, this.LayerId, out element );
+				if ( retVal != 0 )	
+					ErrorHandler.HandleNotateError (retVal);
+
+
+				return( this.FindElementID( element ) );	
+			}
+
+			ErrorHandler.HandleNotateError(3100);
+			return (null);
+		}
+
+		public void DeleteSelected()
+		{
+			if ( this.NotateId != (System.IntPtr)0 )
+			{
+				int i = WorkerImports.WrkrDeleteElementSelected( this.NotateId, this.LayerId );
+				if ( i != 0 )
+					ErrorHandler.HandleNotateError (i);
+			}
+			else
+				ErrorHandler.HandleNotateError(3100);	
+		}
+
+
+		public void Cut()
+		{
+		
+			if ( this.NotateId != (System.IntPtr)0 )
+			{
+				int i = WorkerImports.WrkrCutElement( this.NotateId, this.LayerId );
+				if ( i != 0 )
+					ErrorHandler.HandleNotateError (i);
+			}
+			else
+				ErrorHandler.HandleNotateError(3100);
+		}
+
+		public void Copy()
+		{
+		
+			if ( this.NotateId != (System.IntPtr)0 )
+			{
+				int i = WorkerImports.WrkrCopyElement( this.NotateId, this.LayerId );
+				if ( i != 0 )
+					ErrorHandler.HandleNotateError (i);
+			}
+			else
+				ErrorHandler.HandleNotateError(3100);
+		}
+
+
+		public void Paste()
+		{
+		
+			if ( this.NotateId != (System.IntPtr)0 )
+			{
+				int i = WorkerImports.WrkrPasteElement( this.NotateId, this.LayerId );
+				if ( i != 0 )
+					ErrorHandler.HandleNotateError (i);
+			}
+			else
+				ErrorHandler.HandleNotateError(3100);
+		}
+
+		public void BringToFront()
+		{
+		
+			if ( this.NotateId != (System.IntPtr)0 )
+			{
+				int i = WorkerImports.WrkrBringToFrontElement( this.NotateId, this.LayerId );
+				if ( i != 0 )
+					ErrorHandler.HandleNotateError (i);
+			}
+			else
+				ErrorHandler.HandleNotateError(3100);
+		}
+
+		public void SendToBack()
+		{
+		
+			if ( this.NotateId != (System.IntPtr)0 )
+			{
+				int i = WorkerImports.WrkrSendToBackElement( this.NotateId, this.LayerId );
+				if ( i != 0 )
+					ErrorHandler.HandleNotateError (i);
+			}
+			else
+				ErrorHandler.HandleNotateError(3100);
+		}
+
+		public void Reverse()
+		{
+		
+			if ( this.NotateId != (System.IntPtr)0 )
+			{
+				int i = WorkerImports.WrkrReverse( this.NotateId, this.LayerId );
+				if ( i != 0 )
+					ErrorHandler.HandleNotateError (i);
+			}
+			else
+				ErrorHandler.HandleNotateError(3100);
+		}
+
+		public void SelectAll(bool selection)
+		{
+		
+			if ( this.NotateId != (System.IntPtr)0 )
+			{
+				int i = WorkerImports.WrkrPrgSelectAll( this.NotateId, this.LayerId, selection );
+				if ( i != 0 )
+					ErrorHandler.HandleNotateError (i);
+			}
+			else
+				ErrorHandler.HandleNotateError(3100);
+		}
+		#endregion
+
+		#region private functions...
+		private void SetElement (Element element) 
+		{
+			int returnValue;
+			int lclType;
+
+			if ( element is RectangleTool )
+				lclType = 4098;
+			else if ( element is FreeHandTool )
+				lclType = 4103;
+			else if ( element is LineTool )
+				lclType = 4102;
+			else if ( element is PolyLineTool )
+				lclType = 4101;
+			else if ( element is PolygonTool )
+				lclType = 4100;
+			else if ( element is EllipseTool )
+				lclType = 4099;
+			else if ( element is StampTool )
+				lclType = 4104;
+			else if ( element is TextTool )
+				lclType = 4097;
+			else if ( element is ImageTool )
+				lclType = 4105;
+			else if ( element is ButtonTool )
+				lclType = 4106;
+			else if ( element is RulerTool )
+				lclType = 4107;
+			else if ( element is ProtractorTool )
+				lclType = 4110;
+			else if ( element is BlockHighlightTool )
+				lclType = 4108;
+			else if ( element is NoteTool )
+				lclType = 4109;
+			else
+				lclType = 4106;
+
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( this.NotateId, element.ElementId, 0x80, (ulong)lclType );
+			if ( returnValue != 0 )
+				ErrorHandler.HandleNotateError(returnValue);
+
+			Rectangle imageBounds = (Rectangle) element.BoundingRectangle;
+			// Set the bounding rect
+			returnValue = WorkerImports.WrkrElementSetBoundingRect( this.NotateId, element.ElementId, imageBounds.Left, imageBounds.Top, imageBounds.Right, imageBounds.Bottom );
+			if ( returnValue != 0 )
+				ErrorHandler.HandleNotateError(returnValue);			
+
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x13, element.Locked );
+			if ( returnValue != 0 )
+				ErrorHandler.HandleNotateError(returnValue);			
+
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x15, element.Visible );
+			if ( returnValue != 0 )
+				ErrorHandler.HandleNotateError(returnValue);			
+
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x18, element.ShowHandles );
+			if ( returnValue != 0 )
+				ErrorHandler.HandleNotateError(returnValue);			
+
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x19, element.Moveable );
+			if ( returnValue != 0 )
+				ErrorHandler.HandleNotateError(returnValue);			
+
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x1D, element.Selected );
+			if ( returnValue != 0 )
+				ErrorHandler.HandleNotateError(returnValue);			
+
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x21, element.Sizeable );
+			if ( returnValue != 0 )
+				ErrorHandler.HandleNotateError(returnValue);			
+
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x880, element.Fixed );
+			if ( returnValue != 0 )
+				ErrorHandler.HandleNotateError(returnValue);			
+
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( this.NotateId, element.ElementId, 0x500, (ulong)element.UserLong );
+			if ( returnValue != 0 )
+				ErrorHandler.HandleNotateError(returnValue);			
+			
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeString( this.NotateId, element.ElementId, 0x501, element.UserString );
+			if ( returnValue != 0 )
+				ErrorHandler.HandleNotateError(returnValue);					
+
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeString( this.NotateId, element.ElementId, 0x883, element.ToolTipText );
+			if ( returnValue != 0 )
+				ErrorHandler.HandleNotateError(returnValue);			
+
+			// Handle user data items
+			string UserName;
+			string UserData;
+			try
+			{
+				UserData = element.UserDataFindFirst (out UserName);
+			}
+			catch (ItemNotFoundException)
+			{
+				UserName = "";
+				UserData = "";
+			}
+
+			if ( UserName.Length > 0 )		// only at start of collection iteration 
+			{
+				returnValue = WorkerImports.WrkrElementUserDataAdd( this.NotateId, element.ElementId, UserName, UserData );
+				if ( returnValue != 0 )
+					ErrorHandler.HandleNotateError( returnValue );
+
+				try
+				{
+					UserData = element.UserDataFindNext (out UserName);
+				}
+				catch (ItemNotFoundException)
+				{
+					UserName = "";
+					UserData = "";
+				}
+				while ( UserName.Length > 0 )	// go till the end
+				{
+					returnValue = WorkerImports.WrkrElementUserDataAdd( this.NotateId, element.ElementId, UserName, UserData );
+					if ( returnValue != 0 )
+						ErrorHandler.HandleNotateError(returnValue);
+
+					try
+					{
+						UserData = element.UserDataFindNext (out UserName);
+					}
+					catch (ItemNotFoundException)
+					{
+						UserName = "";
+						UserData = "";
+					}
+				}
+			}
+		}
+
+		internal void CreateAnElementEC ( int AnnType, Layer AnnEventCurrentLayer, int Data )
+		{
+			switch (AnnType)
+			{
+				case 4097:   // text
+					TextTool el = new TextTool();
+					el.SetNotateID(this.NotateId);
+					el.SetLayerID(AnnEventCurrentLayer.LayerID);
+					el.SetElementID(Data);
+					el.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(el);
+					break;				
+				
+				case 4098:   // rectangle
+					RectangleTool el1 = new RectangleTool();
+					el1.SetNotateID(this.NotateId);
+					el1.SetLayerID(AnnEventCurrentLayer.LayerID);
+					el1.SetElementID(Data);
+					el1.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(el1);
+					break;						
+
+				case 4099:	// ellipse
+					EllipseTool el2 = new EllipseTool();
+					el2.SetNotateID(this.NotateId);
+					el2.SetLayerID(AnnEventCurrentLayer.LayerID);
+					el2.SetElementID(Data);
+					el2.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(el2);
+					break;
+
+				case 4100:	// polygon
+					PolygonTool el3 = new PolygonTool();
+					el3.SetNotateID(this.NotateId);
+					el3.SetLayerID(AnnEventCurrentLayer.LayerID);
+					el3.SetElementID(Data);
+					el3.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(el3);
+					break;
+
+				case 4101:	// polyline
+					PolyLineTool el4 = new PolyLineTool();
+					el4.SetNotateID(this.NotateId);
+					el4.SetLayerID(AnnEventCurrentLayer.LayerID);
+					el4.SetElementID(Data);
+					el4.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(el4);
+					break;
+
+				case 4102:	// line
+					LineTool el5 = new LineTool();
+					el5.SetNotateID(this.NotateId);
+					el5.SetLayerID(AnnEventCurrentLayer.LayerID);
+					el5.SetElementID(Data);
+					el5.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(el5);
+					break;
+				
+				case 4103:   // freehand
+					FreeHandTool el6 = new FreeHandTool();
+					el6.SetNotateID(this.NotateId);
+					el6.SetLayerID(AnnEventCurrentLayer.LayerID);
+					el6.SetElementID(Data);
+					el6.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(el6);
+					break;						
+
+				case 4104:	// stamp
+					StampTool el7 = new StampTool();
+					el7.SetNotateID(this.NotateId);
+					el7.SetLayerID(AnnEventCurrentLayer.LayerID);
+					el7.SetElementID(Data);
+					el7.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(el7);
+					break;
+			
+				case 4105:	// image
+					ImageTool el8 = new ImageTool();
+					el8.SetNotateID(this.NotateId);
+					el8.SetLayerID(AnnEventCurrentLayer.LayerID);
+					el8.SetElementID(Data);
+					el8.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(el8);
+					break;
+
+				case 4106:	// Linked Object (OLE) or Button
+					ButtonTool el9 = new ButtonTool();
+					el9.SetNotateID(this.NotateId);
+					el9.SetLayerID(AnnEventCurrentLayer.LayerID);
+					el9.SetElementID(Data);
+					el9.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(el9);
+					break;
+
+				case 4107:	// Ruler
+					RulerTool el10 = new RulerTool();
+					el10.SetNotateID(this.NotateId);
+					el10.SetLayerID(AnnEventCurrentLayer.LayerID);
+					el10.SetElementID(Data);
+					el10.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(el10);
+					break;				
+
+				case 4110:	// Protractor
+					ProtractorTool el13 = new ProtractorTool();
+					el13.SetNotateID(this.NotateId);
+					el13.SetLayerID(AnnEventCurrentLayer.LayerID);
+					el13.SetElementID(Data);
+					el13.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(el13);
+					break;
+
+				case 4108:	// BlockHighlight
+					BlockHighlightTool el11 = new BlockHighlightTool();
+					el11.SetNotateID(this.NotateId);
+					el11.SetLayerID(AnnEventCurrentLayer.LayerID);
+					el11.SetElementID(Data);
+					el11.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(el11);
+					break;
+
+				case 4109:  // Note
+					NoteTool el12 = new NoteTool();
+					el12.SetNotateID(this.NotateId);
+					el12.SetLayerID(AnnEventCurrentLayer.LayerID);
+					el12.SetElementID(Data);
+					el12.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(el12);
+					break;
+
+				default:	// Shouldn't happen
+					break;
+
+			} // switch
+		} // CreateAnElement
+
+		internal void Reload( Layer ParentLayer )
+		{
+			int retVal, tempElementID;
+
+			// Get first ID in level
+			retVal = WorkerImports.WrkrPrgGetFirstItem( this.NotateId, this.LayerId, out tempElementID );
+			if ( retVal != 0 )
+				ErrorHandler.HandleNotateError(retVal);
+			
+			while ( tempElementID != 0 )
+			{
+				long ElementType;
+
+				WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, tempElementID, 0x81, out ElementType );
+				this.CreateAnElementEC ( (int)ElementType, this.Parent, tempElementID );	// Create an element, add to list
+
+				// Get next
+				retVal = WorkerImports.WrkrPrgGetNextItem( this.NotateId, this.LayerId, out tempElementID );
+				if ( retVal != 0 )
+					ErrorHandler.HandleNotateError(retVal);
+
+			}
+		}
+		#endregion
+
+
+
+		#region Collection functions...
+		/***************************************************
+			Collection information functions
+		***************************************************/
+
+		internal Element FindElementID(int MatchElementID)
+		{
+			int i;
+			int total = this.Count;
+
+			for(i=0; i<total; i++)
+				if ( this[i].ElementId == MatchElementID )
+					return this[i];
+
+			return ( null );
+		}
+
+
+		internal int FindElementListID(int MatchElementID)
+		{
+			int i;
+			int total = this.Count;
+
+			for(i=0; i<total; i++)
+				if ( this[i].ElementId == MatchElementID )
+					return i;
+
+			return (-1);
+		}
+
+
+		internal bool RemoveElement( Element element )
+		{
+			int returnValue;
+			int i;
+			int n;
+
+			if (element.IsGroupMember == true)
+			{
+				int gTotal = this.Parent.Groups.Count;
+				int eTotal;
+
+				for (i=0; i < gTotal; i++)
+					if ( this.Parent.Groups[i].GroupId == element.eGroupId )
+					{
+						eTotal = this.Parent.Groups[i].GroupElements.Count;						
+						for (n=0; n < eTotal; n++)
+							if ( this.Parent.Groups[i].GroupElements[n].ElementId == element.ElementId )
+							{
+								this.Parent.Groups[i].GroupElements.RemoveNet(n);
+								break;
+							}
+
+						break;
+					}
+			}
+			// Delete the element
+			returnValue = WorkerImports.WrkrPrgDeleteItem( this.NotateId, element.LayerId, element.ElementId );
+			if ( returnValue != 0 )
+			{
+				ErrorHandler.HandleNotateError(returnValue);
+				return (false);
+			}
+			
+			element.ClearNotateID();
+			element.ClearLayerID();
+			element.ClearElementID();
+
+			Type t = element.GetType();
+			MethodInfo m = t.GetMethod("Dispose");
+			if (m != null)
+				m.Invoke(element, null);
+
+			return ( true );
+
+		}
+		#endregion
+		#region Collection methods...
+		/***************************************************
+			Collection methods
+		***************************************************/
+		public int Add(Element element)
+		{
+			int i;
+			if ( AddInsertElement(element) == true )
+			{
+				i = FindElementListID ( element.ElementId );
+				if ( i >= 0 )
+				{
+					element.SetParent( this[i].lclParent );
+					return i;
+				}
+				else
+					return List.Add(element);
+			}
+			else
+			{
+				string message = string.Format(CultureInfo.CurrentUICulture, "Could not add/insert element ");
+				throw new ArgumentException(message);
+			}
+		}
+
+		internal int AddInternal(Element element)
+		{
+			return List.Add(element);
+		}
+
+		internal bool AddInsertElement(Element element)
+		{
+			int	returnValue;
+			int newElement;
+
+			returnValue = WorkerImports.WrkrElementCreate( this.NotateId, out newElement );
+			if ( returnValue != 0 )
+			{
+				ErrorHandler.HandleNotateError(returnValue);
+				return (false);
+			}
+
+			element.SetLayerID(this.LayerId);
+			element.SetElementID( newElement );
+			SetElement (element);
+			element.SetSpecificElement( this.NotateId );
+			element.SetNotateID(this.NotateId);
+
+			returnValue = WorkerImports.WrkrElementLayerAppend( this.NotateId, element.LayerId, element.ElementId, out newElement );
+			if ( returnValue != 0 )
+			{
+				ErrorHandler.HandleNotateError(returnValue);
+				return (false);
+			}
+
+			// Now destroy the original, duplicated element
+			returnValue = WorkerImports.WrkrElementDestroy( this.NotateId, element.ElementId );
+			if ( returnValue != 0 )
+			{
+				ErrorHandler.HandleNotateError (returnValue);
+				return (false);
+			}
+
+			element.SetElementID ( newElement );
+
+			return ( true );
+		}
+
+		public Element this[int index] 
+		{
+			get 
+			{
+				if (index > Count-1 || index < 0) 
+				{
+					string message = string.Format(CultureInfo.CurrentUICulture, "Bad index: {0:d}", index);
+					throw new ArgumentOutOfRangeException(message);
+				}
+				return ((Element)List[index]);
+			}
+			set 
+			{
+				if (index > Count-1 || index < 0) 
+				{
+					string message = string.Format(CultureInfo.CurrentUICulture, "Bad index: {0:d}", index);
+					throw new ArgumentOutOfRangeException(message);
+				}
+				List[index] = value;
+
+			}
+		}
+
+		public void RemoveAt(int index)
+		{
+			if (index > Count-1 || index < 0) 
+			{
+				string message = string.Format(CultureInfo.CurrentUICulture, "Bad index: {0:d}", index);
+				throw new ArgumentOutOfRangeException(message);
+			}
+			RemoveElement ( this[index] );	// so the Notate component is aware of the deletion
+		}
+
+		public new void Clear()
+		{
+			int i, total;
+			total = this.Count;
+
+			switch (total)
+			{
+				case 0:
+					break;
+				case 1:
+					this.RemoveAt(0);
+					break;
+				default:
+					for ( i=total; i > 0; i--)
+						this.RemoveAt(i-1);
+					break;
+			}
+
+			base.Clear();
+		}
+
+		internal void ClearInternal()
+		{
+			int		i;
+			int		total = this.Count;
+
+			for (i=total; i>0; i--)					// clear up before removing from list 
+			{
+				(List[i-1] as Element).ClearNotateID();
+				(List[i-1] as Element).ClearLayerID();
+				(List[i-1] as Element).ClearElementID();
+				Type t = (List[i-1] as Element).GetType();
+				MethodInfo m = t.GetMethod("Dispose");
+				if (m != null)
+					m.Invoke((List[i-1] as Element), null);
+				List.RemoveAt(i-1);
+			}
+			base.Clear();					// formality
+		}
+
+		public void Insert(int index, Element element)
+		{
+			int total = this.Count;
+			
+			if (index < total)
+			{
+				if ( AddInsertElement(element) == true )
+					List.Insert(index, element);
+				else
+				{
+					string message = string.Format(CultureInfo.CurrentUICulture, "Could not add/insert element ");
+					throw new ArgumentException(message);
+				}
+			}
+		}
+
+		public void Remove(Element element)
+		{
+			int i;
+			int total = this.Count;
+
+			for(i=0; i<total; i++)
+				if ( this[i] == element )
+					break;
+
+			if ( i<total )
+				this.RemoveAt( i );
+		}
+
+		internal void RemoveInternal(Element element)
+		{
+			int i;
+			int total = this.Count;
+
+			for(i=0; i<total; i++)
+				if ( this[i] == element )
+					break;
+
+			if ( i<total )
+			{
+				if (i > Count-1 || i < 0) 
+				{
+					string message = string.Format(CultureInfo.CurrentUICulture, "Bad index: {0:d}", i);
+					throw new ArgumentOutOfRangeException(message);
+				}
+				element.ClearNotateID();
+				element.ClearLayerID();
+				element.ClearElementID();
+				Type t = element.GetType();
+				MethodInfo m = t.GetMethod("Dispose");
+				if (m != null)
+					m.Invoke(element, null);
+				List.RemoveAt(i);
+
+			}
+		}
+
+		public bool Contains(Element element)
+		{
+			int i;
+			int total = this.Count;
+
+			for(i=0; i<total; i++)
+				if ( this[i] == element )
+					return true;
+
+			return false;
+		}
+
+		public void CopyTo(Element[] array, int index) 
+		{
+			List.CopyTo(array, index);
+		}
+
+		public int IndexOf(Element value) 
+		{
+			return List.IndexOf(value);
+		}
+
+		#endregion
+		#region Collection Events...
+		/***************************************************
+			Collection Events
+		***************************************************/
+		protected override void OnValidate(Object value) 
+		{
+            ResourceManager rm = new ResourceManager("en-US", Assembly.GetExecutingAssembly());
+			if (!(value is Element)) 
+                throw new ArgumentException(rm.GetString("BadDocValue",CultureInfo.CurrentUICulture), "value");
+		}
+        #endregion
+
+        #region IDisposable
+        
+        public void Dispose( )
+        {
+            Dispose( true ); 
+            GC.SuppressFinalize( this );
+        }
+
+        private void Dispose( bool disposing )
+        {
+            if( !this.disposed )
+            {
+                // If disposing equals true, dispose all managed 
+                // and unmanaged resources.
+                if( disposing )
+                {
+                    for (int i = 0; i < this.Count; i++)
+                        this.RemoveAt(i);
+                }
+            }
+            disposed = true;         
+        }
+        #endregion
+    }
+}

@@ -1,0 +1,398 @@
+using System.Drawing;
+
+namespace Drarivan.NotateXpressSdk
+{
+	/// <summary>
+	/// Sets and retrieves the toolbar defaults for the Ellipse tool.
+	/// </summary>
+	public class EllipseToolbarDefaults : BaseToolbarDefaults
+	{
+		public EllipseToolbarDefaults()
+		{
+		}
+
+		/// <summary>
+		/// Default Pen Width used when drawing the ellipse.
+		/// </summary>
+		public int PenWidth
+		{
+			get
+			{
+				long tmpRetVal = 0;
+				if(this.Connected)
+				{
+					int returnCode;
+					if(LayerBased)
+					{
+						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 5, out tmpRetVal);
+					}
+					else
+					{
+						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 5, out tmpRetVal);
+					}
+					
+					if(returnCode != 0)
+					{				
+						ErrorHandler.HandleNotateError(returnCode);
+					}
+
+					return (int) tmpRetVal;
+				}
+				else
+				{
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_NoImageConnected);
+					return new int();
+				}
+			}
+			set
+			{
+				if(this.Connected)
+				{
+					int returnCode;
+					if(LayerBased)
+					{
+						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 5, (ulong)value);
+					}
+					else
+					{
+						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 5, (ulong)value);
+					}
+
+					if(returnCode != 0)
+					{
+						ErrorHandler.HandleNotateError(returnCode);
+						return;
+					}											
+				}
+				else
+				{
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_NoImageConnected);
+				}
+			}
+		}
+
+		/// <summary>
+		/// Default Pen color used when drawing the ellipse.
+		/// </summary>
+		public Color PenColor
+		{
+			get
+			{
+				Color tmpRetVal = new Color();
+				long tmpPenColor = 0;
+				tmpRetVal = Color.Black;
+
+				if(this.Connected)
+				{
+					int returnCode;
+					
+					if(LayerBased)
+					{
+						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 1, out tmpPenColor);
+					}
+					else
+					{
+						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 1, out tmpPenColor);
+					}
+
+					tmpRetVal = ColorTranslator.FromOle((int)tmpPenColor);
+					
+					if(returnCode != 0)
+					{
+						ErrorHandler.HandleNotateError(returnCode);
+					}									
+				}
+				else
+				{
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_NoImageConnected);
+				}
+
+				return tmpRetVal;
+			}
+			set
+			{
+				if(this.Connected)
+				{
+					int returnCode;
+					if(LayerBased)
+					{
+						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 1, (ulong)ColorTranslator.ToWin32(value));
+					}
+					else
+					{
+						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 1, (ulong)ColorTranslator.ToWin32(value));
+					}
+					
+					if(returnCode != 0)
+					{
+						ErrorHandler.HandleNotateError(returnCode);
+						return;
+					}											
+				}
+				else
+				{
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_NoImageConnected);
+				}
+			}
+		}
+
+		/// <summary>
+		/// Default Fill Color used when drawing the ellipse.
+		/// </summary>
+		public Color FillColor
+		{
+			get 
+			{
+				Color tmpRetVal = new Color();
+				long tmpFillColor = 0;
+				tmpRetVal = Color.Black;
+
+				if(this.Connected)
+				{
+					int returnCode;
+				
+					if(LayerBased)
+					{
+						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 4, out tmpFillColor);
+					}
+					else
+					{
+						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 4, out tmpFillColor);
+					}
+
+					tmpRetVal = ColorTranslator.FromOle((int)tmpFillColor);
+					
+					if(returnCode != 0)
+					{
+						ErrorHandler.HandleNotateError(returnCode);
+					}									
+				}
+				else
+				{
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_NoImageConnected);
+				}
+
+				return tmpRetVal;
+			}
+			set 
+			{
+				if(this.Connected)
+				{
+					int returnCode;
+
+					if(LayerBased)
+					{
+						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 4, (ulong)ColorTranslator.ToWin32(value));
+					}
+					else
+					{
+						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 4, (ulong)ColorTranslator.ToWin32(value));
+					}
+
+					if(returnCode != 0)
+					{
+						ErrorHandler.HandleNotateError(returnCode);
+						return;
+					}											
+				}
+				else
+				{
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_NoImageConnected);
+				}
+			}
+		}
+
+		/// <summary>
+		/// Default Back Style used when drawing the ellipse.
+		/// </summary>
+		public BackStyle BackStyle
+		{
+			get 
+			{				
+				long tmpBackStyle = 0;
+				if(this.Connected)
+				{
+					int returnCode;
+
+					if(LayerBased)
+					{
+						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 16, out tmpBackStyle);
+					}
+					else
+					{
+						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 16, out tmpBackStyle);
+					}
+
+					if(returnCode != 0)
+					{
+						ErrorHandler.HandleNotateError(returnCode);
+					}
+
+					BackStyle tmpRetVal;
+					tmpRetVal = (BackStyle) ((int)tmpBackStyle);
+					return tmpRetVal;
+				}
+				else
+				{
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_NoImageConnected);
+					return (BackStyle) 0;
+				}
+			}
+			set 
+			{
+				if(this.Connected)
+				{
+					int returnCode;
+
+					if(LayerBased)
+					{
+						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 16, (ulong)value);
+					}
+					else
+					{
+						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 16, (ulong)value);
+					}
+
+					if(returnCode != 0)
+					{
+						ErrorHandler.HandleNotateError(returnCode);
+						return;
+					}											
+				}
+				else
+				{
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_NoImageConnected);
+				}
+			}		
+		}
+
+		/// <summary>
+		/// The HatchStyle used when drawing the ellipse.
+		/// </summary>
+		public HatchStyle HatchStyle
+		{
+			get 
+			{
+				long tmpHatchStyle = 0;
+				if(this.Connected)
+				{
+					int returnCode;
+
+					if(LayerBased)
+					{
+						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 38, out tmpHatchStyle);
+					}
+					else
+					{
+						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 38, out tmpHatchStyle);
+					}
+
+					if(returnCode != 0)
+					{
+						ErrorHandler.HandleNotateError(returnCode);
+					}
+					
+					HatchStyle tmpRetVal;
+					tmpRetVal = (HatchStyle) ((int)tmpHatchStyle);
+					return tmpRetVal;
+				}
+				else
+				{
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_NoImageConnected);
+					return (HatchStyle) 0;
+				}
+			}
+			set 
+			{
+				if(this.Connected)
+				{
+					int returnCode;
+
+					if(LayerBased)
+					{
+						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 38, (ulong)value);
+					}
+					else
+					{
+						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 38, (ulong)value);
+					}
+
+					if(returnCode != 0)
+					{
+						ErrorHandler.HandleNotateError(returnCode);
+						return;
+					}											
+				}
+				else
+				{
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_NoImageConnected);
+				}
+			}		
+		}
+
+		/// <summary>
+		/// The hatch Color used when drawing the ellipse.
+		/// </summary>
+		public Color HatchColor
+		{
+			get 
+			{
+				Color tmpRetVal = new Color();
+				long tmpHatchColor = 0;
+				tmpRetVal = Color.Black;
+
+				if(this.Connected)
+				{
+					int returnCode;
+				
+					if(LayerBased)
+					{
+						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 39, out tmpHatchColor);
+					}
+					else
+					{
+						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 39, out tmpHatchColor);
+					}
+
+					tmpRetVal = ColorTranslator.FromOle((int)tmpHatchColor);
+
+					if(returnCode != 0)
+					{
+						ErrorHandler.HandleNotateError(returnCode);
+					}			
+				}
+				else
+				{
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_NoImageConnected);
+				}
+				return tmpRetVal;
+			}
+			set 
+			{
+				if(this.Connected)
+				{
+					int returnCode;
+					
+					if(LayerBased)
+					{
+						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 39, (ulong)ColorTranslator.ToWin32(value));
+					}
+					else
+					{
+						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 39, (ulong)ColorTranslator.ToWin32(value));
+					}
+					
+					if(returnCode != 0)
+					{
+						ErrorHandler.HandleNotateError(returnCode);
+						return;
+					}											
+				}
+				else
+				{
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_NoImageConnected);
+				}
+			}
+		}		
+	}
+}

@@ -1,0 +1,706 @@
+namespace Drarivan.NotateXpressSdk
+{
+    public class ProtractorTool : Drarivan.NotateXpressSdk.Element, System.IDisposable
+    {
+        private float lclProtractorAngle;
+        private long lclPenWidth = 2;
+        private long lclGaugeLength = 30;
+        private long lclPrecision = 2;
+        private bool lclShowAbbreviation;
+        private bool lclShowAngle = true;
+        private bool lclShowGauge = true;
+        private System.Drawing.Font lclLogFont = new System.Drawing.Font("Times New Roman", 15);
+        private System.Drawing.Color lclPenColor = System.Drawing.Color.Empty;
+        private System.Drawing.Color lclTextColor = System.Drawing.Color.Empty;
+        private System.Drawing.Color lclBackColor = System.Drawing.Color.Empty;
+        private Drarivan.NotateXpressSdk.BackStyle lclBackStyle = Drarivan.NotateXpressSdk.BackStyle.Transparent;
+        private Drarivan.NotateXpressSdk.EndPointStyle lclBeginPointStyle;
+        private Drarivan.NotateXpressSdk.EndPointStyle lclEndPointStyle;
+        private Drarivan.NotateXpressSdk.PenStyle lclPenStyle = Drarivan.NotateXpressSdk.PenStyle.Solid;
+        private Drarivan.NotateXpressSdk.PenFillStyle lclPenFillStyle = Drarivan.NotateXpressSdk.PenFillStyle.Opaque;
+        private Drarivan.NotateXpressSdk.AngleUnit lclAngleUnit = Drarivan.NotateXpressSdk.AngleUnit.Degrees;
+        private System.Drawing.Point[] lclPoints = new System.Drawing.Point[0];
+        public ProtractorTool()
+            : base()
+        {
+            lclPenColor = System.Drawing.Color.Blue;
+            lclTextColor = System.Drawing.Color.Black;
+            lclBackColor = System.Drawing.Color.White;
+        }
+        protected internal override void SetSpecificElement(System.IntPtr internalNotateId)
+        {
+            int res;
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 5, (ulong) (this.lclPenWidth));
+            if (res != 0)
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+            }
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 2115, (ulong) (this.lclGaugeLength));
+            if (res != 0)
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+            }
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 2116, (ulong) (this.lclPrecision));
+            if (res != 0)
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+            }
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, this.ElementId, 2112, this.lclShowAbbreviation);
+            if (res != 0)
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+            }
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, this.ElementId, 2120, this.lclShowAngle);
+            if (res != 0)
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+            }
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, this.ElementId, 2117, this.lclShowGauge);
+            if (res != 0)
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+            }
+            System.IntPtr newFontHandle = this.lclLogFont.ToHfont();
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrElementSetFont(internalNotateId, this.ElementId, newFontHandle);
+            if (res != 0)
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+            }
+            Drarivan.NotateXpressSdk.WorkerImports.DeleteObject(newFontHandle);
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 1, (ulong) (System.Drawing.ColorTranslator.ToWin32(this.lclPenColor)));
+            if (res != 0)
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+            }
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 2, (ulong) (System.Drawing.ColorTranslator.ToWin32(this.lclTextColor)));
+            if (res != 0)
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+            }
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 3, (ulong) (System.Drawing.ColorTranslator.ToWin32(this.lclBackColor)));
+            if (res != 0)
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+            }
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 16, (ulong) ((int) this.lclBackStyle));
+            if (res != 0)
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+            }
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 13, (ulong) ((int) this.lclBeginPointStyle));
+            if (res != 0)
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+            }
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 14, (ulong) ((int) this.lclEndPointStyle));
+            if (res != 0)
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+            }
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 26, (ulong) ((int) this.lclPenStyle));
+            if (res != 0)
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+            }
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 27, (ulong) ((int) this.lclPenFillStyle));
+            if (res != 0)
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+            }
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 2113, (ulong) ((int) this.lclAngleUnit));
+            if (res != 0)
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+            }
+            for (int i = 0; i < this.lclPoints.Length; i++)
+            {
+                res = Drarivan.NotateXpressSdk.WorkerImports.WrkrElementAddPoint(internalNotateId, this.ElementId, this.lclPoints[i].X, this.lclPoints[i].Y);
+                if (res != 0)
+                {
+                    Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
+                }
+            }
+        }
+        public void SetAbbreviation(Drarivan.NotateXpressSdk.AngleUnit AngleUnit, string abbreviation)
+        {
+            if (this.NotateId != System.IntPtr.Zero)
+            {
+                int notateRes = 0;
+                notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetDefaultAttributeString(this.NotateId, 2081 + (int) AngleUnit - 2063, abbreviation);
+                if (notateRes != 0)
+                {
+                    Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    return;
+                }
+            }
+            else
+            {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(3100);
+            }
+        }
+        public string GetAbbreviation(Drarivan.NotateXpressSdk.AngleUnit AngleUnit)
+        {
+            System.String abbreviation = "";
+            if (this.NotateId != System.IntPtr.Zero)
+            {
+                int notateRes = 0;
+                notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetDefaultAttributeString(this.NotateId, 2081 + (int) AngleUnit - 2063, ref abbreviation);
+                if (notateRes != 0)
+                {
+                    Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                }
+            }
+                else
+                {
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(3100);
+            }
+            return abbreviation;
+        }
+        public int PenWidth
+        {
+            set
+            {
+                this.lclPenWidth = value;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 5, value);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+            get
+            {
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 5, out this.lclPenWidth);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+                return (int) this.lclPenWidth;
+            }
+        }
+        public int GaugeLength
+        {
+            set
+            {
+                this.lclGaugeLength = value;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2115, value);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+            get
+            {
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2115, out this.lclGaugeLength);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+                return (int) this.lclGaugeLength;
+            }
+        }
+        public int Precision
+        {
+            set
+            {
+                this.lclPrecision = value;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2116, value);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+            get
+            {
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2116, out this.lclPrecision);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+                return (int) this.lclPrecision;
+            }
+        }
+        public bool ShowAbbreviation
+        {
+            set
+            {
+                this.lclShowAbbreviation = value;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, 2112, value);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+            get
+            {
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, 2112, out this.lclShowAbbreviation);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+                return this.lclShowAbbreviation;
+            }
+        }
+        public bool ShowAngle
+        {
+            set
+            {
+                this.lclShowAngle = value;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, 2120, value);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+            get
+            {
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, 2120, out this.lclShowAngle);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+                return this.lclShowAngle;
+            }
+        }
+        public bool ShowGauge
+        {
+            set
+            {
+                this.lclShowGauge = value;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, 2117, value);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+            get
+            {
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, 2117, out this.lclShowGauge);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+                return this.lclShowGauge;
+            }
+        }
+        public System.Drawing.Font TextFont
+        {
+            set
+            {
+                if (value == null)
+                {
+                    throw new System.ArgumentNullException("value", "TextFont");
+                }
+                this.lclLogFont = value;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes;
+                    System.IntPtr newFontHandle = this.lclLogFont.ToHfont();
+                    notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetItemFont(this.NotateId, this.LayerId, this.ElementId, newFontHandle);
+                    Drarivan.NotateXpressSdk.WorkerImports.DeleteObject(newFontHandle);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+            get
+            {
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = 0;
+                    System.IntPtr fontHandle;
+                    notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgGetItemFont(this.NotateId, this.LayerId, this.ElementId, out fontHandle);
+                    this.lclLogFont = System.Drawing.Font.FromHfont(fontHandle);
+                    Drarivan.NotateXpressSdk.WorkerImports.DeleteObject(fontHandle);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+                return this.lclLogFont;
+            }
+        }
+        public System.Drawing.Color PenColor
+        {
+            set
+            {
+                this.lclPenColor = value;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 1, System.Drawing.ColorTranslator.ToWin32(this.lclPenColor));
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+            get
+            {
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    long colorInt;
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 1, out colorInt);
+                    this.lclPenColor = System.Drawing.ColorTranslator.FromOle((int) colorInt);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+                return this.lclPenColor;
+            }
+        }
+        public System.Drawing.Color TextColor
+        {
+            set
+            {
+                this.lclTextColor = value;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2, System.Drawing.ColorTranslator.ToWin32(this.lclTextColor));
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+            get
+            {
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    long colorInt;
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2, out colorInt);
+                    this.lclTextColor = System.Drawing.ColorTranslator.FromOle((int) colorInt);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+                return this.lclTextColor;
+            }
+        }
+        public System.Drawing.Color BackColor
+        {
+            set
+            {
+                this.lclBackColor = value;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 3, System.Drawing.ColorTranslator.ToWin32(this.lclBackColor));
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+            get
+            {
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    long colorInt;
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 3, out colorInt);
+                    this.lclBackColor = System.Drawing.ColorTranslator.FromOle((int) colorInt);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+                return this.lclBackColor;
+            }
+        }
+        public Drarivan.NotateXpressSdk.BackStyle BackStyle
+        {
+            set
+            {
+                this.lclBackStyle = value;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 16, (int) value);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+            get
+            {
+                long enumInt = (int) this.lclBackStyle;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    enumInt = (int) this.lclBackStyle;
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 16, out enumInt);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+                this.lclBackStyle = (Drarivan.NotateXpressSdk.BackStyle) ((int) enumInt);
+                return this.lclBackStyle;
+            }
+        }
+        public Drarivan.NotateXpressSdk.EndPointStyle BeginPointStyle
+        {
+            set
+            {
+                this.lclBeginPointStyle = value;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 13, (int) value);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+            get
+            {
+                long enumInt = (int) this.lclBeginPointStyle;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    enumInt = (int) this.lclPenFillStyle;
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 13, out enumInt);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                    this.lclBeginPointStyle = (Drarivan.NotateXpressSdk.EndPointStyle) ((int) enumInt);
+                }
+                return this.lclBeginPointStyle;
+            }
+        }
+        public Drarivan.NotateXpressSdk.EndPointStyle EndPointStyle
+        {
+            set
+            {
+                this.lclEndPointStyle = value;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 14, (int) value);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+            get
+            {
+                long enumInt = (int) this.lclEndPointStyle;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    enumInt = (int) this.lclPenFillStyle;
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 14, out enumInt);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                    this.lclEndPointStyle = (Drarivan.NotateXpressSdk.EndPointStyle) ((int) enumInt);
+                }
+                return this.lclEndPointStyle;
+            }
+        }
+        public Drarivan.NotateXpressSdk.PenStyle PenStyle
+        {
+            set
+            {
+                this.lclPenStyle = value;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 26, (int) value);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+            get
+            {
+                long enumInt = (int) this.lclPenStyle;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    enumInt = (int) this.lclPenStyle;
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 26, out enumInt);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                    this.lclPenStyle = (Drarivan.NotateXpressSdk.PenStyle) ((int) enumInt);
+                }
+                return this.lclPenStyle;
+            }
+        }
+        public Drarivan.NotateXpressSdk.PenFillStyle PenFillStyle
+        {
+            set
+            {
+                this.lclPenFillStyle = value;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 27, (int) value);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+            get
+            {
+                long enumInt = (int) this.lclPenFillStyle;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    enumInt = (int) this.lclPenFillStyle;
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 27, out enumInt);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                    this.lclPenFillStyle = (Drarivan.NotateXpressSdk.PenFillStyle) ((int) enumInt);
+                }
+                return this.lclPenFillStyle;
+            }
+        }
+        public Drarivan.NotateXpressSdk.AngleUnit AngleUnit
+        {
+            set
+            {
+                this.lclAngleUnit = value;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2113, (int) value);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+            get
+            {
+                long enumInt = (int) this.lclAngleUnit;
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    enumInt = (int) this.lclAngleUnit;
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2113, out enumInt);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                    this.lclAngleUnit = (Drarivan.NotateXpressSdk.AngleUnit) ((int) enumInt);
+                }
+                return this.lclAngleUnit;
+            }
+        }
+        public float ProtractorAngle
+        {
+            get
+            {
+                if (this.NotateId != System.IntPtr.Zero)
+                {
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgGetProtractorAngle(this.NotateId, this.LayerId, this.ElementId, out this.lclProtractorAngle);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+                return this.lclProtractorAngle;
+            }
+        }
+        public System.Drawing.Point[] GetPoints()
+        {
+            if (this.NotateId != System.IntPtr.Zero)
+            {
+                System.Drawing.Point[] outPoints;
+                System.Drawing.Point tempPoint = new System.Drawing.Point(0);
+                long countOfPoints;
+                int notateRes;
+                int iPointNumber;
+                notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 12, out countOfPoints);
+                if (notateRes != 0)
+                {
+                    Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                }
+                outPoints = new System.Drawing.Point[countOfPoints];
+                for (iPointNumber = 0; iPointNumber < countOfPoints; iPointNumber++)
+                {
+                    int passX;
+                    int passY;
+                    notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgGetItemPoint(this.NotateId, this.LayerId, this.ElementId, iPointNumber, out passX, out passY);
+                    if (notateRes != 0)
+                    {
+                        Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                    tempPoint.X = passX;
+                    tempPoint.Y = passY;
+                    outPoints.SetValue(tempPoint, iPointNumber);
+                }
+				this.lclPoints = outPoints;
+            }
+            return this.lclPoints;
+        }
+        public void SetPoints(System.Drawing.Point[] points)
+        {
+            this.lclPoints = points;
+            if (this.NotateId != System.IntPtr.Zero)
+            {
+                int notateRes;
+                for (int i = 0; i < lclPoints.Length; i++)
+                {
+                    notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetItemPoint(this.NotateId, this.LayerId, this.ElementId, i, this.lclPoints[i].X, this.lclPoints[i].Y);
+                    if (notateRes != 0)
+                    {
+						Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
+                    }
+                }
+            }
+        }
+		#region CodeProtected
+		protected virtual void Dispose(bool disposing)
+		{
+			if(disposing)
+			{
+				lclLogFont.Dispose();
+			}
+		}
+		#region IDisposable Members
+		public void Dispose()
+		{
+			Dispose(true);
+			System.GC.SuppressFinalize(this);
+		}
+		#endregion
+		#endregion
+	}
+}
