@@ -12,6 +12,7 @@ namespace Drarivan.NotateXpressSdk
     [ToolboxBitmap(typeof(NotateXpress), "NotateXpress.ico")]
     public class NotateXpress : Component
     {
+        internal enum ErrorsEnum { Success = 0 }
         private LayerCollection lclLayers;
         private ToolbarDefaults lclToolbarDefaults;
         private IntPtr pNotateId;
