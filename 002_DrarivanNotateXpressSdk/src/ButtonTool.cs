@@ -149,7 +149,7 @@ namespace Drarivan.NotateXpressSdk
                     int err = 0;
                     IntPtr hFont;
                     err = WorkerImports.WrkrPrgGetItemFont(NotateId, LayerId, ElementId, out hFont);
-                    lclLogFont = Font.FromHfont(hFont);
+                    lclLogFont = HelperNX.FontFromHfont(hFont);
                     WorkerImports.DeleteObject(hFont);
                     if (err != 0)
                     {

@@ -155,7 +155,7 @@ namespace Drarivan.NotateXpressSdk
                     {
                         ErrorHandler.HandleNotateError(err);
                     }
-                    tmpLogFont = Font.FromHfont(hFont);
+                    tmpLogFont = HelperNX.FontFromHfont(hFont);
                     WorkerImports.DeleteObject(hFont);
                     return tmpLogFont;
                 }

@@ -46,6 +46,40 @@ internal class HelperNX
         else
             return true;
     }
+
+    // Font.FromHfont fails where ToHfont hands out the font's own GDI+ pointer
+    // (Mono's libgdiplus); there the font is rebuilt from that pointer.
+    internal static System.Drawing.Font FontFromHfont(System.IntPtr h)
+    {
+        try
+        {
+            return System.Drawing.Font.FromHfont(h);
+        }
+        catch (System.OutOfMemoryException)
+        {
+            var name = new System.Text.StringBuilder(32);
+            GdipGetFamily(h, out var family);
+            GdipGetFamilyName(family, name, 0);
+            GdipDeleteFontFamily(family);
+            GdipGetFontSize(h, out var size);
+            GdipGetFontStyle(h, out var style);
+            GdipGetFontUnit(h, out var unit);
+            return new System.Drawing.Font(name.ToString(), size, (System.Drawing.FontStyle)style, (System.Drawing.GraphicsUnit)unit);
+        }
+    }
+
+    [System.Runtime.InteropServices.DllImport("gdiplus.dll")]
+    private static extern int GdipGetFamily(System.IntPtr font, out System.IntPtr family);
+    [System.Runtime.InteropServices.DllImport("gdiplus.dll", CharSet = System.Runtime.InteropServices.CharSet.Unicode)]
+    private static extern int GdipGetFamilyName(System.IntPtr family, System.Text.StringBuilder name, int language);
+    [System.Runtime.InteropServices.DllImport("gdiplus.dll")]
+    private static extern int GdipDeleteFontFamily(System.IntPtr family);
+    [System.Runtime.InteropServices.DllImport("gdiplus.dll")]
+    private static extern int GdipGetFontSize(System.IntPtr font, out float size);
+    [System.Runtime.InteropServices.DllImport("gdiplus.dll")]
+    private static extern int GdipGetFontStyle(System.IntPtr font, out int style);
+    [System.Runtime.InteropServices.DllImport("gdiplus.dll")]
+    private static extern int GdipGetFontUnit(System.IntPtr font, out int unit);
 } //End HelperNX Class
 
 #endregion

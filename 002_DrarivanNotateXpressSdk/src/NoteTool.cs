@@ -165,7 +165,7 @@ namespace Drarivan.NotateXpressSdk
 
 					IntPtr hFont;
 					iResult = WorkerImports.WrkrPrgGetItemFont(NotateId, LayerId, ElementId, out hFont);
-					lclLogFont = Font.FromHfont(hFont);
+					lclLogFont = HelperNX.FontFromHfont(hFont);
 					WorkerImports.DeleteObject(hFont);
 					if (iResult != 0)
 						ErrorHandler.HandleNotateError(iResult);

@@ -59,7 +59,7 @@ namespace Drarivan.NotateXpressSdk
 
 					if(iResult != 0)
 						ErrorHandler.HandleNotateError(iResult);
-					lclFont = System.Drawing.Font.FromHfont(hFont);
+					lclFont = HelperNX.FontFromHfont(hFont);
 					WorkerImports.DeleteObject(hFont);
 					return lclFont;
 				}

@@ -346,7 +346,7 @@ namespace Drarivan.NotateXpressSdk
                     int notateRes = 0;
                     System.IntPtr fontHandle;
                     notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgGetItemFont(this.NotateId, this.LayerId, this.ElementId, out fontHandle);
-                    this.lclLogFont = System.Drawing.Font.FromHfont(fontHandle);
+                    this.lclLogFont = HelperNX.FontFromHfont(fontHandle);
                     Drarivan.NotateXpressSdk.WorkerImports.DeleteObject(fontHandle);
                     if (notateRes != 0)
                     {

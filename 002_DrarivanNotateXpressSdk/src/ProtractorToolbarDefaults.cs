@@ -95,7 +95,7 @@ namespace Drarivan.NotateXpressSdk {
             ErrorHandler.HandleNotateError(retVal);
           }
 
-          result = Font.FromHfont(lpHFONT);
+          result = HelperNX.FontFromHfont(lpHFONT);
           
           WorkerImports.DeleteObject(lpHFONT);
           return result;

@@ -456,7 +456,7 @@ namespace Drarivan.NotateXpressSdk
 					int iErr = 0;
 					IntPtr lclHfont;
 					iErr = WorkerImports.WrkrPrgGetItemFont(NotateId, LayerId, ElementId, out lclHfont);
-					lclLogFont = Font.FromHfont(lclHfont);
+					lclLogFont = HelperNX.FontFromHfont(lclHfont);
 					WorkerImports.DeleteObject(lclHfont);
 					if(iErr != 0)
 					{

@@ -155,7 +155,7 @@ namespace Drarivan.NotateXpressSdk
 					{
 						ErrorHandler.HandleNotateError(nResult);
 					}
-					lclFont = System.Drawing.Font.FromHfont(hFont);
+					lclFont = HelperNX.FontFromHfont(hFont);
 					WorkerImports.DeleteObject(hFont);
 					return lclFont;
 				}

@@ -167,7 +167,7 @@ namespace Drarivan.NotateXpressSdk
 					int result=0;
 					System.IntPtr hfont;
 					result = WorkerImports.WrkrPrgGetItemFont(this.NotateId, this.LayerId, this.ElementId, out hfont);
-					this.lclLogFont = Font.FromHfont(hfont);
+					this.lclLogFont = HelperNX.FontFromHfont(hfont);
 					WorkerImports.DeleteObject(hfont);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}

@@ -188,7 +188,7 @@ namespace Drarivan.NotateXpressSdk
 						result = WorkerImports.WrkrGetDefaultStampFont(NotateId, out hfont);
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
-					clonedFont = System.Drawing.Font.FromHfont(hfont);
+					clonedFont = HelperNX.FontFromHfont(hfont);
 					WorkerImports.DeleteObject(hfont);
 					return clonedFont;
 				}

@@ -261,7 +261,7 @@ private string lclText="";
 					Font disposeMe = null;
 
 					tempI32 = WorkerImports.WrkrPrgGetItemFont(NotateId, LayerId, ElementId, out tempIntPtr);
-					Font tempFont = Font.FromHfont(tempIntPtr);
+					Font tempFont = HelperNX.FontFromHfont(tempIntPtr);
 					if(lclIsLogFontNotateCreated)
 					{
 						disposeMe = lclLogFont;

@@ -136,7 +136,7 @@ namespace Drarivan.NotateXpressSdk
 					if (ret != (int)NotateXpress.ErrorsEnum.Success)
 						ErrorHandler.HandleNotateError(ret);
 
-					_font = Font.FromHfont(hFont);
+					_font = HelperNX.FontFromHfont(hFont);
 					WorkerImports.DeleteObject(hFont);
 
 					return _font;
