@@ -105,4 +105,31 @@ namespace Drarivan.NotateXpressSdk
 		public const int ELLIPSE_TOOL = (int)NotateXpressToolId.Ellipse;
 		public const int FREEHAND_TOOL = (int)NotateXpressToolId.FreeHand;
 	}
+
+	/// <summary>Attribute ids of the polygon and polyline tools.</summary>
+	internal static class DefaultLayerAttribs
+	{
+		public const int PenColor = 1;
+		public const int FillColor = 4;
+		public const int Width = 5;
+		public const int PointCount = 12;
+		public const int BackStyle = 16;
+		public const int PenStyle = 26;
+		public const int PenFillStyle = 27;
+		public const int HatchStyle = 38;
+		public const int HatchColor = 39;
+	}
+
+	/// <summary>Tool ids of the polygon and polyline tool defaults.</summary>
+	internal static class ToolbarDefaultIds
+	{
+		public const int PolygonTool = (int)NotateXpressToolId.Polygon;
+		public const int PolyLineTool = (int)NotateXpressToolId.Polyline;
+	}
+
+	/// <summary>The element type attribute id that groups read.</summary>
+	internal static class Attributes
+	{
+		public const int ObjType = (int)NotateTrait.Type;
+	}
 }

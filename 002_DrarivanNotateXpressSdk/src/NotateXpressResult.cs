@@ -31,6 +31,7 @@ namespace Drarivan.NotateXpressSdk
 		Error_InvalidItem = 902,
 		Error_OutOfMemory = 999,
 		Error_InvalidParameter = 1001,
+		Error_Invalid_Argument = Error_InvalidParameter,
 		Error_InvalidContext = 1101,
 		Error_InvalidMode = 1102,
 		Error_Clipboard = 1501,
