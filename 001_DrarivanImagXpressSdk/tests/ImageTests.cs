@@ -84,6 +84,49 @@ public class ImageTests
         }
     }
 
+    [Fact]
+    public void Save_ReducesManyColoursToThePaletteAndKeepsTheTransparency()
+    {
+        string png = TempFile(".png"), gif = TempFile(".gif");
+        using (Bitmap bitmap = new Bitmap(20, 20))
+        {
+            for (int i = 0; i < 400; i++)
+                bitmap.SetPixel(i % 20, i / 20, Color.FromArgb(i % 20 * 12, i / 20 * 12, 100));
+            bitmap.SetPixel(0, 0, Color.White);
+            bitmap.Save(png, ImageFormat.Png);
+        }
+        SaveOptions options = new SaveOptions();
+        options.Format = ImageXFormat.Gif;
+        options.Gif.TransparencyColor = Color.White;
+        ImageX.FromFile(imagXpress, png).Save(gif, options);
+        using (Bitmap read = new Bitmap(gif))
+        {
+            Assert.Equal(0, read.GetPixel(0, 0).A);
+            Color c = read.GetPixel(19, 19);
+            Assert.Equal(255, c.A);
+            Assert.InRange(c.R, 228 - 26, 228 + 26);
+            Assert.InRange(c.B, 100 - 26, 100 + 26);
+        }
+    }
+
+    // A packed DIB in an AllocHGlobal block: BITMAPINFOHEADER, then the table (palette or masks), then the rows.
+    static IntPtr Dib(int width, int height, int bitCount, int compression, int colorsUsed, int[] table, byte[] rows)
+    {
+        byte[] dib = new byte[40 + table.Length * 4 + rows.Length];
+        BitConverter.GetBytes(40).CopyTo(dib, 0);
+        BitConverter.GetBytes(width).CopyTo(dib, 4);
+        BitConverter.GetBytes(height).CopyTo(dib, 8);
+        BitConverter.GetBytes((short)1).CopyTo(dib, 12);
+        BitConverter.GetBytes((short)bitCount).CopyTo(dib, 14);
+        BitConverter.GetBytes(compression).CopyTo(dib, 16);
+        BitConverter.GetBytes(colorsUsed).CopyTo(dib, 32);
+        Buffer.BlockCopy(table, 0, dib, 40, table.Length * 4);
+        rows.CopyTo(dib, 40 + table.Length * 4);
+        IntPtr hdib = Marshal.AllocHGlobal(dib.Length);
+        Marshal.Copy(dib, 0, hdib, dib.Length);
+        return hdib;
+    }
+
     [Theory]
     [InlineData(24)]
     [InlineData(32)]
@@ -92,17 +135,11 @@ public class ImageTests
         // 3x2 DIB, bottom row first: bottom row black, white, red; top row blue, green, grey.
         int[][] rows = { new[] { 0x000000, 0xFFFFFF, 0xFF0000 }, new[] { 0x0000FF, 0x00FF00, 0x808080 } };
         int stride = (3 * bitCount + 31) / 32 * 4;
-        byte[] dib = new byte[40 + stride * 2];
-        BitConverter.GetBytes(40).CopyTo(dib, 0);
-        BitConverter.GetBytes(3).CopyTo(dib, 4);
-        BitConverter.GetBytes(2).CopyTo(dib, 8);
-        BitConverter.GetBytes((short)1).CopyTo(dib, 12);
-        BitConverter.GetBytes((short)bitCount).CopyTo(dib, 14);
+        byte[] bits = new byte[stride * 2 + 1];
         for (int y = 0; y < 2; y++)
             for (int x = 0; x < 3; x++)
-                BitConverter.GetBytes(rows[y][x]).CopyTo(dib, 40 + y * stride + x * bitCount / 8);
-        IntPtr hdib = Marshal.AllocHGlobal(dib.Length);
-        Marshal.Copy(dib, 0, hdib, dib.Length);
+                BitConverter.GetBytes(rows[y][x]).CopyTo(bits, y * stride + x * bitCount / 8);
+        IntPtr hdib = Dib(3, 2, bitCount, 0, 0, new int[0], bits);
 
         ImageX image = ImageX.FromHdib(imagXpress, hdib);
         ImageX.DisposeHdib(hdib);
@@ -111,6 +148,30 @@ public class ImageTests
         for (int y = 0; y < 2; y++)
             for (int x = 0; x < 3; x++)
                 Assert.Equal(rows[1 - y][x] | unchecked((int)0xFF000000), Pixel(image, x, y).ToArgb());
+    }
+
+    [Fact]
+    public void FromHdib_ReadsPalettesAndBitFieldsAndRefusesOtherDibs()
+    {
+        // 8-bit top-down with a two-colour palette, then 16-bit 5-6-5 bit fields.
+        IntPtr palette = Dib(2, -1, 8, 0, 2, new[] { 0x00FF00, 0x0000FF }, new byte[] { 1, 0, 0, 0 });
+        IntPtr fields = Dib(1, 1, 16, 3, 0, new[] { 0xF800, 0x7E0, 0x1F }, new byte[] { 0x00, 0xF8, 0, 0 });
+        IntPtr rle = Dib(1, 1, 8, 1, 0, new int[0], new byte[4]);
+        try
+        {
+            ImageX image = ImageX.FromHdib(imagXpress, palette);
+            Assert.Equal(Color.Blue.ToArgb(), Pixel(image, 0, 0).ToArgb());
+            Assert.Equal(Color.Lime.ToArgb(), Pixel(image, 1, 0).ToArgb());
+            Assert.Equal(Color.Red.ToArgb(), Pixel(ImageX.FromHdib(imagXpress, fields), 0, 0).ToArgb());
+            Assert.Equal(Result.ErrorInvalidBitDepth, Assert.Throws<ImageXException>(() => ImageX.FromHdib(imagXpress, rle)).Result);
+            Assert.Equal(Result.ErrorInvalidHandle, Assert.Throws<ImageXException>(() => ImageX.FromHdib(imagXpress, IntPtr.Zero)).Result);
+        }
+        finally
+        {
+            ImageX.DisposeHdib(palette);
+            ImageX.DisposeHdib(fields);
+            ImageX.DisposeHdib(rle);
+        }
     }
 
     [Fact]
