@@ -498,13 +498,13 @@ namespace Drarivan.NotateXpressSdk
             return new Font("Arial", 12f);
         }
 
-        // a font handle from the caller becomes the worker's own copy
+        // a font handle from the caller becomes the worker's own Font
         private static Font TakeFont(IntPtr hfont)
         {
             if (hfont == IntPtr.Zero) return null;
             try
             {
-                return (Font)HelperNX.FontFromHfont(hfont).Clone();
+                return HelperNX.FontFromHfont(hfont);
             }
             catch (ArgumentException)
             {
