@@ -1,0 +1,57 @@
+Imports System.Diagnostics
+Imports System.IO
+Imports Xunit
+
+Public Class Form1Tests
+
+    <Theory>
+    <InlineData("Imza", 144, 48)>
+    <InlineData("Paraf", 72, 24)>
+    Public Sub SecimYuksekligeOlceklenir(kip As String, genislik As Integer, yukseklik As Integer)
+        Using f As imzaTanimla.Form1 = FormuAc(kip, "out.png", "Deneme")
+            Assert.Equal("Kullanıcı İmza ve Paraf Tanımlanması - Deneme", f.Text)
+            Assert.Equal(100, Uye(f, "cboZoom").SelectedItem)
+            Dim imza As Object = Sec(f)
+            Assert.Equal(New Size(genislik, yukseklik), New Size(imza.Width, imza.Height))
+            Assert.True(Uye(f, "btnKaydet").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub YuzdeIleOlceklenirVeGeriAlinir()
+        Using f As imzaTanimla.Form1 = FormuAc("Imza", "out.png", "Deneme")
+            Sec(f)
+            Uye(f, "optEl").Checked = True
+            Uye(f, "txtYuzde").Text = "50"
+            Isle(f, "btnUygula_Click", EventArgs.Empty)
+            Dim imza As Object = Uye(f, "imgImza").Image
+            Assert.Equal(New Size(150, 50), New Size(imza.Width, imza.Height))
+            Isle(f, "btnGeri_Click", EventArgs.Empty)
+            imza = Uye(f, "imgImza").Image
+            Assert.Equal(New Size(300, 100), New Size(imza.Width, imza.Height))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UcArgumanYoksaFormKapanir()
+        Dim f As imzaTanimla.Form1 = FormuAc("Imza", "out.png")
+        Assert.True(f.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub KaydetSaydamPngYazarVeBirIleCikar()
+        Dim cikti As String = Path.Combine(Path.GetTempPath(), "imzaTanimla_cikti.png")
+        File.Delete(cikti)
+        Dim bilgi As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "imzaTanimla.Tests.exe") & """ """ & cikti & """")
+        bilgi.UseShellExecute = False
+        Using p As Process = Process.Start(bilgi)
+            Assert.True(p.WaitForExit(60000))
+            Assert.Equal(1, p.ExitCode)
+        End Using
+        Using png As New Bitmap(cikti)
+            Assert.Equal(New Size(144, 48), png.Size)
+            Assert.Equal(0, png.GetPixel(0, 0).A)
+            Assert.Equal(Color.FromArgb(255, 0, 0, 0).ToArgb(), png.GetPixel(72, 24).ToArgb())
+        End Using
+    End Sub
+End Class
