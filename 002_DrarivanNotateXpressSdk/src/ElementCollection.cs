@@ -692,6 +692,7 @@ namespace Drarivan.NotateXpressSdk
 			SetElement (element);
 			element.SetSpecificElement( this.NotateId );
 			element.SetNotateID(this.NotateId);
+			element.SetParent(this);
 
 			returnValue = WorkerImports.WrkrElementLayerAppend( this.NotateId, element.LayerId, element.ElementId, out newElement );
 			if ( returnValue != 0 )

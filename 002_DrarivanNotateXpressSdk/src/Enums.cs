@@ -50,11 +50,12 @@ namespace Drarivan.NotateXpressSdk
 		// annotation events
 		Created = 1001,
 		Moved = 1002,
-		Selected = 1003,
-		Deselected = 1004,
-		TextEditStart = 1005,
-		TextEditEnd = 1006,
-		GroupSelected = 1007,
+		Deleted = 1003,
+		Selected = 1004,
+		Deselected = 1005,
+		TextEditStart = 1006,
+		TextEditEnd = 1007,
+		GroupSelected = 1008,
 		// button attributes
 		TYPE_UBUTTON_TEXTCOLOR = 2,
 		TYPE_UBUTTON_BACKCOLOR = 3,
