@@ -23,12 +23,10 @@ namespace Drarivan.NotateXpressSdk
         public const int NXERR_NONE = (int)NotateXpressResult.Success;
         public const int NXERR_SDKNOTINIT = (int)NotateXpressResult.Error_ObjectNotConnected;
         public const int NXERR_INVALIDLAYER = (int)NotateXpressResult.Error_InvalidLayer;
-        public const int NXERR_NOCURRENTLAYER = (int)NotateXpressResult.Error_NoCurrentLayer;
         public const int NXERR_INVALIDITEM = (int)NotateXpressResult.Error_InvalidItem;
         public const int NXERR_ITEMNOTFOUND = (int)NotateXpressResult.Error_ItemNotFound;
         public const int NXERR_INVALIDGROUP = (int)NotateXpressResult.Error_InvalidGroup;
         public const int NXERR_DUPLICATEMENUID = (int)NotateXpressResult.Error_DuplicateMenuId;
-        public const int NXERR_DUPLICATEITEM = (int)NotateXpressResult.Error_DuplicateItem;
         public const int NXERR_INVALIDANNOTATION = (int)NotateXpressResult.Error_InvalidAnnotation;
         public const int NXERR_FILEOPEN = (int)NotateXpressResult.Error_FileOpen;
         public const int NXERR_FILEWRITE = (int)NotateXpressResult.Error_FileWrite;
@@ -38,7 +36,6 @@ namespace Drarivan.NotateXpressSdk
         public const int NXERR_INVALIDPOINT = (int)NotateXpressResult.Error_InvalidPoint;
         public const int NXERR_INVALIDPARAMETER = (int)NotateXpressResult.Error_InvalidParameter;
         public const int NXERR_NOTSUPPORTED = (int)NotateXpressResult.Error_NotSupported;
-        public const int NXERR_INVALIDHWND = (int)NotateXpressResult.Error_InvalidHwnd;
 
         // attribute ids (the numbers the tool classes pass)
         public const int NXA_PEN_COLOR = (int)EleAttLong.PENCOLOR;
