@@ -11,8 +11,6 @@ namespace Drarivan.NotateXpressSdk
 
     internal partial class WorkerImports
     {
-        private const int TypeImage = 4105;
-
         // an element not yet in a layer, or one in any of the instance's layers
         private static ElemState FindAny(Instance n, int elementId)
         {

@@ -62,11 +62,12 @@ namespace Drarivan.NotateXpressSdk
         public const int WIM_ANNOTATE = (int)AnnotationMode.Edit;
 
         // element types / tool ids
-        private const int TypeText = 4097, TypeStamp = 4104, TypeButton = 4106, TypeRuler = 4107,
-            TypeNote = 4109, TypeProtractor = 4110;
+        private const int TypeText = (int)AnnotationType.Text, TypeStamp = (int)AnnotationType.Stamp, TypeImage = (int)AnnotationType.Image,
+            TypeButton = (int)AnnotationType.Button, TypeRuler = (int)AnnotationType.Ruler, TypeNote = (int)AnnotationType.Note,
+            TypeProtractor = (int)AnnotationType.Protractor;
 
-        // events sent through the runmode callback
-        private const int RunCreated = 1001, RunDeleted = 1003;
+        // notices sent through the runmode callback
+        private const int RunCreated = (int)AnnotationType.Created, RunDeleted = (int)AnnotationType.Deleted;
         #endregion
 
         #region delegates (the wrapper's handlers)
