@@ -322,7 +322,7 @@ Partial Public Class frmAktar
                                             ' The GIF goes into the zip list.
                                             Aktar = imgDosyaAdi & vbCrLf & Aktar
                                             Dim myBitmap As Bitmap
-                                            myBitmap = New Bitmap(imgDosyaAdi)
+                                            myBitmap = New Bitmap(IO.Path.GetFullPath(imgDosyaAdi))
                                             Dim newAnno As New O2S.Components.PDFView4NET.Annotations.PDFStampAnnotation()
                                             Dim Esas As String = ""
                                             ' Unlike the text case, this match is case-sensitive,

@@ -272,7 +272,7 @@ Module modAnnotAktar
                                             ' A Bitmap opened from a path keeps the file locked
                                             ' until it is disposed. Disposing it after the
                                             ' appearance is built lets cleanup delete the GIF.
-                                            bm = New Bitmap(strGifFile)
+                                            bm = New Bitmap(IO.Path.GetFullPath(strGifFile))
                                             'Add a stamp annotation and set the image
                                             Dim stampAnnot As PDFStampAnnotation = New PDFStampAnnotation()
                                             TxtTyp = ""

@@ -11,7 +11,7 @@ Public Class AnnotAktarTests
     Private ReadOnly Log As String = Path.Combine(Temp, "log.txt")
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(Klasor, True)
+        If Directory.Exists(Klasor) Then Directory.Delete(Klasor, True)
     End Sub
 
     Private Shared Function Annots(ByVal page As PdfPage) As List(Of PdfDictionary)
@@ -20,7 +20,7 @@ Public Class AnnotAktarTests
 
     Private Shared Function Rect(ByVal annot As PdfDictionary) As String
         Dim r As PdfRectangle = annot.Elements.GetRectangle("/Rect")
-        Return String.Join(" ", {r.X1, r.Y1, r.X2, r.Y2})
+        Return String.Join(" ", New Double() {r.X1, r.Y1, r.X2, r.Y2})
     End Function
 
     <Fact>

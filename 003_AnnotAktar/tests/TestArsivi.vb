@@ -66,7 +66,7 @@ Module TestArsivi
 
     ' A packed 24-bit DIB: white, with a black bar through the middle.
     Private Function Dib(ByVal width As Integer, ByVal height As Integer) As IntPtr
-        Dim stride As Integer = (width * 3 + 3) \ 4 * 4
+        Dim stride As Integer = ((width * 3 + 3) \ 4) * 4
         Dim bytes(40 + stride * height - 1) As Byte
         BitConverter.GetBytes(40).CopyTo(bytes, 0)
         BitConverter.GetBytes(width).CopyTo(bytes, 4)
@@ -104,7 +104,7 @@ Module TestArsivi
     ''' a file to wait for, the program is stopped once that file has been written.
     ''' </summary>
     Function Calistir(ByVal strProgram As String, ByVal strWaitFor As String, ParamArray args() As String) As Integer
-        Dim exe As String = AppDomain.CurrentDomain.BaseDirectory & strProgram
+        Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, strProgram)
         If strProgram = "frmAktar.exe" Then exe = exe.Replace(Path.Combine("tests", "bin"), Path.Combine("frmAktar", "bin"))
         Dim line As String = String.Join(" ", args.Select(Function(a) """" & a & """"))
         Dim psi As New ProcessStartInfo(exe, line)
