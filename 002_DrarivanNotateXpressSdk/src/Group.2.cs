@@ -193,6 +193,7 @@ public class GroupCollection : System.Collections.CollectionBase, IDisposable
         int NewID;
         int GetGroupID;
 
+        InnerList.Clear();
         GetGroupID = WorkerImports.WrkrGrpGetFirstGroupID(NotateId, LayerId, out NewID);
         if (GetGroupID != 0)
         {

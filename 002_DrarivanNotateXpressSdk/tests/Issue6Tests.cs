@@ -53,6 +53,10 @@ namespace Drarivan.NotateXpressSdk.Tests
 				group.GroupElements.Remove(b);
 				Assert.False(b.IsGroupMember);
 				Assert.Null(b.GroupMember);
+				// deleting an element reloads the layer's groups without doubling them
+				layer.Elements.Remove(b);
+				Assert.Single(layer.Groups);
+				group = layer.Groups[0];
 				layer.Groups.Remove(group);
 				Assert.Empty(layer.Groups);
 				// the removed group is no longer the worker's
