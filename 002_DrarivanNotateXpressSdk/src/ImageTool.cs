@@ -171,7 +171,7 @@ namespace Drarivan.NotateXpressSdk
 				lclDibHandle=value;
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrSetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_IMAGE_IMAGE, (int)value);
+					int XNstat=WorkerImports.WrkrSetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_IMAGE_IMAGE, value.ToInt64());
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);

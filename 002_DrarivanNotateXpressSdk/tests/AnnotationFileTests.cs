@@ -110,6 +110,11 @@ namespace Drarivan.NotateXpressSdk.Tests
 					IntPtr copy = image.DibHandle;
 					Assert.NotEqual(dib, copy);
 					Assert.Equal(dibBytes, DibBytes(copy));
+					// an element already in a layer takes a DIB as well
+					image.DibHandle = copy;
+					IntPtr again = image.DibHandle;
+					Assert.Equal(dibBytes, DibBytes(again));
+					Marshal.FreeHGlobal(again);
 					Marshal.FreeHGlobal(copy);
 				}
 			}
