@@ -59,15 +59,19 @@ Public Class AnnotAktarTests
     End Sub
 
     <Fact>
-    Public Sub AnnotAktar_LeavesAFileThatIsNotAnEncryptedArchive()
+    Public Sub AnnotAktar_ReturnsZeroForWhatItCannotConvert()
         Dim dat As String = Path.Combine(Klasor, "duz.dat")
         Directory.CreateDirectory(Klasor)
         File.WriteAllText(dat, "not an archive")
 
+        ' A file that is not an encrypted archive is left as it is, without an error file.
         Assert.False(DecryptFile(dat, dat & ".tmp"))
         Assert.Equal(0, Calistir("AnnotAktar.exe", Nothing, dat, Temp, "1", "2"))
         Assert.Equal("not an archive", File.ReadAllText(dat))
         Assert.False(File.Exists(Path.Combine(Temp, "duz.err")))
+        ' A failure is written to <name>.err in the temp folder.
+        Assert.Equal(0, Calistir("AnnotAktar.exe", Nothing, Path.Combine(Klasor, "yok.dat"), Temp, "1", "2"))
+        Assert.Contains("FileNotFoundException", File.ReadAllText(Path.Combine(Temp, "yok.err")))
     End Sub
 
     <Fact>
@@ -109,10 +113,17 @@ Public Class AnnotAktarTests
             b.Save(png, ImageFormat.Png)
         End Using
         EncryptFile(png, ima)
+        ' A signature that is not a PNG is left as it is.
+        Dim bmp As String = Path.Combine(Klasor, "imza.bmp")
+        Using b As New Bitmap(4, 4)
+            b.Save(bmp, ImageFormat.Bmp)
+        End Using
+        EncryptFile(bmp, Path.Combine(Klasor, "imzalar", "bmp.ima"))
 
         Calistir("frmAktar.exe", Log, Path.Combine(Klasor, "imzalar"), Temp, "imza", "silent")
 
         Assert.True(File.Exists(ima & ".sak"))
+        Assert.False(File.Exists(Path.Combine(Klasor, "imzalar", "bmp.ima.sak")))
         Assert.True(DecryptFile(ima, png))
         Using gif As New Bitmap(New MemoryStream(File.ReadAllBytes(png)))
             Assert.Equal(ImageFormat.Gif.Guid, gif.RawFormat.Guid)
