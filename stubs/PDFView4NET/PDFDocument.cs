@@ -112,9 +112,9 @@ namespace O2S.Components.PDFView4NET
             Height = height;
         }
 
-        public double Left { get; set; }
-        public double Top { get; set; }
-        public double Width { get; set; }
-        public double Height { get; set; }
+        public double Left { get; }
+        public double Top { get; }
+        public double Width { get; }
+        public double Height { get; }
     }
 }
