@@ -7,6 +7,9 @@ using System.Runtime.InteropServices;
 using Drarivan.ImagXpressSdk;
 using Xunit;
 
+// WinForms and GDI+ under Mono are not safe to drive from several test threads at once.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 public class ImageTests
 {
     static readonly ImagXpress imagXpress = new ImagXpress();

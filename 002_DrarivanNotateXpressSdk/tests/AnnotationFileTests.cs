@@ -8,6 +8,9 @@ using System.Windows.Forms;
 using Drarivan.NotateXpressSdk;
 using Xunit;
 
+// WinForms and GDI+ under Mono are not safe to drive from several test threads at once.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace Drarivan.NotateXpressSdk.Tests
 {
 	public class AnnotationFileTests

@@ -3,6 +3,9 @@ Imports System.Xml.Linq
 Imports PdfSharp.Pdf
 Imports PdfSharp.Pdf.IO
 
+' WinForms and GDI+ under Mono are not safe to drive from several test threads at once.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class AnnotAktarTests
     Implements IDisposable
 

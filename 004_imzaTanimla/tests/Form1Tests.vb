@@ -2,6 +2,9 @@ Imports System.Diagnostics
 Imports System.IO
 Imports Xunit
 
+' WinForms and GDI+ under Mono are not safe to drive from several test threads at once.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class Form1Tests
 
     <Theory>
