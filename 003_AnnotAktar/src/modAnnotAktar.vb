@@ -13,7 +13,7 @@ Module modAnnotAktar
 
     Dim tmpPath As String, Sayi As String, Tarih As String
 
-    Const MK = "EnumerateSections sNames(), lCount, vbLightPurple = &HFF80FF, vbLightCyan = &HFFFF80 Set oItem = frmServer.lvHistory.ListItems.Add(, , Now())"
+    Friend Const MK = "EnumerateSections sNames(), lCount, vbLightPurple = &HFF80FF, vbLightCyan = &HFFFF80 Set oItem = frmServer.lvHistory.ListItems.Add(, , Now())"
 
     ''' <summary>
     ''' Needs at least four arguments: archive path, temp folder, Sayi, Tarih. With fewer, nothing

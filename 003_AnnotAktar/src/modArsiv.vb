@@ -8,15 +8,12 @@ Imports System.Security.Cryptography
 ''' </summary>
 Module modArsiv
 
-    ' The same key that frmAktar.vb and modAnnotAktar.vb declare.
-    Const MK As String = "EnumerateSections sNames(), lCount, vbLightPurple = &HFF80FF, vbLightCyan = &HFFFF80 Set oItem = frmServer.lvHistory.ListItems.Add(, , Now())"
-
     ' Encrypted in front of the content, so that DecryptFile can tell an archive from any other file.
     ReadOnly Baslik As Byte() = Text.Encoding.ASCII.GetBytes("AKTAR")
 
     ''' <summary>
-    ''' AES keyed with the SHA-256 hash of MK. An encrypted file is the random IV followed by the
-    ''' encrypted header and content.
+    ''' AES keyed with the SHA-256 hash of MK (modAnnotAktar's; frmAktar declares the same). An
+    ''' encrypted file is the random IV followed by the encrypted header and content.
     ''' </summary>
     Private Function Sifre() As Aes
         Dim aesAlg As Aes = Aes.Create()
