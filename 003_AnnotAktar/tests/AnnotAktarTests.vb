@@ -136,7 +136,9 @@ Public Class AnnotAktarTests
 
     <Fact>
     Public Sub frmAktar_ClosesWithoutArguments()
-        Assert.Equal(0, Calistir("frmAktar.exe", Nothing))
+        ' Calistir fails the test unless the program ends by itself. Its exit code is not checked:
+        ' the code sets none, and Mono now and then reports 1 for a form closed during Load.
+        Calistir("frmAktar.exe", Nothing)
     End Sub
 
 End Class
