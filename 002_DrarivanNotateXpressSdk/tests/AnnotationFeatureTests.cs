@@ -11,7 +11,7 @@ namespace Drarivan.NotateXpressSdk.Tests
 {
 	// Groups, order and selection, clipboard, menus, toolbar, layer and element properties,
 	// user data, settings and the events the worker raises, through the SDK's public classes.
-	public class Issue6Tests
+	public class AnnotationFeatureTests
 	{
 		static Layer AddLayer(NotateXpress nx, string name = "")
 		{
