@@ -44,6 +44,13 @@ namespace Drarivan.ImagXpressSdk
         protected ImagXpressException(SerializationInfo info, StreamingContext context)
             : base(info, context)
         {
+            _result = (Result)info.GetInt32("Result");
+        }
+
+        public override void GetObjectData(SerializationInfo info, StreamingContext context)
+        {
+            base.GetObjectData(info, context);
+            info.AddValue("Result", (int)_result);
         }
 
         // Properties

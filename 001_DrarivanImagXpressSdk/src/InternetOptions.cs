@@ -37,7 +37,7 @@ namespace Drarivan.ImagXpressSdk
 		private void FillData()
 		{
 
-			Uri proxyLocation = _proxySettings.Address;
+			Uri proxyLocation = _proxySettings != null ? _proxySettings.Address : null;
 			if(proxyLocation != null)
 			{
 				_data.proxyServer = proxyLocation.Authority;

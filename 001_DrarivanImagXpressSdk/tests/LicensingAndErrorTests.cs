@@ -78,4 +78,14 @@ public class LicensingAndErrorTests
         Assert.Same(cause, e.InnerException);
         Assert.Equal("Error opening the file.\nx.png", e.Message);
     }
+
+    [Fact]
+    public void InternetOptions_ClearingTheProxyClearsTheProxyServer()
+    {
+        InternetOptions options = new InternetOptions();
+        options.ProxySettings = new System.Net.WebProxy("http://proxy.example:8080");
+        Assert.Equal("proxy.example:8080", options.Data.proxyServer);
+        options.ProxySettings = null;
+        Assert.Equal(string.Empty, options.Data.proxyServer);
+    }
 }
