@@ -791,7 +791,7 @@ namespace Drarivan.NotateXpressSdk
 		{
 			int total = this.Count;
 			
-			if (index < total)
+			if (index <= total)
 			{
 				if ( AddInsertElement(element) == true )
 					List.Insert(index, element);

@@ -390,7 +390,7 @@ public class GroupCollection : System.Collections.CollectionBase, IDisposable
     public void Insert(int index, Group group)
     {
         var Count = this.Count;
-        if (index < Count)
+        if (index <= Count)
         {
             if (AddInsertGroup(group) == true)
             {
@@ -1060,7 +1060,7 @@ public class GroupElementCollection : System.Collections.CollectionBase, IDispos
     public void Insert(int index, Element element)
     {
         var Count = this.Count;
-        if (index < Count)
+        if (index <= Count)
         {
             if (AddInsertElement(element) == true)
             {

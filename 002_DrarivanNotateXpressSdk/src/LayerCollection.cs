@@ -863,7 +863,7 @@ namespace Drarivan.NotateXpressSdk
 		public void Insert(int index, Layer layer)
 		{
 			int count = Count;
-			if (index < count)
+			if (index <= count)
 			{
 				// insert only if the index value is correct
 				if (AddInsertLayer(layer))

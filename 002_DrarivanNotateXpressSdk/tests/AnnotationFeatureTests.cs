@@ -101,6 +101,25 @@ namespace Drarivan.NotateXpressSdk.Tests
 		}
 
 		// the only test that uses the process-wide clipboard, so it starts out empty
+		// inserting at the end of a collection, an empty one included, appends as Add does
+		[Fact]
+		public void InsertingAtTheEndAppends()
+		{
+			using (var nx = new NotateXpress())
+			{
+				var layer = AddLayer(nx);
+				var rect = new RectangleTool { BoundingRectangle = new Rectangle(0, 0, 10, 10) };
+				layer.Elements.Insert(0, rect);
+				Assert.Same(rect, Assert.Single(layer.Elements.Cast<Element>()));
+				var group = new Group { Name = "end" };
+				layer.Groups.Insert(0, group);
+				Assert.Same(group, Assert.Single(layer.Groups.Cast<Group>()));
+				group.GroupElements.Insert(0, rect);
+				Assert.Same(rect, Assert.Single(group.GroupElements.Cast<Element>()));
+				Assert.True(rect.IsGroupMember);
+			}
+		}
+
 		[Fact]
 		public void ElementsAndLayersGoThroughTheClipboard()
 		{
