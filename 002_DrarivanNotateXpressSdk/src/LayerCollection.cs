@@ -400,6 +400,7 @@ namespace Drarivan.NotateXpressSdk
 			byte[] bytes = (byte[])objBytes;
 			stream = new MemoryStream();
 			stream.Write(bytes, 0, bytes.Length);
+			stream.Position = 0;
 			return stream;
 		}
 
@@ -436,6 +437,7 @@ namespace Drarivan.NotateXpressSdk
 			byte[] bytes = (byte[])objBytes;
 			stream = new MemoryStream();
 			stream.Write(bytes, 0, bytes.Length);
+			stream.Position = 0;
 			return stream;
 		}
 
@@ -538,7 +540,7 @@ namespace Drarivan.NotateXpressSdk
 
 			int iReturn;
 			object objBytes;
-			objBytes = stream.GetBuffer();
+			objBytes = stream.ToArray();
 			if (loadOptions.AllLayers == true)
 			{
 				iReturn = WorkerImports.WrkrLoadStream(NotateId, ref objBytes, false);

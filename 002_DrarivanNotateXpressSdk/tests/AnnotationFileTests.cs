@@ -153,6 +153,27 @@ namespace Drarivan.NotateXpressSdk.Tests
 			}
 		}
 
+		// the saved streams read from their start, and a stream over those bytes loads
+		[Fact]
+		public void AnnotationsRoundTripThroughMemoryStreams()
+		{
+			byte[][] saved;
+			using (var nx = new NotateXpress())
+			{
+				var layer = new Layer();
+				nx.Layers.Add(layer);
+				layer.Elements.Add(new TextTool { Text = "stream", BoundingRectangle = new Rectangle(1, 2, 30, 40) });
+				saved = new[] { nx.Layers.SaveToMemoryStream(new SaveOptions()), nx.Layers.SaveToThumbnailAnnotationStream(new SaveOptions()) }
+					.Select(s => new BinaryReader(s).ReadBytes((int)s.Length)).ToArray();
+			}
+			foreach (var bytes in saved)
+				using (var nx = new NotateXpress())
+				{
+					nx.Layers.FromMemoryStream(new MemoryStream(bytes), new LoadOptions());
+					Assert.Equal("stream", Elements(nx).OfType<TextTool>().Single().Text);
+				}
+		}
+
 		[Fact]
 		public void AFileThatIsNoAnnotationFileIsRefused()
 		{
