@@ -679,16 +679,17 @@ namespace Drarivan.NotateXpressSdk
 			int iReturn;
 			int LayerID;
 			iReturn = WorkerImports.WrkrCreateLayer(NotateId, out LayerID);
+			if (iReturn != 0)
+			{
+				WorkerImports.WrkrSetIsRefuseEvents(this.NotateId,false);
+				ErrorHandler.HandleNotateError(iReturn);
+				return false;
+			}
+
 			layer.SetLayerID(LayerID);
 			this.SetLayer(layer);
 			layer.SetNotateID(this.NotateId);
 			layer.Toolbar.SetToolbar();
-
-			if (iReturn != 0)
-			{
-				ErrorHandler.HandleNotateError(iReturn);
-				return false;
-			}
 
 			// allow raising of events
 			WorkerImports.WrkrSetIsRefuseEvents(this.NotateId,false);
