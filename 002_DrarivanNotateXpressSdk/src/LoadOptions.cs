@@ -160,6 +160,19 @@ namespace Drarivan.NotateXpressSdk
 		protected NotateXpressException( System.Runtime.Serialization.SerializationInfo info,
 			System.Runtime.Serialization.StreamingContext context) : base(info, context)
 		{
+			lclerrorNumber = info.GetInt32("Number");
+		}
+
+		/// <summary>
+		/// Adds the error number to the serialized data of the exception.
+		/// </summary>
+		/// <param name="info">The serialized data of the exception.</param>
+		/// <param name="context">The serialization context.</param>
+		public override void GetObjectData( System.Runtime.Serialization.SerializationInfo info,
+			System.Runtime.Serialization.StreamingContext context)
+		{
+			base.GetObjectData(info, context);
+			info.AddValue("Number", lclerrorNumber);
 		}
 
 		/// <summary>
