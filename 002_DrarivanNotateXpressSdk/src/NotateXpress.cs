@@ -300,6 +300,7 @@ namespace Drarivan.NotateXpressSdk
 
                 NotateId = IntPtr.Zero;
             }
+            base.Dispose(disposing);
         }
 
         private int OnLayersCollection(
