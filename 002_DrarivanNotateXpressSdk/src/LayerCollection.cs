@@ -400,6 +400,7 @@ namespace Drarivan.NotateXpressSdk
 			byte[] bytes = (byte[])objBytes;
 			stream = new MemoryStream();
 			stream.Write(bytes, 0, bytes.Length);
+			stream.Position = 0;
 			return stream;
 		}
 
@@ -436,6 +437,7 @@ namespace Drarivan.NotateXpressSdk
 			byte[] bytes = (byte[])objBytes;
 			stream = new MemoryStream();
 			stream.Write(bytes, 0, bytes.Length);
+			stream.Position = 0;
 			return stream;
 		}
 
@@ -538,7 +540,7 @@ namespace Drarivan.NotateXpressSdk
 
 			int iReturn;
 			object objBytes;
-			objBytes = stream.GetBuffer();
+			objBytes = stream.ToArray();
 			if (loadOptions.AllLayers == true)
 			{
 				iReturn = WorkerImports.WrkrLoadStream(NotateId, ref objBytes, false);
@@ -677,16 +679,17 @@ namespace Drarivan.NotateXpressSdk
 			int iReturn;
 			int LayerID;
 			iReturn = WorkerImports.WrkrCreateLayer(NotateId, out LayerID);
+			if (iReturn != 0)
+			{
+				WorkerImports.WrkrSetIsRefuseEvents(this.NotateId,false);
+				ErrorHandler.HandleNotateError(iReturn);
+				return false;
+			}
+
 			layer.SetLayerID(LayerID);
 			this.SetLayer(layer);
 			layer.SetNotateID(this.NotateId);
 			layer.Toolbar.SetToolbar();
-
-			if (iReturn != 0)
-			{
-				ErrorHandler.HandleNotateError(iReturn);
-				return false;
-			}
 
 			// allow raising of events
 			WorkerImports.WrkrSetIsRefuseEvents(this.NotateId,false);
@@ -863,7 +866,7 @@ namespace Drarivan.NotateXpressSdk
 		public void Insert(int index, Layer layer)
 		{
 			int count = Count;
-			if (index < count)
+			if (index <= count)
 			{
 				// insert only if the index value is correct
 				if (AddInsertLayer(layer))
