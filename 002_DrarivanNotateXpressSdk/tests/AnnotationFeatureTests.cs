@@ -100,7 +100,6 @@ namespace Drarivan.NotateXpressSdk.Tests
 			}
 		}
 
-		// the only test that uses the process-wide clipboard, so it starts out empty
 		// inserting at the end of a collection, an empty one included, appends as Add does
 		[Fact]
 		public void InsertingAtTheEndAppends()
@@ -120,6 +119,7 @@ namespace Drarivan.NotateXpressSdk.Tests
 			}
 		}
 
+		// the only test that uses the process-wide clipboard, so it starts out empty
 		[Fact]
 		public void ElementsAndLayersGoThroughTheClipboard()
 		{
