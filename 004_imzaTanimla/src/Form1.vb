@@ -7,6 +7,11 @@ Public Class Form1
     Dim strimagefilename As String
     Private Sub optOtomatik_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optOtomatik.CheckedChanged
         pnlYuzde.Visible = optEl.Checked
+        If optOtomatik.Checked AndAlso Not imgImza.Image Is Nothing Then
+            ' Back to the selection as drawn (undoing an applied percentage), then scaled again.
+            imgImza.Image.Undo()
+            OtoOlcek()
+        End If
     End Sub
 
     Private Sub optEl_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optEl.CheckedChanged
@@ -83,26 +88,32 @@ Public Class Form1
 
     Private Sub imageXView1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles imageXView1.MouseUp
         If bBand Then
-            imgImza.Image = imageXView1.Rubberband.Copy
+            Try
+                imgImza.Image = imageXView1.Rubberband.Copy
+            Catch ex As ImageXViewException
+                ' A drag beside the image selects nothing; the last selection stays.
+                bBand = False
+                Exit Sub
+            End Try
             ' Must be enabled before any resize so Undo can return to the unscaled selection.
             imgImza.Image.UndoEnabled = True
             bBand = False
             imageXView1.Rubberband.Stop()
             'Seçilen alanı oto ölçeklendir
-            OtoOlcek()
+            If optOtomatik.Checked Then OtoOlcek()
         End If
     End Sub
 
     Private Sub btnUygula_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnUygula.Click
         If imgImza.Image Is Nothing Then
             MessageBox.Show("Lütfen imza veya paraf olarak belirlemek istediğiniz alanı ana resim üzerinde seçiniz", "Uyarı", MessageBoxButtons.OK)
-        Else
+        ElseIf IsNumeric(txtYuzde.Text) Then
             Dim imgWIdht As Integer = imgImza.Image.Width
             Dim imgHeight As Integer = imgImza.Image.Height
             ' VB's "/" yields a Double that rounds on assignment, e.g. 150 at 25% gives 37.5,
-            ' stored as 38. Non-numeric text makes CInt throw.
-            Dim newWidth As Integer = imgWIdht * CInt(txtYuzde.Text) / 100
-            Dim newHeight As Integer = imgHeight * CInt(txtYuzde.Text) / 100
+            ' stored as 38, and never below 1. Text that is no number is passed over.
+            Dim newWidth As Integer = Math.Max(1, imgWIdht * CInt(txtYuzde.Text) / 100)
+            Dim newHeight As Integer = Math.Max(1, imgHeight * CInt(txtYuzde.Text) / 100)
 
             Dim processor As Processor = New Processor(imagXpress1, imgImza.Image)
 
@@ -142,7 +153,7 @@ Public Class Form1
 
             ' Height is fixed and width keeps the aspect ratio, e.g. a 300x100 selection becomes
             ' 72x24 for initials or 144x48 for a signature.
-            newWidth = CInt(newHeight * rasio2)
+            newWidth = Math.Max(1, CInt(newHeight * rasio2))
 
             Dim processor As Processor = New Processor(imagXpress1, imgImza.Image)
 

@@ -32,6 +32,40 @@ Public Class Form1Tests
             Isle(f, "btnGeri_Click", EventArgs.Empty)
             imza = Uye(f, "imgImza").Image
             Assert.Equal(New Size(300, 100), New Size(imza.Width, imza.Height))
+            ' Back to automatic, the selection is scaled again.
+            Uye(f, "optOtomatik").Checked = True
+            Assert.Equal(New Size(144, 48), New Size(imza.Width, imza.Height))
+        End Using
+    End Sub
+
+    ' In percentage mode a new selection stays as drawn until a percentage is applied; text that
+    ' is no number is passed over, and a thin selection keeps at least one pixel.
+    <Fact>
+    Public Sub YuzdeKipindeSecimCizildigiGibiKalir()
+        Using f As imzaTanimla.Form1 = FormuAc("Imza", "out.png", "Deneme")
+            Uye(f, "optEl").Checked = True
+            Dim imza As Object = Sec(f)
+            Assert.Equal(New Size(300, 100), New Size(imza.Width, imza.Height))
+            For Each yuzde As String In {"", "abc"}
+                Uye(f, "txtYuzde").Text = yuzde
+                Isle(f, "btnUygula_Click", EventArgs.Empty)
+            Next
+            Assert.Equal(New Size(300, 100), New Size(imza.Width, imza.Height))
+            imza = Sec(f, 10, 10, 10, 310)
+            Uye(f, "txtYuzde").Text = "25"
+            Isle(f, "btnUygula_Click", EventArgs.Empty)
+            Assert.Equal(New Size(1, 75), New Size(imza.Width, imza.Height))
+        End Using
+    End Sub
+
+    ' A purely vertical drag still gives a signature 48 px high; a drag beside the image selects
+    ' nothing and keeps the last selection.
+    <Fact>
+    Public Sub InceVeResimDisiSecimCokertmez()
+        Using f As imzaTanimla.Form1 = FormuAc("Imza", "out.png", "Deneme")
+            Dim imza As Object = Sec(f, 10, 10, 10, 310)
+            Assert.Equal(New Size(1, 48), New Size(imza.Width, imza.Height))
+            Assert.Same(imza, Sec(f, 620, 10, 700, 100))
         End Using
     End Sub
 

@@ -22,9 +22,10 @@ Module FormSurucu
         Return f
     End Function
 
-    ' Opens a 600x400 white image with a black block at (100,40)-(250,90) and drags from (10,10)
-    ' to (310,110) at zoom 100: a 300x100 selection.
-    Function Sec(f As imzaTanimla.Form1) As Object
+    ' Opens a 600x400 white image with a black block at (100,40)-(250,90) and drags at zoom 100,
+    ' by default from (10,10) to (310,110): a 300x100 selection.
+    Function Sec(f As imzaTanimla.Form1, Optional x1 As Integer = 10, Optional y1 As Integer = 10,
+                 Optional x2 As Integer = 310, Optional y2 As Integer = 110) As Object
         Dim resim As String = Path.Combine(Path.GetTempPath(), "imzaTanimla_kaynak.png")
         Using bmp As New Bitmap(600, 400), g As Graphics = Graphics.FromImage(bmp)
             g.Clear(Color.White)
@@ -33,9 +34,9 @@ Module FormSurucu
         End Using
         Dim view As Object = Uye(f, "imageXView1")
         view.Image = ImageX.FromFile(Uye(f, "imagXpress1"), resim)
-        Isle(f, "imageXView1_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
-        Isle(f, "imageXView1_MouseMove", New MouseEventArgs(MouseButtons.Left, 0, 310, 110, 0))
-        Isle(f, "imageXView1_MouseUp", New MouseEventArgs(MouseButtons.Left, 1, 310, 110, 0))
+        Isle(f, "imageXView1_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, x1, y1, 0))
+        Isle(f, "imageXView1_MouseMove", New MouseEventArgs(MouseButtons.Left, 0, x2, y2, 0))
+        Isle(f, "imageXView1_MouseUp", New MouseEventArgs(MouseButtons.Left, 1, x2, y2, 0))
         Return Uye(f, "imgImza").Image
     End Function
 
