@@ -354,6 +354,8 @@ namespace Drarivan.NotateXpressSdk
 			set 
 			{
 				this.lclStampToolbarDefaults = value;
+				this.lclStampToolbarDefaults.SetNotateID(this.NotateId);
+				this.lclStampToolbarDefaults.SetLayerID(this.LayerId);
 			}
 		}
 		/// <summary>
@@ -369,6 +371,8 @@ namespace Drarivan.NotateXpressSdk
 			set 
 			{
 				this.lclTextToolbarDefaults = value;
+				this.lclTextToolbarDefaults.SetNotateID(this.NotateId);
+				this.lclTextToolbarDefaults.SetLayerID(this.LayerId);
 			}
 		}
 		/// <summary>
@@ -384,6 +388,8 @@ namespace Drarivan.NotateXpressSdk
 			set 
 			{
 				this.lclButtonToolbarDefaults = value;
+				this.lclButtonToolbarDefaults.SetNotateID(this.NotateId);
+				this.lclButtonToolbarDefaults.SetLayerID(this.LayerId);
 			}
 		}
 		/// <summary>
@@ -399,6 +405,8 @@ namespace Drarivan.NotateXpressSdk
 			set 
 			{
 				this.lclImageToolbarDefaults = value;
+				this.lclImageToolbarDefaults.SetNotateID(this.NotateId);
+				this.lclImageToolbarDefaults.SetLayerID(this.LayerId);
 			}
 		}
 		/// <summary>
@@ -414,6 +422,8 @@ namespace Drarivan.NotateXpressSdk
 			set 
 			{
 				this.lclLineToolbarDefaults = value;
+				this.lclLineToolbarDefaults.SetNotateID(this.NotateId);
+				this.lclLineToolbarDefaults.SetLayerID(this.LayerId);
 			}
 		}
 		/// <summary>
@@ -429,6 +439,8 @@ namespace Drarivan.NotateXpressSdk
 			set 
 			{
 				this.lclFreehandToolbarDefaults = value;
+				this.lclFreehandToolbarDefaults.SetNotateID(this.NotateId);
+				this.lclFreehandToolbarDefaults.SetLayerID(this.LayerId);
 			}
 		}
 		/// <summary>
@@ -444,6 +456,8 @@ namespace Drarivan.NotateXpressSdk
 			set
 			{
 				this.lclPolyLineToolbarDefaults = value;
+				this.lclPolyLineToolbarDefaults.SetNotateID(this.NotateId);
+				this.lclPolyLineToolbarDefaults.SetLayerID(this.LayerId);
 			}
 		}
 		/// <summary>
@@ -459,6 +473,8 @@ namespace Drarivan.NotateXpressSdk
 			set
 			{
 				this.lclPolygonToolbarDefaults = value;
+				this.lclPolygonToolbarDefaults.SetNotateID(this.NotateId);
+				this.lclPolygonToolbarDefaults.SetLayerID(this.LayerId);
 			}
 		}
 		/// <summary>
@@ -474,6 +490,8 @@ namespace Drarivan.NotateXpressSdk
 			set
 			{
 				this.lclRectangleToolbarDefaults = value;
+				this.lclRectangleToolbarDefaults.SetNotateID(this.NotateId);
+				this.lclRectangleToolbarDefaults.SetLayerID(this.LayerId);
 			}
 		}
 		/// <summary>
@@ -489,6 +507,8 @@ namespace Drarivan.NotateXpressSdk
 			set
 			{
 				this.lclEllipseToolbarDefaults = value;
+				this.lclEllipseToolbarDefaults.SetNotateID(this.NotateId);
+				this.lclEllipseToolbarDefaults.SetLayerID(this.LayerId);
 			}
 		}
 		/// <summary>
@@ -504,6 +524,8 @@ namespace Drarivan.NotateXpressSdk
 			set
 			{
 				this.lclRulerToolbarDefaults = value;
+				this.lclRulerToolbarDefaults.SetNotateID(this.NotateId);
+				this.lclRulerToolbarDefaults.SetLayerID(this.LayerId);
 			}
 		}
 		/// <summary>
@@ -519,6 +541,8 @@ namespace Drarivan.NotateXpressSdk
 			set
 			{
 				this.lclProtractorToolbarDefaults = value;
+				this.lclProtractorToolbarDefaults.SetNotateID(this.NotateId);
+				this.lclProtractorToolbarDefaults.SetLayerID(this.LayerId);
 			}
 		}
 		/// <summary>
@@ -534,6 +558,8 @@ namespace Drarivan.NotateXpressSdk
 			set
 			{
 				this.lclBlockHighlightToolbarDefaults = value;
+				this.lclBlockHighlightToolbarDefaults.SetNotateID(this.NotateId);
+				this.lclBlockHighlightToolbarDefaults.SetLayerID(this.LayerId);
 			}
 		}
 		/// <summary>
@@ -549,6 +575,8 @@ namespace Drarivan.NotateXpressSdk
 			set
 			{
 				this.lclNoteToolbarDefaults = value;
+				this.lclNoteToolbarDefaults.SetNotateID(this.NotateId);
+				this.lclNoteToolbarDefaults.SetLayerID(this.LayerId);
 			}
 		}
 	}

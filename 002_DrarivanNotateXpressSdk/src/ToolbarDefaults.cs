@@ -298,7 +298,7 @@ namespace Drarivan.NotateXpressSdk
 		public StampToolbarDefaults StampToolbarDefaults
 		{	
 			get { return lclStampToolbarDefaults; }
-			set { lclStampToolbarDefaults = value; }
+			set { lclStampToolbarDefaults = value; lclStampToolbarDefaults.SetNotateID(NotateId); }
 		}
 
 		/// <summary>
@@ -307,7 +307,7 @@ namespace Drarivan.NotateXpressSdk
 		public TextToolbarDefaults TextToolbarDefaults
 		{	
 			get { return lclTextToolbarDefaults; }
-			set { lclTextToolbarDefaults = value; }
+			set { lclTextToolbarDefaults = value; lclTextToolbarDefaults.SetNotateID(NotateId); }
 		}
 		
 		/// <summary>
@@ -316,7 +316,7 @@ namespace Drarivan.NotateXpressSdk
 		public ButtonToolbarDefaults ButtonToolbarDefaults
 		{
 			get { return lclButtonToolbarDefaults; }
-			set { lclButtonToolbarDefaults = value; }
+			set { lclButtonToolbarDefaults = value; lclButtonToolbarDefaults.SetNotateID(NotateId); }
 		}
 
 		/// <summary>
@@ -325,7 +325,7 @@ namespace Drarivan.NotateXpressSdk
 		public ImageToolbarDefaults ImageToolbarDefaults
 		{	
 			get { return lclImageToolbarDefaults; }
-			set { lclImageToolbarDefaults = value; }
+			set { lclImageToolbarDefaults = value; lclImageToolbarDefaults.SetNotateID(NotateId); }
 		}
 
 		/// <summary>
@@ -334,7 +334,7 @@ namespace Drarivan.NotateXpressSdk
 		public LineToolbarDefaults LineToolbarDefaults
 		{	
 			get { return lclLineToolbarDefaults; }
-			set { lclLineToolbarDefaults = value; }
+			set { lclLineToolbarDefaults = value; lclLineToolbarDefaults.SetNotateID(NotateId); }
 		}
 
 		/// <summary>
@@ -343,7 +343,7 @@ namespace Drarivan.NotateXpressSdk
 		public FreehandToolbarDefaults FreehandToolbarDefaults
 		{	
 			get { return lclFreehandToolbarDefaults; }
-			set { lclFreehandToolbarDefaults = value; }
+			set { lclFreehandToolbarDefaults = value; lclFreehandToolbarDefaults.SetNotateID(NotateId); }
 		}
 
 		/// <summary>
@@ -352,7 +352,7 @@ namespace Drarivan.NotateXpressSdk
 		public PolyLineToolbarDefaults PolyLineToolbarDefaults
 		{	
 			get { return lclPolyLineToolbarDefaults; }
-			set { lclPolyLineToolbarDefaults = value; }
+			set { lclPolyLineToolbarDefaults = value; lclPolyLineToolbarDefaults.SetNotateID(NotateId); }
 		}
 
 		/// <summary>
@@ -361,7 +361,7 @@ namespace Drarivan.NotateXpressSdk
 		public PolygonToolbarDefaults PolygonToolbarDefaults
 		{	
 			get { return lclPolygonToolbarDefaults; }
-			set { lclPolygonToolbarDefaults = value; }
+			set { lclPolygonToolbarDefaults = value; lclPolygonToolbarDefaults.SetNotateID(NotateId); }
 		}
 
 		/// <summary>
@@ -370,7 +370,7 @@ namespace Drarivan.NotateXpressSdk
 		public RectangleToolbarDefaults RectangleToolbarDefaults
 		{	
 			get { return lclRectangleToolbarDefaults; }
-			set { lclRectangleToolbarDefaults = value; }
+			set { lclRectangleToolbarDefaults = value; lclRectangleToolbarDefaults.SetNotateID(NotateId); }
 		}
 
 		/// <summary>
@@ -379,7 +379,7 @@ namespace Drarivan.NotateXpressSdk
 		public EllipseToolbarDefaults EllipseToolbarDefaults
 		{	
 			get { return lclEllipseToolbarDefaults; }
-			set { lclEllipseToolbarDefaults = value; }
+			set { lclEllipseToolbarDefaults = value; lclEllipseToolbarDefaults.SetNotateID(NotateId); }
 		}
 
 		/// <summary>
@@ -388,7 +388,7 @@ namespace Drarivan.NotateXpressSdk
 		public RulerToolbarDefaults RulerToolbarDefaults
 		{	
 			get { return lclRulerToolbarDefaults; }
-			set { lclRulerToolbarDefaults = value; }
+			set { lclRulerToolbarDefaults = value; lclRulerToolbarDefaults.SetNotateID(NotateId); }
 		}
 
 		/// <summary>
@@ -397,7 +397,7 @@ namespace Drarivan.NotateXpressSdk
 		public ProtractorToolbarDefaults ProtractorToolbarDefaults
 		{	
 			get { return lclProtractorToolbarDefaults; }
-			set { lclProtractorToolbarDefaults = value; }
+			set { lclProtractorToolbarDefaults = value; lclProtractorToolbarDefaults.SetNotateID(NotateId); }
 		}
 
 		/// <summary>
@@ -406,7 +406,7 @@ namespace Drarivan.NotateXpressSdk
 		public BlockHighlightToolbarDefaults BlockHighlightToolbarDefaults
 		{	
 			get { return lclBlockHighlightToolbarDefaults; }
-			set { lclBlockHighlightToolbarDefaults = value; }
+			set { lclBlockHighlightToolbarDefaults = value; lclBlockHighlightToolbarDefaults.SetNotateID(NotateId); }
 		}
 
 		/// <summary>
@@ -415,7 +415,7 @@ namespace Drarivan.NotateXpressSdk
 		public NoteToolbarDefaults NoteToolbarDefaults
 		{	
 			get { return lclNoteToolbarDefaults; }
-			set { lclNoteToolbarDefaults = value; }
+			set { lclNoteToolbarDefaults = value; lclNoteToolbarDefaults.SetNotateID(NotateId); }
 		}
 
 		/// <summary>

@@ -195,6 +195,12 @@ namespace Drarivan.NotateXpressSdk.Tests
 				defaults.ToolbarIconSize = ToolbarIconSize.Small;
 				Assert.Equal(("Yazi", 40, 300, true, ToolbarIconSize.Small),
 					(defaults.GetToolTip(AnnotationTool.TextTool), defaults.ToolbarHeight, defaults.ToolbarWidth, defaults.ToolbarActivated, defaults.ToolbarIconSize));
+
+				// tool defaults put in after the component is bound work, the layer's for that layer only
+				toolbar.RulerToolbarDefaults = new RulerToolbarDefaults();
+				toolbar.RulerToolbarDefaults.UserLong = 7;
+				defaults.RulerToolbarDefaults = new RulerToolbarDefaults();
+				Assert.Equal((7, 0), (toolbar.RulerToolbarDefaults.UserLong, defaults.RulerToolbarDefaults.UserLong));
 			}
 		}
 
