@@ -149,12 +149,12 @@ namespace Drarivan.NotateXpressSdk
                     int err = 0;
                     IntPtr hFont;
                     err = WorkerImports.WrkrPrgGetItemFont(NotateId, LayerId, ElementId, out hFont);
-                    lclLogFont = HelperNX.FontFromHfont(hFont);
-                    WorkerImports.DeleteObject(hFont);
                     if (err != 0)
                     {
                         ErrorHandler.HandleNotateError(err);
                     }
+                    lclLogFont = HelperNX.FontFromHfont(hFont);
+                    WorkerImports.DeleteObject(hFont);
                 }
                 return lclLogFont;
             }

@@ -165,10 +165,10 @@ namespace Drarivan.NotateXpressSdk
 
 					IntPtr hFont;
 					iResult = WorkerImports.WrkrPrgGetItemFont(NotateId, LayerId, ElementId, out hFont);
-					lclLogFont = HelperNX.FontFromHfont(hFont);
-					WorkerImports.DeleteObject(hFont);
 					if (iResult != 0)
 						ErrorHandler.HandleNotateError(iResult);
+					lclLogFont = HelperNX.FontFromHfont(hFont);
+					WorkerImports.DeleteObject(hFont);
 
 				}
 				return lclLogFont;

@@ -346,12 +346,12 @@ namespace Drarivan.NotateXpressSdk
                     int notateRes = 0;
                     System.IntPtr fontHandle;
                     notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgGetItemFont(this.NotateId, this.LayerId, this.ElementId, out fontHandle);
-                    this.lclLogFont = HelperNX.FontFromHfont(fontHandle);
-                    Drarivan.NotateXpressSdk.WorkerImports.DeleteObject(fontHandle);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
                     }
+                    this.lclLogFont = HelperNX.FontFromHfont(fontHandle);
+                    Drarivan.NotateXpressSdk.WorkerImports.DeleteObject(fontHandle);
                 }
                 return this.lclLogFont;
             }

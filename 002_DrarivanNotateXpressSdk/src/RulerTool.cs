@@ -456,12 +456,12 @@ namespace Drarivan.NotateXpressSdk
 					int iErr = 0;
 					IntPtr lclHfont;
 					iErr = WorkerImports.WrkrPrgGetItemFont(NotateId, LayerId, ElementId, out lclHfont);
-					lclLogFont = HelperNX.FontFromHfont(lclHfont);
-					WorkerImports.DeleteObject(lclHfont);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
 					}
+					lclLogFont = HelperNX.FontFromHfont(lclHfont);
+					WorkerImports.DeleteObject(lclHfont);
 				}
 				return lclLogFont;
 			}

@@ -167,9 +167,9 @@ namespace Drarivan.NotateXpressSdk
 					int result=0;
 					System.IntPtr hfont;
 					result = WorkerImports.WrkrPrgGetItemFont(this.NotateId, this.LayerId, this.ElementId, out hfont);
+					if(result != 0) ErrorHandler.HandleNotateError(result);
 					this.lclLogFont = HelperNX.FontFromHfont(hfont);
 					WorkerImports.DeleteObject(hfont);
-					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 				return this.lclLogFont;
 			}

@@ -261,6 +261,10 @@ private string lclText="";
 					Font disposeMe = null;
 
 					tempI32 = WorkerImports.WrkrPrgGetItemFont(NotateId, LayerId, ElementId, out tempIntPtr);
+					if(tempI32 != 0)
+					{
+						ErrorHandler.HandleNotateError(tempI32);
+					}
 					Font tempFont = HelperNX.FontFromHfont(tempIntPtr);
 					if(lclIsLogFontNotateCreated)
 					{
@@ -286,11 +290,6 @@ private string lclText="";
 					{
 						disposeMe.Dispose();
 						disposeMe = null;
-					}
-
-					if(tempI32 != 0)
-					{
-						ErrorHandler.HandleNotateError(tempI32);
 					}
 				}
 				return lclLogFont;
