@@ -13,6 +13,7 @@ namespace Drarivan.NotateXpressSdk
         private long lclPenWidth = 4L;
         private String lclText = "";
         private System.Drawing.Font lclLogFont = new System.Drawing.Font("Times New Roman", 15);
+        private bool lclIsLogFontNotateCreated = true;
         private Color lclTextColor;
         private Color lclBackColor;
         private Color lclBevelLightColor;
@@ -154,6 +155,7 @@ namespace Drarivan.NotateXpressSdk
                         ErrorHandler.HandleNotateError(err);
                     }
                     lclLogFont = HelperNX.FontFromHfont(hFont);
+                    lclIsLogFontNotateCreated = true;
                     WorkerImports.DeleteObject(hFont);
                 }
                 return lclLogFont;
@@ -165,6 +167,7 @@ namespace Drarivan.NotateXpressSdk
                     throw new ArgumentNullException("value", "TextFont");
                 }
                 lclLogFont = value;
+                lclIsLogFontNotateCreated = false;
                 if (NotateId != IntPtr.Zero)
                 {
                     int err;
@@ -347,7 +350,7 @@ namespace Drarivan.NotateXpressSdk
 
         protected virtual void Dispose(bool disposing)
         {
-            if (disposing)
+            if (disposing && lclIsLogFontNotateCreated)
             {
                 lclLogFont.Dispose();
             }

@@ -31,6 +31,7 @@ namespace Drarivan.NotateXpressSdk
 		/// A logfont that internally stores the font of the note.
 		/// </summary>
 		private Font lclLogFont = new Font("Arial", 12, FontStyle.Bold);
+		private bool lclIsLogFontNotateCreated = true;
 
 		/// <summary>
 		/// A Color value that internally stores the textcolor of the note.
@@ -168,6 +169,7 @@ namespace Drarivan.NotateXpressSdk
 					if (iResult != 0)
 						ErrorHandler.HandleNotateError(iResult);
 					lclLogFont = HelperNX.FontFromHfont(hFont);
+					lclIsLogFontNotateCreated = true;
 					WorkerImports.DeleteObject(hFont);
 
 				}
@@ -178,6 +180,7 @@ namespace Drarivan.NotateXpressSdk
 				if (value == null)
 					throw new ArgumentNullException("value", "TextFont");
 				lclLogFont = value;
+				lclIsLogFontNotateCreated = false;
 
 				if (NotateId != IntPtr.Zero)
 				{
@@ -363,7 +366,7 @@ namespace Drarivan.NotateXpressSdk
 		/// <param name="disposing"></param>
 		protected virtual void Dispose(bool disposing)
 		{
-			if (disposing)
+			if (disposing && lclIsLogFontNotateCreated)
 				lclLogFont.Dispose();
 		}
 

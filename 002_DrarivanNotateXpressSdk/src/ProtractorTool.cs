@@ -10,6 +10,7 @@ namespace Drarivan.NotateXpressSdk
         private bool lclShowAngle = true;
         private bool lclShowGauge = true;
         private System.Drawing.Font lclLogFont = new System.Drawing.Font("Times New Roman", 15);
+        private bool lclIsLogFontNotateCreated = true;
         private System.Drawing.Color lclPenColor = System.Drawing.Color.Empty;
         private System.Drawing.Color lclTextColor = System.Drawing.Color.Empty;
         private System.Drawing.Color lclBackColor = System.Drawing.Color.Empty;
@@ -327,6 +328,7 @@ namespace Drarivan.NotateXpressSdk
                     throw new System.ArgumentNullException("value", "TextFont");
                 }
                 this.lclLogFont = value;
+                this.lclIsLogFontNotateCreated = false;
                 if (this.NotateId != System.IntPtr.Zero)
                 {
                     int notateRes;
@@ -351,6 +353,7 @@ namespace Drarivan.NotateXpressSdk
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
                     }
                     this.lclLogFont = HelperNX.FontFromHfont(fontHandle);
+                    this.lclIsLogFontNotateCreated = true;
                     Drarivan.NotateXpressSdk.WorkerImports.DeleteObject(fontHandle);
                 }
                 return this.lclLogFont;
@@ -689,7 +692,7 @@ namespace Drarivan.NotateXpressSdk
 		#region CodeProtected
 		protected virtual void Dispose(bool disposing)
 		{
-			if(disposing)
+			if(disposing && lclIsLogFontNotateCreated)
 			{
 				lclLogFont.Dispose();
 			}

@@ -20,6 +20,7 @@ namespace Drarivan.NotateXpressSdk
 		private EndPointStyle lclBeginPointStyle;			
 		private EndPointStyle lclEndPointStyle;
 		private Font          lclLogFont = new Font("Times New Roman", 15.0f);
+		private bool          lclIsLogFontNotateCreated = true;
 		private Color         lclPenColor=new Color();
 		private Color         lclTextColor=new Color();
 		private Color         lclBackColor=new Color();
@@ -461,6 +462,7 @@ namespace Drarivan.NotateXpressSdk
 						ErrorHandler.HandleNotateError(iErr);
 					}
 					lclLogFont = HelperNX.FontFromHfont(lclHfont);
+					lclIsLogFontNotateCreated = true;
 					WorkerImports.DeleteObject(lclHfont);
 				}
 				return lclLogFont;
@@ -473,6 +475,7 @@ namespace Drarivan.NotateXpressSdk
 					throw new ArgumentNullException("value", "TextFont");
 				}
 				lclLogFont = value;
+				lclIsLogFontNotateCreated = false;
 
 				if(NotateId != System.IntPtr.Zero)
 				{
@@ -916,7 +919,7 @@ namespace Drarivan.NotateXpressSdk
 		/// </summary>
 		protected virtual void Dispose(bool disposing)
 		{
-			if (disposing)
+			if (disposing && lclIsLogFontNotateCreated)
 			{
 				lclLogFont.Dispose();
 			}

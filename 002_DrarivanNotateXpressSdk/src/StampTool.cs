@@ -13,6 +13,7 @@ namespace Drarivan.NotateXpressSdk
 		private string lclText = "";
 		private TextOrientation lclTextOrientation;
 		private Font lclLogFont = new Font("Courier New", 15);
+		private bool lclIsLogFontNotateCreated = true;
 		private bool lclHighlightBack;
 		private Color lclPenColor = new Color();
 		private Color lclTextColor = new Color();
@@ -169,6 +170,7 @@ namespace Drarivan.NotateXpressSdk
 					result = WorkerImports.WrkrPrgGetItemFont(this.NotateId, this.LayerId, this.ElementId, out hfont);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 					this.lclLogFont = HelperNX.FontFromHfont(hfont);
+					this.lclIsLogFontNotateCreated = true;
 					WorkerImports.DeleteObject(hfont);
 				}
 				return this.lclLogFont;
@@ -181,6 +183,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				
 				this.lclLogFont = value;
+				this.lclIsLogFontNotateCreated = false;
 				if (this.NotateId != System.IntPtr.Zero)
 				{
 					int result;
@@ -434,7 +437,7 @@ namespace Drarivan.NotateXpressSdk
 		/// <param name="disposing">Whether this was called from Dispose or a Destructor</param>
 		protected virtual void Dispose (bool disposing)
 		{
-			if (disposing)
+			if (disposing && lclIsLogFontNotateCreated)
 			{
 				// Code to dispose of Managed Resources
 				lclLogFont.Dispose();		

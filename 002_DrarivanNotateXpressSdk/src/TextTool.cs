@@ -790,7 +790,7 @@ private WangType lclWangType = WangType.TypedText;
 
 		protected virtual void Dispose(bool disposing)
 		{
-			if(disposing)
+			if(disposing && lclIsLogFontNotateCreated)
 			{
 				lclLogFont.Dispose();
 			}

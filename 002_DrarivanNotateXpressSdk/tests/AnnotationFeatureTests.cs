@@ -249,6 +249,21 @@ namespace Drarivan.NotateXpressSdk.Tests
 			}
 		}
 
+		// a font the caller gives a tool stays the caller's when the tool is disposed
+		[Fact]
+		public void DisposingAToolLeavesTheCallersFontUsable()
+		{
+			using (var font = new Font("Arial", 10f))
+			{
+				foreach (var tool in new IDisposable[] { new TextTool { TextFont = font }, new ProtractorTool { TextFont = font },
+					new ButtonTool { TextFont = font }, new NoteTool { TextFont = font }, new StampTool { TextFont = font }, new RulerTool { TextFont = font } })
+					tool.Dispose();
+				using (var bitmap = new Bitmap(8, 8))
+				using (var graphics = Graphics.FromImage(bitmap))
+					graphics.DrawString("a", font, Brushes.Black, 0, 0);
+			}
+		}
+
 		[Fact]
 		public void LayersKeepTheirPropertiesAndTheCollectionItsDocumentInfo()
 		{
