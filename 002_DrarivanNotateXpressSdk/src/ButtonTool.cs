@@ -154,6 +154,10 @@ namespace Drarivan.NotateXpressSdk
                     {
                         ErrorHandler.HandleNotateError(err);
                     }
+                    if (lclIsLogFontNotateCreated)
+                    {
+                        lclLogFont.Dispose();
+                    }
                     lclLogFont = HelperNX.FontFromHfont(hFont);
                     lclIsLogFontNotateCreated = true;
                     WorkerImports.DeleteObject(hFont);

@@ -168,6 +168,8 @@ namespace Drarivan.NotateXpressSdk
 					iResult = WorkerImports.WrkrPrgGetItemFont(NotateId, LayerId, ElementId, out hFont);
 					if (iResult != 0)
 						ErrorHandler.HandleNotateError(iResult);
+					if (lclIsLogFontNotateCreated)
+						lclLogFont.Dispose();
 					lclLogFont = HelperNX.FontFromHfont(hFont);
 					lclIsLogFontNotateCreated = true;
 					WorkerImports.DeleteObject(hFont);

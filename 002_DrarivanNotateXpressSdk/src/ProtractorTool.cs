@@ -352,6 +352,10 @@ namespace Drarivan.NotateXpressSdk
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
                     }
+                    if (this.lclIsLogFontNotateCreated)
+                    {
+                        this.lclLogFont.Dispose();
+                    }
                     this.lclLogFont = HelperNX.FontFromHfont(fontHandle);
                     this.lclIsLogFontNotateCreated = true;
                     Drarivan.NotateXpressSdk.WorkerImports.DeleteObject(fontHandle);

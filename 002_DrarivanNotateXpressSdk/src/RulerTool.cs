@@ -461,6 +461,10 @@ namespace Drarivan.NotateXpressSdk
 					{
 						ErrorHandler.HandleNotateError(iErr);
 					}
+					if(lclIsLogFontNotateCreated)
+					{
+						lclLogFont.Dispose();
+					}
 					lclLogFont = HelperNX.FontFromHfont(lclHfont);
 					lclIsLogFontNotateCreated = true;
 					WorkerImports.DeleteObject(lclHfont);

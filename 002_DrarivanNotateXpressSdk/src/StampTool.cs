@@ -169,6 +169,7 @@ namespace Drarivan.NotateXpressSdk
 					System.IntPtr hfont;
 					result = WorkerImports.WrkrPrgGetItemFont(this.NotateId, this.LayerId, this.ElementId, out hfont);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
+					if(this.lclIsLogFontNotateCreated) this.lclLogFont.Dispose();
 					this.lclLogFont = HelperNX.FontFromHfont(hfont);
 					this.lclIsLogFontNotateCreated = true;
 					WorkerImports.DeleteObject(hfont);
