@@ -155,6 +155,7 @@ namespace Drarivan.NotateXpressSdk
                     {
                         ErrorHandler.HandleNotateError(err);
                     }
+                    tmpLogFont.Dispose();
                     tmpLogFont = HelperNX.FontFromHfont(hFont);
                     WorkerImports.DeleteObject(hFont);
                     return tmpLogFont;

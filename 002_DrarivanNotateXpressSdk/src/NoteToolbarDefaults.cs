@@ -59,6 +59,7 @@ namespace Drarivan.NotateXpressSdk
 
 					if(iResult != 0)
 						ErrorHandler.HandleNotateError(iResult);
+					lclFont.Dispose();
 					lclFont = HelperNX.FontFromHfont(hFont);
 					WorkerImports.DeleteObject(hFont);
 					return lclFont;

@@ -95,6 +95,7 @@ namespace Drarivan.NotateXpressSdk {
             ErrorHandler.HandleNotateError(retVal);
           }
 
+          result.Dispose();
           result = HelperNX.FontFromHfont(lpHFONT);
           
           WorkerImports.DeleteObject(lpHFONT);

@@ -155,6 +155,7 @@ namespace Drarivan.NotateXpressSdk
 					{
 						ErrorHandler.HandleNotateError(nResult);
 					}
+					lclFont.Dispose();
 					lclFont = HelperNX.FontFromHfont(hFont);
 					WorkerImports.DeleteObject(hFont);
 					return lclFont;

@@ -188,6 +188,7 @@ namespace Drarivan.NotateXpressSdk
 						result = WorkerImports.WrkrGetDefaultStampFont(NotateId, out hfont);
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
+					clonedFont.Dispose();
 					clonedFont = HelperNX.FontFromHfont(hfont);
 					WorkerImports.DeleteObject(hfont);
 					return clonedFont;

@@ -136,6 +136,7 @@ namespace Drarivan.NotateXpressSdk
 					if (ret != (int)NotateXpress.ErrorsEnum.Success)
 						ErrorHandler.HandleNotateError(ret);
 
+					_font.Dispose();
 					_font = HelperNX.FontFromHfont(hFont);
 					WorkerImports.DeleteObject(hFont);
 
