@@ -44,11 +44,11 @@ namespace Drarivan.NotateXpressSdk
             }
             IntPtr tmpLogFont = lclLogFont.ToHfont();
             err = WorkerImports.WrkrElementSetFont(internalNotateId, ElementId, tmpLogFont);
+            WorkerImports.DeleteObject(tmpLogFont);
             if (err != 0)
             {
                 ErrorHandler.HandleNotateError(err);
             }
-            WorkerImports.DeleteObject(tmpLogFont);
             err = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)AnnotationType.TYPE_UBUTTON_TEXTCOLOR, (ulong)ColorTranslator.ToWin32(lclTextColor));
             if (err != 0)
             {

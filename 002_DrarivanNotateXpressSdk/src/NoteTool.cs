@@ -77,10 +77,9 @@ namespace Drarivan.NotateXpressSdk
 			IntPtr ptrFont = lclLogFont.ToHfont();
 			
 			iResult = WorkerImports.WrkrElementSetFont(internalNotateId, ElementId, ptrFont);
+			WorkerImports.DeleteObject(ptrFont);
 			if (iResult != 0)
 				ErrorHandler.HandleNotateError(iResult);
-
-			WorkerImports.DeleteObject(ptrFont);
 
 			iResult = WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, ElementId, TextLockedAttribute, lclTextLocked);
 			if (iResult != 0)

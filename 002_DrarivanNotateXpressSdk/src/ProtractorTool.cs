@@ -63,11 +63,11 @@ namespace Drarivan.NotateXpressSdk
             }
             System.IntPtr newFontHandle = this.lclLogFont.ToHfont();
             res = Drarivan.NotateXpressSdk.WorkerImports.WrkrElementSetFont(internalNotateId, this.ElementId, newFontHandle);
+            Drarivan.NotateXpressSdk.WorkerImports.DeleteObject(newFontHandle);
             if (res != 0)
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
             }
-            Drarivan.NotateXpressSdk.WorkerImports.DeleteObject(newFontHandle);
             res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 1, (ulong) (System.Drawing.ColorTranslator.ToWin32(this.lclPenColor)));
             if (res != 0)
             {

@@ -107,11 +107,11 @@ namespace Drarivan.NotateXpressSdk
 
 			IntPtr LogFontHandle = lclLogFont.ToHfont();
 			iErr = WorkerImports.WrkrElementSetFont(internalNotateId, ElementId, LogFontHandle);
+			WorkerImports.DeleteObject(LogFontHandle);
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
 			}
-			WorkerImports.DeleteObject(LogFontHandle);
 
 			// set the color
 

@@ -51,8 +51,8 @@ namespace Drarivan.NotateXpressSdk
 			if(result != 0) ErrorHandler.HandleNotateError(result);
 			hfont = (lclLogFont.ToHfont());
 			result = WorkerImports.WrkrElementSetFont(internalNotateId, ElementId, hfont);
-			if(result != 0) ErrorHandler.HandleNotateError(result);
 			WorkerImports.DeleteObject(hfont);
+			if(result != 0) ErrorHandler.HandleNotateError(result);
 			result = WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, ElementId, 8, lclHighlightBack);
 			if(result != 0) ErrorHandler.HandleNotateError(result);
 			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, 1, (ulong) System.Drawing.ColorTranslator.ToWin32(lclPenColor));

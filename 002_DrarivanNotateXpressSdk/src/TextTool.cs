@@ -39,12 +39,12 @@ namespace Drarivan.NotateXpressSdk
 
 			tempIntPtr = lclLogFont.ToHfont();
 			tempInt32 = WorkerImports.WrkrElementSetFont(internalNotateId, ElementId, tempIntPtr);
+			WorkerImports.DeleteObject(tempIntPtr);
 
 			if(tempInt32 != 0)
 			{
 				ErrorHandler.HandleNotateError(tempInt32);
 			}
-			WorkerImports.DeleteObject(tempIntPtr);
 
 			tempInt32 = WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, ElementId, EleAttBool.HIGHLIGHTBACKGROUND, lclHighlightBack);
 
