@@ -722,7 +722,7 @@ namespace Drarivan.NotateXpressSdk
 			}
 			else
 			{
-				lclUserData.Add(key,newVal);
+				lclUserData[key]=newVal;
 			}
 		}
 		/// <summary>

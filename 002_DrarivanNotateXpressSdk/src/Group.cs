@@ -385,7 +385,7 @@ namespace Drarivan.NotateXpressSdk
 			}
 			else
 			{
-				this.lclUserData.Add(key, newVal);
+				this.lclUserData[key] = newVal;
 			}
 		}
 

@@ -611,7 +611,7 @@ namespace Drarivan.NotateXpressSdk
 			else
 			{
 
-				lclUserData.Add(key, newVal);
+				lclUserData[key] = newVal;
 			}
 		}
 		
