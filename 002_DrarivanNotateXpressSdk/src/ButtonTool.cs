@@ -13,6 +13,7 @@ namespace Drarivan.NotateXpressSdk
         private long lclPenWidth = 4L;
         private String lclText = "";
         private System.Drawing.Font lclLogFont = new System.Drawing.Font("Times New Roman", 15);
+        private bool lclIsLogFontNotateCreated = true;
         private Color lclTextColor;
         private Color lclBackColor;
         private Color lclBevelLightColor;
@@ -43,11 +44,11 @@ namespace Drarivan.NotateXpressSdk
             }
             IntPtr tmpLogFont = lclLogFont.ToHfont();
             err = WorkerImports.WrkrElementSetFont(internalNotateId, ElementId, tmpLogFont);
+            WorkerImports.DeleteObject(tmpLogFont);
             if (err != 0)
             {
                 ErrorHandler.HandleNotateError(err);
             }
-            WorkerImports.DeleteObject(tmpLogFont);
             err = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)AnnotationType.TYPE_UBUTTON_TEXTCOLOR, (ulong)ColorTranslator.ToWin32(lclTextColor));
             if (err != 0)
             {
@@ -149,12 +150,17 @@ namespace Drarivan.NotateXpressSdk
                     int err = 0;
                     IntPtr hFont;
                     err = WorkerImports.WrkrPrgGetItemFont(NotateId, LayerId, ElementId, out hFont);
-                    lclLogFont = HelperNX.FontFromHfont(hFont);
-                    WorkerImports.DeleteObject(hFont);
                     if (err != 0)
                     {
                         ErrorHandler.HandleNotateError(err);
                     }
+                    if (lclIsLogFontNotateCreated)
+                    {
+                        lclLogFont.Dispose();
+                    }
+                    lclLogFont = HelperNX.FontFromHfont(hFont);
+                    lclIsLogFontNotateCreated = true;
+                    WorkerImports.DeleteObject(hFont);
                 }
                 return lclLogFont;
             }
@@ -165,6 +171,7 @@ namespace Drarivan.NotateXpressSdk
                     throw new ArgumentNullException("value", "TextFont");
                 }
                 lclLogFont = value;
+                lclIsLogFontNotateCreated = false;
                 if (NotateId != IntPtr.Zero)
                 {
                     int err;
@@ -347,7 +354,7 @@ namespace Drarivan.NotateXpressSdk
 
         protected virtual void Dispose(bool disposing)
         {
-            if (disposing)
+            if (disposing && lclIsLogFontNotateCreated)
             {
                 lclLogFont.Dispose();
             }

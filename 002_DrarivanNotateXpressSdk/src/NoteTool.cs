@@ -31,6 +31,7 @@ namespace Drarivan.NotateXpressSdk
 		/// A logfont that internally stores the font of the note.
 		/// </summary>
 		private Font lclLogFont = new Font("Arial", 12, FontStyle.Bold);
+		private bool lclIsLogFontNotateCreated = true;
 
 		/// <summary>
 		/// A Color value that internally stores the textcolor of the note.
@@ -76,10 +77,9 @@ namespace Drarivan.NotateXpressSdk
 			IntPtr ptrFont = lclLogFont.ToHfont();
 			
 			iResult = WorkerImports.WrkrElementSetFont(internalNotateId, ElementId, ptrFont);
+			WorkerImports.DeleteObject(ptrFont);
 			if (iResult != 0)
 				ErrorHandler.HandleNotateError(iResult);
-
-			WorkerImports.DeleteObject(ptrFont);
 
 			iResult = WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, ElementId, TextLockedAttribute, lclTextLocked);
 			if (iResult != 0)
@@ -165,10 +165,13 @@ namespace Drarivan.NotateXpressSdk
 
 					IntPtr hFont;
 					iResult = WorkerImports.WrkrPrgGetItemFont(NotateId, LayerId, ElementId, out hFont);
-					lclLogFont = HelperNX.FontFromHfont(hFont);
-					WorkerImports.DeleteObject(hFont);
 					if (iResult != 0)
 						ErrorHandler.HandleNotateError(iResult);
+					if (lclIsLogFontNotateCreated)
+						lclLogFont.Dispose();
+					lclLogFont = HelperNX.FontFromHfont(hFont);
+					lclIsLogFontNotateCreated = true;
+					WorkerImports.DeleteObject(hFont);
 
 				}
 				return lclLogFont;
@@ -178,6 +181,7 @@ namespace Drarivan.NotateXpressSdk
 				if (value == null)
 					throw new ArgumentNullException("value", "TextFont");
 				lclLogFont = value;
+				lclIsLogFontNotateCreated = false;
 
 				if (NotateId != IntPtr.Zero)
 				{
@@ -363,7 +367,7 @@ namespace Drarivan.NotateXpressSdk
 		/// <param name="disposing"></param>
 		protected virtual void Dispose(bool disposing)
 		{
-			if (disposing)
+			if (disposing && lclIsLogFontNotateCreated)
 				lclLogFont.Dispose();
 		}
 

@@ -10,6 +10,7 @@ namespace Drarivan.NotateXpressSdk
         private bool lclShowAngle = true;
         private bool lclShowGauge = true;
         private System.Drawing.Font lclLogFont = new System.Drawing.Font("Times New Roman", 15);
+        private bool lclIsLogFontNotateCreated = true;
         private System.Drawing.Color lclPenColor = System.Drawing.Color.Empty;
         private System.Drawing.Color lclTextColor = System.Drawing.Color.Empty;
         private System.Drawing.Color lclBackColor = System.Drawing.Color.Empty;
@@ -62,11 +63,11 @@ namespace Drarivan.NotateXpressSdk
             }
             System.IntPtr newFontHandle = this.lclLogFont.ToHfont();
             res = Drarivan.NotateXpressSdk.WorkerImports.WrkrElementSetFont(internalNotateId, this.ElementId, newFontHandle);
+            Drarivan.NotateXpressSdk.WorkerImports.DeleteObject(newFontHandle);
             if (res != 0)
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
             }
-            Drarivan.NotateXpressSdk.WorkerImports.DeleteObject(newFontHandle);
             res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 1, (ulong) (System.Drawing.ColorTranslator.ToWin32(this.lclPenColor)));
             if (res != 0)
             {
@@ -327,6 +328,7 @@ namespace Drarivan.NotateXpressSdk
                     throw new System.ArgumentNullException("value", "TextFont");
                 }
                 this.lclLogFont = value;
+                this.lclIsLogFontNotateCreated = false;
                 if (this.NotateId != System.IntPtr.Zero)
                 {
                     int notateRes;
@@ -346,12 +348,17 @@ namespace Drarivan.NotateXpressSdk
                     int notateRes = 0;
                     System.IntPtr fontHandle;
                     notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgGetItemFont(this.NotateId, this.LayerId, this.ElementId, out fontHandle);
-                    this.lclLogFont = HelperNX.FontFromHfont(fontHandle);
-                    Drarivan.NotateXpressSdk.WorkerImports.DeleteObject(fontHandle);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
                     }
+                    if (this.lclIsLogFontNotateCreated)
+                    {
+                        this.lclLogFont.Dispose();
+                    }
+                    this.lclLogFont = HelperNX.FontFromHfont(fontHandle);
+                    this.lclIsLogFontNotateCreated = true;
+                    Drarivan.NotateXpressSdk.WorkerImports.DeleteObject(fontHandle);
                 }
                 return this.lclLogFont;
             }
@@ -689,7 +696,7 @@ namespace Drarivan.NotateXpressSdk
 		#region CodeProtected
 		protected virtual void Dispose(bool disposing)
 		{
-			if(disposing)
+			if(disposing && lclIsLogFontNotateCreated)
 			{
 				lclLogFont.Dispose();
 			}

@@ -20,6 +20,7 @@ namespace Drarivan.NotateXpressSdk
 		private EndPointStyle lclBeginPointStyle;			
 		private EndPointStyle lclEndPointStyle;
 		private Font          lclLogFont = new Font("Times New Roman", 15.0f);
+		private bool          lclIsLogFontNotateCreated = true;
 		private Color         lclPenColor=new Color();
 		private Color         lclTextColor=new Color();
 		private Color         lclBackColor=new Color();
@@ -106,11 +107,11 @@ namespace Drarivan.NotateXpressSdk
 
 			IntPtr LogFontHandle = lclLogFont.ToHfont();
 			iErr = WorkerImports.WrkrElementSetFont(internalNotateId, ElementId, LogFontHandle);
+			WorkerImports.DeleteObject(LogFontHandle);
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
 			}
-			WorkerImports.DeleteObject(LogFontHandle);
 
 			// set the color
 
@@ -456,12 +457,17 @@ namespace Drarivan.NotateXpressSdk
 					int iErr = 0;
 					IntPtr lclHfont;
 					iErr = WorkerImports.WrkrPrgGetItemFont(NotateId, LayerId, ElementId, out lclHfont);
-					lclLogFont = HelperNX.FontFromHfont(lclHfont);
-					WorkerImports.DeleteObject(lclHfont);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
 					}
+					if(lclIsLogFontNotateCreated)
+					{
+						lclLogFont.Dispose();
+					}
+					lclLogFont = HelperNX.FontFromHfont(lclHfont);
+					lclIsLogFontNotateCreated = true;
+					WorkerImports.DeleteObject(lclHfont);
 				}
 				return lclLogFont;
 			}
@@ -473,6 +479,7 @@ namespace Drarivan.NotateXpressSdk
 					throw new ArgumentNullException("value", "TextFont");
 				}
 				lclLogFont = value;
+				lclIsLogFontNotateCreated = false;
 
 				if(NotateId != System.IntPtr.Zero)
 				{
@@ -916,7 +923,7 @@ namespace Drarivan.NotateXpressSdk
 		/// </summary>
 		protected virtual void Dispose(bool disposing)
 		{
-			if (disposing)
+			if (disposing && lclIsLogFontNotateCreated)
 			{
 				lclLogFont.Dispose();
 			}

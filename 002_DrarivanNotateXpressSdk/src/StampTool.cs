@@ -13,6 +13,7 @@ namespace Drarivan.NotateXpressSdk
 		private string lclText = "";
 		private TextOrientation lclTextOrientation;
 		private Font lclLogFont = new Font("Courier New", 15);
+		private bool lclIsLogFontNotateCreated = true;
 		private bool lclHighlightBack;
 		private Color lclPenColor = new Color();
 		private Color lclTextColor = new Color();
@@ -50,8 +51,8 @@ namespace Drarivan.NotateXpressSdk
 			if(result != 0) ErrorHandler.HandleNotateError(result);
 			hfont = (lclLogFont.ToHfont());
 			result = WorkerImports.WrkrElementSetFont(internalNotateId, ElementId, hfont);
-			if(result != 0) ErrorHandler.HandleNotateError(result);
 			WorkerImports.DeleteObject(hfont);
+			if(result != 0) ErrorHandler.HandleNotateError(result);
 			result = WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, ElementId, 8, lclHighlightBack);
 			if(result != 0) ErrorHandler.HandleNotateError(result);
 			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, 1, (ulong) System.Drawing.ColorTranslator.ToWin32(lclPenColor));
@@ -167,9 +168,11 @@ namespace Drarivan.NotateXpressSdk
 					int result=0;
 					System.IntPtr hfont;
 					result = WorkerImports.WrkrPrgGetItemFont(this.NotateId, this.LayerId, this.ElementId, out hfont);
-					this.lclLogFont = HelperNX.FontFromHfont(hfont);
-					WorkerImports.DeleteObject(hfont);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
+					if(this.lclIsLogFontNotateCreated) this.lclLogFont.Dispose();
+					this.lclLogFont = HelperNX.FontFromHfont(hfont);
+					this.lclIsLogFontNotateCreated = true;
+					WorkerImports.DeleteObject(hfont);
 				}
 				return this.lclLogFont;
 			}
@@ -181,6 +184,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				
 				this.lclLogFont = value;
+				this.lclIsLogFontNotateCreated = false;
 				if (this.NotateId != System.IntPtr.Zero)
 				{
 					int result;
@@ -434,7 +438,7 @@ namespace Drarivan.NotateXpressSdk
 		/// <param name="disposing">Whether this was called from Dispose or a Destructor</param>
 		protected virtual void Dispose (bool disposing)
 		{
-			if (disposing)
+			if (disposing && lclIsLogFontNotateCreated)
 			{
 				// Code to dispose of Managed Resources
 				lclLogFont.Dispose();		

@@ -39,12 +39,12 @@ namespace Drarivan.NotateXpressSdk
 
 			tempIntPtr = lclLogFont.ToHfont();
 			tempInt32 = WorkerImports.WrkrElementSetFont(internalNotateId, ElementId, tempIntPtr);
+			WorkerImports.DeleteObject(tempIntPtr);
 
 			if(tempInt32 != 0)
 			{
 				ErrorHandler.HandleNotateError(tempInt32);
 			}
-			WorkerImports.DeleteObject(tempIntPtr);
 
 			tempInt32 = WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, ElementId, EleAttBool.HIGHLIGHTBACKGROUND, lclHighlightBack);
 
@@ -261,6 +261,10 @@ private string lclText="";
 					Font disposeMe = null;
 
 					tempI32 = WorkerImports.WrkrPrgGetItemFont(NotateId, LayerId, ElementId, out tempIntPtr);
+					if(tempI32 != 0)
+					{
+						ErrorHandler.HandleNotateError(tempI32);
+					}
 					Font tempFont = HelperNX.FontFromHfont(tempIntPtr);
 					if(lclIsLogFontNotateCreated)
 					{
@@ -286,11 +290,6 @@ private string lclText="";
 					{
 						disposeMe.Dispose();
 						disposeMe = null;
-					}
-
-					if(tempI32 != 0)
-					{
-						ErrorHandler.HandleNotateError(tempI32);
 					}
 				}
 				return lclLogFont;
@@ -791,7 +790,7 @@ private WangType lclWangType = WangType.TypedText;
 
 		protected virtual void Dispose(bool disposing)
 		{
-			if(disposing)
+			if(disposing && lclIsLogFontNotateCreated)
 			{
 				lclLogFont.Dispose();
 			}

@@ -214,6 +214,12 @@ namespace Drarivan.NotateXpressSdk.Tests
 				defaults.ToolbarIconSize = ToolbarIconSize.Small;
 				Assert.Equal(("Yazi", 40, 300, true, ToolbarIconSize.Small),
 					(defaults.GetToolTip(AnnotationTool.TextTool), defaults.ToolbarHeight, defaults.ToolbarWidth, defaults.ToolbarActivated, defaults.ToolbarIconSize));
+
+				// tool defaults put in after the component is bound work, the layer's for that layer only
+				toolbar.RulerToolbarDefaults = new RulerToolbarDefaults();
+				toolbar.RulerToolbarDefaults.UserLong = 7;
+				defaults.RulerToolbarDefaults = new RulerToolbarDefaults();
+				Assert.Equal((7, 0), (toolbar.RulerToolbarDefaults.UserLong, defaults.RulerToolbarDefaults.UserLong));
 			}
 		}
 
@@ -259,6 +265,21 @@ namespace Drarivan.NotateXpressSdk.Tests
 						}
 					}
 				}
+			}
+		}
+
+		// a font the caller gives a tool stays the caller's when the tool is disposed
+		[Fact]
+		public void DisposingAToolLeavesTheCallersFontUsable()
+		{
+			using (var font = new Font("Arial", 10f))
+			{
+				foreach (var tool in new IDisposable[] { new TextTool { TextFont = font }, new ProtractorTool { TextFont = font },
+					new ButtonTool { TextFont = font }, new NoteTool { TextFont = font }, new StampTool { TextFont = font }, new RulerTool { TextFont = font } })
+					tool.Dispose();
+				using (var bitmap = new Bitmap(8, 8))
+				using (var graphics = Graphics.FromImage(bitmap))
+					graphics.DrawString("a", font, Brushes.Black, 0, 0);
 			}
 		}
 
