@@ -1689,6 +1689,7 @@ namespace Drarivan.NotateXpressSdk
             set
             {
                 lclToolbarDefaults = value;
+                lclToolbarDefaults.SetNotateID(NotateId);
             }
         }
 

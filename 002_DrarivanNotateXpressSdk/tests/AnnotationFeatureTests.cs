@@ -220,6 +220,8 @@ namespace Drarivan.NotateXpressSdk.Tests
 				toolbar.RulerToolbarDefaults.UserLong = 7;
 				defaults.RulerToolbarDefaults = new RulerToolbarDefaults();
 				Assert.Equal((7, 0), (toolbar.RulerToolbarDefaults.UserLong, defaults.RulerToolbarDefaults.UserLong));
+				nx.ToolbarDefaults = new ToolbarDefaults();
+				Assert.Equal(40, nx.ToolbarDefaults.ToolbarHeight);
 			}
 		}
 
