@@ -217,7 +217,8 @@ Partial Public Class frmAktar
                             Me.notateXpress1.Layers.FromFile(fi.FullName, opts)
                             Me.notateXpress1.GetImageMappingDimensions(pWidth, pHeight)
                             opts = Nothing
-                            ' maxid restarts at 0 for each annotation file.
+                            ' maxid restarts at 0 for each annotation file, so the GIF names carry
+                            ' the page as the XML's do: doc_3_1.gif for the first image on page 3.
                             Dim maxid = 0
                             For Each lyr As Drarivan.NotateXpressSdk.Layer In Me.notateXpress1.Layers
                                 For Each elem As Drarivan.NotateXpressSdk.Element In lyr.Elements
@@ -293,7 +294,7 @@ Partial Public Class frmAktar
 
                                         Case "Drarivan.NotateXpressSdk.ImageTool"
                                             maxid += 1
-                                            Dim imgDosyaAdi As String = tmpPath & startPath & "_" & maxid & ".gif"
+                                            Dim imgDosyaAdi As String = tmpPath & startPath & "_" & adId & "_" & maxid & ".gif"
                                             writeXml.WriteStartElement("Annot")
                                             writeXml.WriteElementString("Type", "ImageTool")
                                             writeXml.WriteElementString("FileName", IO.Path.GetFileName(imgDosyaAdi))

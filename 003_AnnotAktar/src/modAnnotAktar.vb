@@ -234,10 +234,10 @@ Module modAnnotAktar
 
                                         Case "Drarivan.NotateXpressSdk.ImageTool"
                                             ' The GIF counter starts at zero again for each page
-                                            ' file, so image names are Fname_1.gif, Fname_2.gif
-                                            ' and so on within a page.
+                                            ' file, so image names carry the page as the XML's
+                                            ' do: Fname_3_1.gif, Fname_3_2.gif and so on on page 3.
                                             ttCount = ttCount + 1
-                                            Dim strGifFile As String = tmpPath & Fname & "_" & CStr(ttCount) & ".gif"
+                                            Dim strGifFile As String = tmpPath & Fname & "_" & CStr(pg) & "_" & CStr(ttCount) & ".gif"
                                             .WriteStartElement("Annot")
                                             .WriteElementString("Type", "ImageTool")
                                             .WriteElementString("FileName", IO.Path.GetFileName(strGifFile))
@@ -341,7 +341,7 @@ Module modAnnotAktar
                     System.IO.File.Delete(tmpBase)
                 Next
                 ' Removes the per-page XML and GIF files, which are named Fname_ plus a suffix.
-                For Each tmpBase In System.IO.Directory.EnumerateFiles(tmpPath, Fname & "_?.*")
+                For Each tmpBase In System.IO.Directory.EnumerateFiles(tmpPath, Fname & "_*.*")
                     System.IO.File.Delete(tmpBase)
                 Next
             End If

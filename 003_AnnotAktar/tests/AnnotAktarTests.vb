@@ -26,6 +26,19 @@ Public Class AnnotAktarTests
         Return String.Join(" ", New Double() {r.X1, r.Y1, r.X2, r.Y2})
     End Function
 
+    ' Each page's XML names a GIF of its own, which holds that page's image.
+    Private Shared Sub GifOfEachPage(ByVal files As Dictionary(Of String, Byte()), ByVal strName As String)
+        Dim sizes As Size() = {New Size(40, 20), New Size(30, 10)}
+        For pg As Integer = 1 To 2
+            Dim gif As String = XElement.Load(New MemoryStream(files(strName & "_" & pg & ".xml"))).Elements("Annot").Last().Element("FileName").Value
+            Assert.Equal(strName & "_" & pg & "_1.gif", gif)
+            Using b As New Bitmap(New MemoryStream(files(gif)))
+                Assert.Equal(ImageFormat.Gif.Guid, b.RawFormat.Guid)
+                Assert.Equal(sizes(pg - 1), b.Size)
+            End Using
+        Next
+    End Sub
+
     <Fact>
     Public Sub AnnotAktar_ConvertsTheArchiveInPlace()
         Dim dat As String = ArsivYap(Klasor, "evrak")
@@ -33,17 +46,13 @@ Public Class AnnotAktarTests
         Assert.Equal(1, Calistir("AnnotAktar.exe", Nothing, dat, Temp, "2026/45", "15.12.2026"))
 
         Dim files As Dictionary(Of String, Byte()) = Icerik(dat)
-        Assert.Equal({"evrak.evr", "evrak_1.gif", "evrak_1.xml", "evrak_2.xml"}, files.Keys.OrderBy(Function(k) k, StringComparer.Ordinal))
+        Assert.Equal({"evrak.evr", "evrak_1.xml", "evrak_1_1.gif", "evrak_2.xml", "evrak_2_1.gif"}, files.Keys.OrderBy(Function(k) k, StringComparer.Ordinal))
         Dim xml As XElement = XElement.Load(New MemoryStream(files("evrak_1.xml")))
         Assert.Equal({"595", "842"}, {xml.Attribute("PageWidth").Value, xml.Attribute("PageHeight").Value})
         Assert.Equal({"TextTool", "TextTool", "StampTool", "ImageTool"}, xml.Elements("Annot").Select(Function(a) a.Element("Type").Value))
         Dim sayi As XElement = xml.Elements("Annot").First()
         Assert.Equal({"#1", "sayi", "{X=50,Y=40,Width=80,Height=20}"}, {sayi.Element("Text").Value, sayi.Element("UserString").Value, sayi.Element("BoundingRectangle").Value})
-        Assert.Equal("evrak_1.gif", xml.Elements("Annot").Last().Element("FileName").Value)
-        Using gif As New Bitmap(New MemoryStream(files("evrak_1.gif")))
-            Assert.Equal(ImageFormat.Gif.Guid, gif.RawFormat.Guid)
-            Assert.Equal(New Size(40, 20), gif.Size)
-        End Using
+        GifOfEachPage(files, "evrak")
 
         Dim pdf As PdfDocument = PdfReader.Open(New MemoryStream(files("evrak.evr")), PdfDocumentOpenMode.Import)
         Dim page1 As List(Of PdfDictionary) = Annots(pdf.Pages(0))
@@ -56,7 +65,7 @@ Public Class AnnotAktarTests
         Assert.Equal("300 707 365 742", Rect(page1(2)))
         Assert.Equal("100 222 140 242", Rect(page1(3)))
         ' Page 2 is turned by 90 degrees: its display rectangle maps onto the unturned page.
-        Dim konu As PdfDictionary = Annots(pdf.Pages(1)).Single()
+        Dim konu As PdfDictionary = Annots(pdf.Pages(1)).First()
         Assert.Equal({"o", "Konu metni", "90"}, {konu.Elements.GetString("/T"), konu.Elements.GetString("/Contents"), CStr(konu.Elements.GetInteger("/Rotate"))})
         Assert.Equal("50 100 85 305", Rect(konu))
     End Sub
@@ -91,7 +100,7 @@ Public Class AnnotAktarTests
         Assert.Equal("", File.ReadAllText(Log))
         Assert.Equal(before, File.ReadAllBytes(converted))
         Dim files As Dictionary(Of String, Byte()) = Icerik(dat)
-        Assert.Equal({"aktar.txt", "yeni.1_nnn", "yeni.2_nnn", "yeni.evr", "yeni_1.gif", "yeni_1.xml", "yeni_2.xml"}, files.Keys.OrderBy(Function(k) k, StringComparer.Ordinal))
+        Assert.Equal({"aktar.txt", "yeni.1_nnn", "yeni.2_nnn", "yeni.evr", "yeni_1.xml", "yeni_1_1.gif", "yeni_2.xml", "yeni_2_1.gif"}, files.Keys.OrderBy(Function(k) k, StringComparer.Ordinal))
         Dim konu As XElement = XElement.Load(New MemoryStream(files("yeni_2.xml"))).Element("Annot")
         Assert.Equal({"TextTool", "Konu metni", "konu", "{X=100,Y=50,Width=200,Height=30}"}, {"Type", "Text", "UserString", "BoundingRectangle"}.Select(Function(n) konu.Element(n).Value))
     End Sub
@@ -102,7 +111,9 @@ Public Class AnnotAktarTests
 
         Calistir("frmAktar.exe", Log, dat, Temp, "annotone", "silent")
 
-        Assert.Equal({"aktar.txt", "tek.1_nnn", "tek.2_nnn", "tek.evr", "tek_1.gif", "tek_1.xml", "tek_2.xml"}, Icerik(dat).Keys.OrderBy(Function(k) k, StringComparer.Ordinal))
+        Dim files As Dictionary(Of String, Byte()) = Icerik(dat)
+        Assert.Equal({"aktar.txt", "tek.1_nnn", "tek.2_nnn", "tek.evr", "tek_1.xml", "tek_1_1.gif", "tek_2.xml", "tek_2_1.gif"}, files.Keys.OrderBy(Function(k) k, StringComparer.Ordinal))
+        GifOfEachPage(files, "tek")
     End Sub
 
     <Fact>

@@ -5,8 +5,9 @@ Imports PdfSharp.Pdf
 
 ''' <summary>
 ''' Makes the test data as the document system does: a PDF (page 1 upright, page 2 turned by 90
-''' degrees), one annotation layer file per page saved by the annotation SDK, both zipped and encrypted
-''' with the project's own EncryptFile; and runs the two programs as their users do.
+''' degrees), one annotation layer file per page saved by the annotation SDK, each page with an image
+''' element, both zipped and encrypted with the project's own EncryptFile; and runs the two programs
+''' as their users do.
 ''' </summary>
 Module TestArsivi
 
@@ -29,18 +30,14 @@ Module TestArsivi
         stamp.UserString = "Paraf"
         stamp.BoundingRectangle = New Rectangle(300, 100, 60, 30)
         page1.Elements.Add(stamp)
-        Dim image As New ImageTool()
-        image.DibHandle = Dib(40, 20)
-        image.TransparentColor = Color.White
-        image.UserString = "imza"
-        image.BoundingRectangle = New Rectangle(100, 600, 40, 20)
-        page1.Elements.Add(image)
+        page1.Elements.Add(Resim("imza", New Rectangle(100, 600, 40, 20)))
         nx.Layers.SaveToFile(Path.Combine(work, strName & ".1_nnn"), New SaveOptions())
         nx.Layers.Clear()
         nx.SetImageMappingDimensions(842, 595)
         Dim page2 As New Layer()
         nx.Layers.Add(page2)
         page2.Elements.Add(Metin("Konu metni", "konu", New Rectangle(100, 50, 200, 30)))
+        page2.Elements.Add(Resim("paraf", New Rectangle(400, 300, 30, 10)))
         nx.Layers.SaveToFile(Path.Combine(work, strName & ".2_nnn"), New SaveOptions())
 
         Dim zip As String = Path.Combine(work, strName & ".zip")
@@ -62,6 +59,16 @@ Module TestArsivi
         t.TextColor = Color.Blue
         t.BoundingRectangle = rect
         Return t
+    End Function
+
+    ' An image element of the rectangle's size, white its transparent colour.
+    Private Function Resim(ByVal kind As String, ByVal rect As Rectangle) As ImageTool
+        Dim image As New ImageTool()
+        image.DibHandle = Dib(rect.Width, rect.Height)
+        image.TransparentColor = Color.White
+        image.UserString = kind
+        image.BoundingRectangle = rect
+        Return image
     End Function
 
     ' A packed 24-bit DIB: white, with a black bar through the middle.
