@@ -358,6 +358,10 @@ Partial Public Class frmAktar
 
                     doc.Save(tmpPath & startPath & ".evr.tmp")
                     doc.Dispose()
+                    ' The annotated PDF takes the .evr's place and goes into the zip list.
+                    IO.File.Delete(strOut & ".evr")
+                    IO.File.Move(strOut & ".evr.tmp", strOut & ".evr")
+                    Aktar = strOut & ".evr" & vbCrLf & Aktar
                     ' The zip overwrites the decrypted .tmp. The encrypted result goes to a
                     ' separate .dat in tmpPath first.
                     If ZipFile(Aktar, strOut & ".tmp", "", XceedZipLib.xcdCompressionMethod.xcmBurrowsWheeler, "") Then

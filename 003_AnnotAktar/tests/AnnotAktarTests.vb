@@ -114,6 +114,9 @@ Public Class AnnotAktarTests
         Dim files As Dictionary(Of String, Byte()) = Icerik(dat)
         Assert.Equal({"aktar.txt", "tek.1_nnn", "tek.2_nnn", "tek.evr", "tek_1.xml", "tek_1_1.gif", "tek_2.xml", "tek_2_1.gif"}, files.Keys.OrderBy(Function(k) k, StringComparer.Ordinal))
         GifOfEachPage(files, "tek")
+        ' The archive's PDF is the one that carries the texts and images (stamps are left out).
+        Dim pdf As PdfDocument = PdfReader.Open(New MemoryStream(files("tek.evr")), PdfDocumentOpenMode.Import)
+        Assert.Equal({"/FreeText /FreeText /Stamp", "/FreeText /Stamp"}, pdf.Pages.Cast(Of PdfPage)().Select(Function(p) String.Join(" ", Annots(p).Select(Function(a) a.Elements.GetName("/Subtype")))))
     End Sub
 
     <Fact>
