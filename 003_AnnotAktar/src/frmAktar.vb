@@ -317,7 +317,9 @@ Partial Public Class frmAktar
                                             ' The element's DIB is saved as a GIF using its own
                                             ' transparent colour, and the handle is released right
                                             ' after.
-                                            Drarivan.ImagXpressSdk.ImageX.FromHdib(imagXpress1, hndl).Save(imgDosyaAdi, OpGif)
+                                            Using imgGif As Drarivan.ImagXpressSdk.ImageX = Drarivan.ImagXpressSdk.ImageX.FromHdib(imagXpress1, hndl)
+                                                imgGif.Save(imgDosyaAdi, OpGif)
+                                            End Using
                                             Drarivan.ImagXpressSdk.ImageX.DisposeHdib(hndl)
                                             hndl = Nothing
                                             ' The GIF goes into the zip list.

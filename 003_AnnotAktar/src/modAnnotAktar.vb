@@ -165,11 +165,9 @@ Module modAnnotAktar
                                             annot.Font = tmpFont
 
                                             ' Only text of the "s" and "t" kinds is replaced, and
-                                            ' only when it starts with "#". For those kinds the
-                                            ' text must not be empty, or Substring throws and the
-                                            ' whole run fails.
-                                            If TxtTyp = "s" AndAlso tmpText.Substring(0, 1) = "#" Then tmpText = Sayi
-                                            If TxtTyp = "t" AndAlso tmpText.Substring(0, 1) = "#" Then tmpText = Tarih
+                                            ' only when it starts with "#". Empty text stays empty.
+                                            If TxtTyp = "s" AndAlso Left(tmpText, 1) = "#" Then tmpText = Sayi
+                                            If TxtTyp = "t" AndAlso Left(tmpText, 1) = "#" Then tmpText = Tarih
                                             annot.Contents = tmpText
                                             ' The width is the measured text width plus 10. For
                                             ' example, a string measuring 60 gives a 70-wide
@@ -261,7 +259,9 @@ Module modAnnotAktar
                                             ' The image is written to disk first because the PDF
                                             ' stamp below is built from that file. The DIB handle
                                             ' is freed right after saving.
-                                            ImageX.FromHdib(ImagX, hDib).Save(strGifFile, Options)
+                                            Using imgGif As ImageX = ImageX.FromHdib(ImagX, hDib)
+                                                imgGif.Save(strGifFile, Options)
+                                            End Using
                                             ImageX.DisposeHdib(hDib)
                                             hDib = Nothing
 
