@@ -217,7 +217,8 @@ Partial Public Class frmAktar
                             Me.notateXpress1.Layers.FromFile(fi.FullName, opts)
                             Me.notateXpress1.GetImageMappingDimensions(pWidth, pHeight)
                             opts = Nothing
-                            ' maxid restarts at 0 for each annotation file.
+                            ' maxid restarts at 0 for each annotation file, so the GIF names carry
+                            ' the page as the XML's do: doc_3_1.gif for the first image on page 3.
                             Dim maxid = 0
                             For Each lyr As Drarivan.NotateXpressSdk.Layer In Me.notateXpress1.Layers
                                 For Each elem As Drarivan.NotateXpressSdk.Element In lyr.Elements
@@ -293,7 +294,7 @@ Partial Public Class frmAktar
 
                                         Case "Drarivan.NotateXpressSdk.ImageTool"
                                             maxid += 1
-                                            Dim imgDosyaAdi As String = tmpPath & startPath & "_" & maxid & ".gif"
+                                            Dim imgDosyaAdi As String = tmpPath & startPath & "_" & adId & "_" & maxid & ".gif"
                                             writeXml.WriteStartElement("Annot")
                                             writeXml.WriteElementString("Type", "ImageTool")
                                             writeXml.WriteElementString("FileName", IO.Path.GetFileName(imgDosyaAdi))
@@ -316,7 +317,9 @@ Partial Public Class frmAktar
                                             ' The element's DIB is saved as a GIF using its own
                                             ' transparent colour, and the handle is released right
                                             ' after.
-                                            Drarivan.ImagXpressSdk.ImageX.FromHdib(imagXpress1, hndl).Save(imgDosyaAdi, OpGif)
+                                            Using imgGif As Drarivan.ImagXpressSdk.ImageX = Drarivan.ImagXpressSdk.ImageX.FromHdib(imagXpress1, hndl)
+                                                imgGif.Save(imgDosyaAdi, OpGif)
+                                            End Using
                                             Drarivan.ImagXpressSdk.ImageX.DisposeHdib(hndl)
                                             hndl = Nothing
                                             ' The GIF goes into the zip list.
@@ -357,6 +360,10 @@ Partial Public Class frmAktar
 
                     doc.Save(tmpPath & startPath & ".evr.tmp")
                     doc.Dispose()
+                    ' The annotated PDF takes the .evr's place and goes into the zip list.
+                    IO.File.Delete(strOut & ".evr")
+                    IO.File.Move(strOut & ".evr.tmp", strOut & ".evr")
+                    Aktar = strOut & ".evr" & vbCrLf & Aktar
                     ' The zip overwrites the decrypted .tmp. The encrypted result goes to a
                     ' separate .dat in tmpPath first.
                     If ZipFile(Aktar, strOut & ".tmp", "", XceedZipLib.xcdCompressionMethod.xcmBurrowsWheeler, "") Then

@@ -165,11 +165,9 @@ Module modAnnotAktar
                                             annot.Font = tmpFont
 
                                             ' Only text of the "s" and "t" kinds is replaced, and
-                                            ' only when it starts with "#". For those kinds the
-                                            ' text must not be empty, or Substring throws and the
-                                            ' whole run fails.
-                                            If TxtTyp = "s" AndAlso tmpText.Substring(0, 1) = "#" Then tmpText = Sayi
-                                            If TxtTyp = "t" AndAlso tmpText.Substring(0, 1) = "#" Then tmpText = Tarih
+                                            ' only when it starts with "#". Empty text stays empty.
+                                            If TxtTyp = "s" AndAlso Left(tmpText, 1) = "#" Then tmpText = Sayi
+                                            If TxtTyp = "t" AndAlso Left(tmpText, 1) = "#" Then tmpText = Tarih
                                             annot.Contents = tmpText
                                             ' The width is the measured text width plus 10. For
                                             ' example, a string measuring 60 gives a 70-wide
@@ -234,10 +232,10 @@ Module modAnnotAktar
 
                                         Case "Drarivan.NotateXpressSdk.ImageTool"
                                             ' The GIF counter starts at zero again for each page
-                                            ' file, so image names are Fname_1.gif, Fname_2.gif
-                                            ' and so on within a page.
+                                            ' file, so image names carry the page as the XML's
+                                            ' do: Fname_3_1.gif, Fname_3_2.gif and so on on page 3.
                                             ttCount = ttCount + 1
-                                            Dim strGifFile As String = tmpPath & Fname & "_" & CStr(ttCount) & ".gif"
+                                            Dim strGifFile As String = tmpPath & Fname & "_" & CStr(pg) & "_" & CStr(ttCount) & ".gif"
                                             .WriteStartElement("Annot")
                                             .WriteElementString("Type", "ImageTool")
                                             .WriteElementString("FileName", IO.Path.GetFileName(strGifFile))
@@ -261,7 +259,9 @@ Module modAnnotAktar
                                             ' The image is written to disk first because the PDF
                                             ' stamp below is built from that file. The DIB handle
                                             ' is freed right after saving.
-                                            ImageX.FromHdib(ImagX, hDib).Save(strGifFile, Options)
+                                            Using imgGif As ImageX = ImageX.FromHdib(ImagX, hDib)
+                                                imgGif.Save(strGifFile, Options)
+                                            End Using
                                             ImageX.DisposeHdib(hDib)
                                             hDib = Nothing
 
@@ -341,7 +341,7 @@ Module modAnnotAktar
                     System.IO.File.Delete(tmpBase)
                 Next
                 ' Removes the per-page XML and GIF files, which are named Fname_ plus a suffix.
-                For Each tmpBase In System.IO.Directory.EnumerateFiles(tmpPath, Fname & "_?.*")
+                For Each tmpBase In System.IO.Directory.EnumerateFiles(tmpPath, Fname & "_*.*")
                     System.IO.File.Delete(tmpBase)
                 Next
             End If
