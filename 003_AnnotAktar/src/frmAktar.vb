@@ -176,7 +176,7 @@ Partial Public Class frmAktar
         If DecryptFile(strFName, strOut & ".tmp") Then
             If Not ZipKontrol(strOut & ".tmp") Then
                 ' The two unzip patterns are separated by vbCr.
-                If UnZipFile("*.?_nnn" & vbCr & "*.evr", strOut & ".tmp", tmpPath) Then
+                If UnZipFile("*.*_nnn" & vbCr & "*.evr", strOut & ".tmp", tmpPath) Then
                     Dim doc As New O2S.Components.PDFView4NET.PDFDocument()
                     doc.SerialNumber = "YOUR_PDFVIEW4NET_SERIAL"
                     ' The PDF is expected under the same base name as the .dat file.

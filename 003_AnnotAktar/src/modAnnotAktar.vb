@@ -57,7 +57,7 @@ Module modAnnotAktar
 
             Dim fInfo As System.IO.FileInfo
             ' The two unpack patterns are passed as one string, separated by vbCr.
-            If UnZipFile("*.?_nnn" & vbCr & "*.evr", strWork & ".tmp", tmpPath) Then
+            If UnZipFile("*.*_nnn" & vbCr & "*.evr", strWork & ".tmp", tmpPath) Then
 
                 strLog = ""
                 Dim aFiles As System.IO.DirectoryInfo, aInfo As System.IO.FileInfo()
@@ -315,7 +315,7 @@ Module modAnnotAktar
 
                     If ZipFile(strLog, strWork & ".tmp", "", XceedZipLib.xcdCompressionMethod.xcmBurrowsWheeler, "") Then
                         ' This is called with the same layer pattern that was used for unpacking.
-                        ZipFileDelete("*.?_nnn", strWork & ".tmp", "", XceedZipLib.xcdCompressionMethod.xcmBurrowsWheeler, "")
+                        ZipFileDelete("*.*_nnn", strWork & ".tmp", "", XceedZipLib.xcdCompressionMethod.xcmBurrowsWheeler, "")
                         'Verschlüsselung
                         If EncryptFile(strWork & ".tmp", tmpPath & Fname & ".dat") Then
                             ' The original is renamed to .sak before the new file moves in. If the

@@ -70,6 +70,19 @@ Public Class AnnotAktarTests
         Assert.Equal("50 100 85 305", Rect(konu))
     End Sub
 
+    ' Layer files of pages 10 and on are converted as well.
+    <Fact>
+    Public Sub BothProgramsConvertPagesFromTenOn()
+        Dim dat As String = ArsivYap(Klasor, "uzun", 10)
+        Assert.Equal(1, Calistir("AnnotAktar.exe", Nothing, dat, Temp, "1", "2"))
+        Assert.Equal({"uzun.evr", "uzun_1.xml", "uzun_10.xml", "uzun_10_1.gif", "uzun_1_1.gif"}, Icerik(dat).Keys.OrderBy(Function(k) k, StringComparer.Ordinal))
+
+        dat = ArsivYap(Path.Combine(Klasor, "tek"), "uzun", 10)
+        Calistir("frmAktar.exe", Log, dat, Temp, "annotone", "silent")
+        Dim pdf As PdfDocument = PdfReader.Open(New MemoryStream(Icerik(dat)("uzun.evr")), PdfDocumentOpenMode.Import)
+        Assert.Equal("/FreeText /Stamp", String.Join(" ", Annots(pdf.Pages(9)).Select(Function(a) a.Elements.GetName("/Subtype"))))
+    End Sub
+
     <Fact>
     Public Sub AnnotAktar_ReturnsZeroForWhatItCannotConvert()
         Dim dat As String = Path.Combine(Klasor, "duz.dat")

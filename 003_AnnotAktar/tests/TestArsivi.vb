@@ -12,10 +12,17 @@ Imports PdfSharp.Pdf
 Module TestArsivi
 
     Function ArsivYap(ByVal strFolder As String, ByVal strName As String, ParamArray extraFiles() As String) As String
+        Return ArsivYap(strFolder, strName, 2, extraFiles)
+    End Function
+
+    ' The second layer file may stand for a later page, the turned last page of the PDF.
+    Function ArsivYap(ByVal strFolder As String, ByVal strName As String, ByVal page2No As Integer, ParamArray extraFiles() As String) As String
         Dim work As String = Path.Combine(strFolder, "kaynak")
         Directory.CreateDirectory(work)
         Dim pdf As New PdfDocument()
-        pdf.AddPage()
+        For i As Integer = 2 To page2No
+            pdf.AddPage()
+        Next
         pdf.AddPage().Rotate = 90
         pdf.Save(Path.Combine(work, strName & ".evr"))
 
@@ -38,11 +45,11 @@ Module TestArsivi
         nx.Layers.Add(page2)
         page2.Elements.Add(Metin("Konu metni", "konu", New Rectangle(100, 50, 200, 30)))
         page2.Elements.Add(Resim("paraf", New Rectangle(400, 300, 30, 10)))
-        nx.Layers.SaveToFile(Path.Combine(work, strName & ".2_nnn"), New SaveOptions())
+        nx.Layers.SaveToFile(Path.Combine(work, strName & "." & page2No & "_nnn"), New SaveOptions())
 
         Dim zip As String = Path.Combine(work, strName & ".zip")
         Using archive As New ZipArchive(File.Create(zip), ZipArchiveMode.Create)
-            For Each f As String In {strName & ".evr", strName & ".1_nnn", strName & ".2_nnn"}.Select(Function(n) Path.Combine(work, n)).Concat(extraFiles)
+            For Each f As String In {strName & ".evr", strName & ".1_nnn", strName & "." & page2No & "_nnn"}.Select(Function(n) Path.Combine(work, n)).Concat(extraFiles)
                 archive.CreateEntryFromFile(f, Path.GetFileName(f))
             Next
         End Using
