@@ -108,11 +108,11 @@ Public Class Form1
         If imgImza.Image Is Nothing Then
             MessageBox.Show("Lütfen imza veya paraf olarak belirlemek istediğiniz alanı ana resim üzerinde seçiniz", "Uyarı", MessageBoxButtons.OK)
         ElseIf IsNumeric(txtYuzde.Text) Then
-            Dim imgWIdht As Integer = imgImza.Image.Width
+            Dim imgWidth As Integer = imgImza.Image.Width
             Dim imgHeight As Integer = imgImza.Image.Height
             ' VB's "/" yields a Double that rounds on assignment, e.g. 150 at 25% gives 37.5,
             ' stored as 38, and never below 1. Text that is no number is passed over.
-            Dim newWidth As Integer = Math.Max(1, imgWIdht * CInt(txtYuzde.Text) / 100)
+            Dim newWidth As Integer = Math.Max(1, imgWidth * CInt(txtYuzde.Text) / 100)
             Dim newHeight As Integer = Math.Max(1, imgHeight * CInt(txtYuzde.Text) / 100)
 
             Dim processor As Processor = New Processor(imagXpress1, imgImza.Image)
@@ -139,10 +139,10 @@ Public Class Form1
         If imgImza.Image Is Nothing Then
             MessageBox.Show("Lütfen imza veya paraf olarak belirlemek istediğiniz alanı ana resim üzerinde seçiniz", "Uyarı", MessageBoxButtons.OK)
         Else
-            Dim imgWIdht As Integer = imgImza.Image.Width
+            Dim imgWidth As Integer = imgImza.Image.Width
             Dim imgHeight As Integer = imgImza.Image.Height
-            Dim rasio As Single = imgHeight / imgWIdht
-            Dim rasio2 As Single = imgWIdht / imgHeight
+            Dim rasio As Single = imgHeight / imgWidth
+            Dim rasio2 As Single = imgWidth / imgHeight
             Dim newHeight As Integer
             Dim newWidth As Integer
             If bParaf Then
