@@ -141,8 +141,7 @@ Public Class Form1
         Else
             Dim imgWidth As Integer = imgImza.Image.Width
             Dim imgHeight As Integer = imgImza.Image.Height
-            Dim rasio As Single = imgHeight / imgWidth
-            Dim rasio2 As Single = imgWidth / imgHeight
+            Dim rasio As Single = imgWidth / imgHeight
             Dim newHeight As Integer
             Dim newWidth As Integer
             If bParaf Then
@@ -153,7 +152,7 @@ Public Class Form1
 
             ' Height is fixed and width keeps the aspect ratio, e.g. a 300x100 selection becomes
             ' 72x24 for initials or 144x48 for a signature.
-            newWidth = Math.Max(1, CInt(newHeight * rasio2))
+            newWidth = Math.Max(1, CInt(newHeight * rasio))
 
             Dim processor As Processor = New Processor(imagXpress1, imgImza.Image)
 
