@@ -167,7 +167,7 @@ namespace Drarivan.ImagXpressSdk
 
                     if (null == innerException)
                     {
-                        innerException = new IOException(errorMessage, 1000);
+                        innerException = new IOException(errorMessage, (int)Result.ErrorFileOpen);
                     }
                     break;
 
@@ -222,7 +222,7 @@ namespace Drarivan.ImagXpressSdk
 
                     if (null == innerException)
                     {
-                        innerException = new IOException(errorMessage, 1005);
+                        innerException = new IOException(errorMessage, (int)Result.ErrorCreateFile);
                     }
                     break;
 
@@ -234,7 +234,7 @@ namespace Drarivan.ImagXpressSdk
 
                     if (null == innerException)
                     {
-                        innerException = new IOException(errorMessage, 1006);
+                        innerException = new IOException(errorMessage, (int)Result.ErrorFileWrite);
                     }
                     break;
 
@@ -279,7 +279,7 @@ namespace Drarivan.ImagXpressSdk
 
                     if (null == innerException)
                     {
-                        innerException = new IOException(errorMessage, 1011);
+                        innerException = new IOException(errorMessage, (int)Result.ErrorInvalidPaletteFile);
                     }
                     break;
 
@@ -377,7 +377,7 @@ namespace Drarivan.ImagXpressSdk
 
                     if (null == innerException)
                     {
-                        innerException = new System.IO.IOException(errorMessage, 1020);
+                        innerException = new System.IO.IOException(errorMessage, (int)Result.ErrorInvalidFileName);
                     }
                     break;
 
