@@ -6,7 +6,7 @@ using System.Globalization;
 namespace Drarivan.ImagXpressSdk
 {
     /// <summary>
-    /// Summary description for ImagXpressErrorHandler.
+    /// Summary description for ErrorHandler.
     /// </summary>
     internal class ErrorHandler
     {
