@@ -312,7 +312,7 @@ namespace Drarivan.NotateXpressSdk
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);
 
-			Rectangle imageBounds = (Rectangle) element.BoundingRectangle;
+			Rectangle imageBounds = element.BoundingRectangle;
 			// Set the bounding rect
 			returnValue = WorkerImports.WrkrElementSetBoundingRect( this.NotateId, element.ElementId, imageBounds.Left, imageBounds.Top, imageBounds.Right, imageBounds.Bottom );
 			if ( returnValue != 0 )

@@ -1085,7 +1085,7 @@ namespace Drarivan.NotateXpressSdk
 				case NotateXpressResult.Error_FileOneLayer:
 						throw new SaveFileOneLayerException( (int)Result, "Attempt to read/write a single layer in a file" ); 
 				default:
-					string errorString = ((NotateXpressResult)Result).ToString();
+					string errorString = Result.ToString();
 					throw new NotateXpressException( (int)Result,  "General NotateXpress error  --> " + errorString );
 			}
 		}

@@ -415,7 +415,7 @@ public class GroupCollection : System.Collections.CollectionBase, IDisposable
         var LoopCount = Count;
         for (i = 0; i < LoopCount; i++)
         {
-            if (((Group)this[i]) == group) break;
+            if (this[i] == group) break;
         }
         if (i < LoopCount)
         {
@@ -435,7 +435,7 @@ public class GroupCollection : System.Collections.CollectionBase, IDisposable
         var LoopCount = Count;
         for (i = 0; i < LoopCount; i++)
         {
-            if (((Group)this[i]) == group)
+            if (this[i] == group)
             {
                 return true;
             }
@@ -1085,7 +1085,7 @@ public class GroupElementCollection : System.Collections.CollectionBase, IDispos
         var LoopCount = Count;
         for (i = 0; i < LoopCount; i++)
         {
-            if (((Element)this[i]) == element) break;
+            if (this[i] == element) break;
         }
         if (i < LoopCount)
         {
@@ -1105,7 +1105,7 @@ public class GroupElementCollection : System.Collections.CollectionBase, IDispos
         var LoopCount = Count;
         for (i = 0; i < LoopCount; i++)
         {
-            if (((Element)this[i]) == element)
+            if (this[i] == element)
             {
                 return true;
             }

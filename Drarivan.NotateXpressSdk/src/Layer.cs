@@ -159,7 +159,7 @@ namespace Drarivan.NotateXpressSdk
 			{
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrGetLayerAttributeBool((IntPtr)NotateId, (int)LayerID, (int)Constants.LBF_LAYER_ACTIVE, out this.lclActive);
+					int XNstat=WorkerImports.WrkrGetLayerAttributeBool(NotateId, LayerID, Constants.LBF_LAYER_ACTIVE, out this.lclActive);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -172,7 +172,7 @@ namespace Drarivan.NotateXpressSdk
 				lclActive=value;
 				if ((NotateId!=IntPtr.Zero))
 				{
-					int XNstat=WorkerImports.WrkrSetLayerAttributeBool((IntPtr)(NotateId), (int)LayerID, (int)Constants.LBF_LAYER_ACTIVE, (Boolean)(value));
+					int XNstat=WorkerImports.WrkrSetLayerAttributeBool(NotateId, LayerID, Constants.LBF_LAYER_ACTIVE, value);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -191,7 +191,7 @@ namespace Drarivan.NotateXpressSdk
 			{
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrGetLayerAttributeBool((IntPtr)NotateId, (int)LayerID, (int)Constants.LBF_LAYER_VISIBLE, out this.lclVisible);
+					int XNstat=WorkerImports.WrkrGetLayerAttributeBool(NotateId, LayerID, Constants.LBF_LAYER_VISIBLE, out this.lclVisible);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -204,7 +204,7 @@ namespace Drarivan.NotateXpressSdk
 				this.lclVisible=value;
 				if ((NotateId!=IntPtr.Zero))
 				{
-					int XNstat=WorkerImports.WrkrSetLayerAttributeBool((IntPtr)(NotateId), (int)LayerID, (int)Constants.LBF_LAYER_VISIBLE, (Boolean)(value));
+					int XNstat=WorkerImports.WrkrSetLayerAttributeBool(NotateId, LayerID, Constants.LBF_LAYER_VISIBLE, value);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -232,7 +232,7 @@ namespace Drarivan.NotateXpressSdk
 			{
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrGetPassword((IntPtr)NotateId, (int)LayerID, out this.lclPassword);
+					int XNstat=WorkerImports.WrkrGetPassword(NotateId, LayerID, out this.lclPassword);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -245,7 +245,7 @@ namespace Drarivan.NotateXpressSdk
 				lclPassword=value;
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrSetPassword((IntPtr)NotateId, (int)LayerID, (string)value);
+					int XNstat=WorkerImports.WrkrSetPassword(NotateId, LayerID, value);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -268,7 +268,7 @@ namespace Drarivan.NotateXpressSdk
 			{
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrGetLayerAttributeString(NotateId, LayerID, (int)Constants.LBF_LAYER_DESCRIPTION, out lclDescription);
+					int XNstat=WorkerImports.WrkrGetLayerAttributeString(NotateId, LayerID, Constants.LBF_LAYER_DESCRIPTION, out lclDescription);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -281,7 +281,7 @@ namespace Drarivan.NotateXpressSdk
 				lclDescription=value;
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrSetLayerAttributeString(NotateId, (int)LayerID, (int)Constants.LBF_LAYER_DESCRIPTION, (string)value);
+					int XNstat=WorkerImports.WrkrSetLayerAttributeString(NotateId, LayerID, Constants.LBF_LAYER_DESCRIPTION, value);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -305,7 +305,7 @@ namespace Drarivan.NotateXpressSdk
 			{
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrGetLayerAttributeString(NotateId,LayerID, (int)Constants.LBF_LAYER_NAME, out lclName);
+					int XNstat=WorkerImports.WrkrGetLayerAttributeString(NotateId,LayerID, Constants.LBF_LAYER_NAME, out lclName);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -318,7 +318,7 @@ namespace Drarivan.NotateXpressSdk
 				lclName=value;
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrSetLayerAttributeString(NotateId,(int)LayerID, (int)Constants.LBF_LAYER_NAME, (string)value);
+					int XNstat=WorkerImports.WrkrSetLayerAttributeString(NotateId,LayerID, Constants.LBF_LAYER_NAME, value);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -346,7 +346,7 @@ namespace Drarivan.NotateXpressSdk
 		{
 			if (NotateId!=IntPtr.Zero)
 			{
-				int XNstat=WorkerImports.WrkrSelectLayer((IntPtr)NotateId, (int)LayerID);
+				int XNstat=WorkerImports.WrkrSelectLayer(NotateId, LayerID);
 				if ((int)NotateXpressResult.Success!=XNstat)
 				{
 					ErrorHandler.HandleNotateError(XNstat);
@@ -371,7 +371,7 @@ namespace Drarivan.NotateXpressSdk
 		{
 			if (NotateId!=IntPtr.Zero)
 			{
-				int XNstat=WorkerImports.WrkrCopyLayer((IntPtr)NotateId, (int)LayerID);
+				int XNstat=WorkerImports.WrkrCopyLayer(NotateId, LayerID);
 				if ((int)NotateXpressResult.Success!=XNstat)
 				{
 					ErrorHandler.HandleNotateError(XNstat);
@@ -401,7 +401,7 @@ namespace Drarivan.NotateXpressSdk
 			string value="";
 			if (NotateId!=IntPtr.Zero)
 			{
-				int XNstat=WorkerImports.WrkrLayerUserDataFind(NotateId, (int)LayerID, key, out value);
+				int XNstat=WorkerImports.WrkrLayerUserDataFind(NotateId, LayerID, key, out value);
 				if ((int)NotateXpressResult.Success!=XNstat)
 				{
 					ErrorHandler.HandleNotateError(XNstat);
@@ -445,7 +445,7 @@ namespace Drarivan.NotateXpressSdk
 			
 			if (NotateId!=IntPtr.Zero)
 			{
-				int XNstat=WorkerImports.WrkrLayerUserDataFindFirst(NotateId, (int)LayerID, out key, out value);
+				int XNstat=WorkerImports.WrkrLayerUserDataFindFirst(NotateId, LayerID, out key, out value);
 				if ((int)NotateXpressResult.Success!=XNstat)
 				{
 					ErrorHandler.HandleNotateError(XNstat);
@@ -487,7 +487,7 @@ namespace Drarivan.NotateXpressSdk
 			string value="";
 			if (NotateId!=IntPtr.Zero)
 			{
-				int XNstat=WorkerImports.WrkrLayerUserDataFindNext(NotateId, (int)LayerID, out key, out value);
+				int XNstat=WorkerImports.WrkrLayerUserDataFindNext(NotateId, LayerID, out key, out value);
 				if ((int)NotateXpressResult.Success!=XNstat)
 				{
 					ErrorHandler.HandleNotateError(XNstat);
@@ -517,7 +517,7 @@ namespace Drarivan.NotateXpressSdk
 				
 			if (NotateId!=IntPtr.Zero)
 			{
-				int XNstat=WorkerImports.WrkrLayerUserDataFindFirst(NotateId, (int)LayerID, out key, out value);
+				int XNstat=WorkerImports.WrkrLayerUserDataFindFirst(NotateId, LayerID, out key, out value);
 				if ((int)NotateXpressResult.Success!=XNstat)
 				{
 					ErrorHandler.HandleNotateError(XNstat);
@@ -555,7 +555,7 @@ namespace Drarivan.NotateXpressSdk
 				
 			if (NotateId!=IntPtr.Zero)
 			{
-				int XNstat=WorkerImports.WrkrLayerUserDataFindNext(NotateId, (int)LayerID, out key, out value);
+				int XNstat=WorkerImports.WrkrLayerUserDataFindNext(NotateId, LayerID, out key, out value);
 				if ((int)NotateXpressResult.Success!=XNstat)
 				{
 					ErrorHandler.HandleNotateError(XNstat);
@@ -601,7 +601,7 @@ namespace Drarivan.NotateXpressSdk
 		{
 			if (NotateId!=IntPtr.Zero)
 			{
-				int XNstat=WorkerImports.WrkrLayerUserDataAdd(NotateId, (int)LayerID, key, newVal);
+				int XNstat=WorkerImports.WrkrLayerUserDataAdd(NotateId, LayerID, key, newVal);
 				if ((int)NotateXpressResult.Success!=XNstat)
 				{
 					ErrorHandler.HandleNotateError(XNstat);
@@ -627,7 +627,7 @@ namespace Drarivan.NotateXpressSdk
 		{
 			if (NotateId!=IntPtr.Zero)
 			{
-				int XNstat=WorkerImports.WrkrLayerUserDataDelete(NotateId, (int)LayerID, key);
+				int XNstat=WorkerImports.WrkrLayerUserDataDelete(NotateId, LayerID, key);
 				if ((int)NotateXpressResult.Success!=XNstat)
 				{
 					ErrorHandler.HandleNotateError(XNstat);

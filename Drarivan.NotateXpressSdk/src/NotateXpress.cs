@@ -1561,7 +1561,7 @@ namespace Drarivan.NotateXpressSdk
             set
             {
                 int ReturnError = WorkerImports.WrkrSetDefaultAttribute(NotateId,
-                    (int)NotateTrait.NoteIcon, ((IntPtr)value).ToInt64());
+                    (int)NotateTrait.NoteIcon, value.ToInt64());
                 if (ReturnError != 0)
                 {
                     ErrorHandler.HandleNotateError(ReturnError);

@@ -103,7 +103,7 @@ namespace Drarivan.NotateXpressSdk
         #region attributes
         private static bool IsImage(ElemState e, int attribute)
         {
-            return e.Type == TypeImage && attribute == (int)Constants.LBF_IMAGE_IMAGE;
+            return e.Type == TypeImage && attribute == Constants.LBF_IMAGE_IMAGE;
         }
 
         private static int SetLong(ElemState e, int attribute, long value)

@@ -38,21 +38,21 @@ namespace Drarivan.NotateXpressSdk
         public const int NXERR_NOTSUPPORTED = (int)NotateXpressResult.Error_NotSupported;
 
         // attribute ids (the numbers the tool classes pass)
-        public const int NXA_PEN_COLOR = (int)EleAttLong.PENCOLOR;
-        public const int NXA_TEXT_COLOR = (int)EleAttLong.TEXTCOLOR;
-        public const int NXA_BACKCOLOR = (int)EleAttLong.BACKCOLOR;
-        public const int NXA_PEN_WIDTH = (int)EleAttLong.PENWIDTH;
-        public const int NXA_HIGHLIGHTBACK = (int)EleAttBool.HIGHLIGHTBACKGROUND;
-        public const int NXA_TEXT = (int)EleAttString.DISPLAYTEXT;
-        public const int NXA_POINTCOUNT = (int)DefaultLayerAttribs.PointCount;
-        public const int NXA_BACKSTYLE = (int)EleAttLong.BACKSTYLE;
-        public const int NXA_AUTOSIZE = (int)EleAttLong.AUTOSIZE;
-        public const int NXA_TEXT_LOCKED = (int)EleAttBool.LOCKED;
-        public const int NXA_HATCHSTYLE = (int)EleAttLong.HATCHSTYLE;
-        public const int NXA_HATCHCOLOR = (int)EleAttLong.HATCHCOLOR;
-        public const int NXA_TEXT_JUSTIFY = (int)EleAttLong.TEXTJUSTIFY;
-        public const int NXA_WANGTYPE = (int)EleAttLong.WANGTYPE;
-        public const int NXA_TMSNOTE = (int)EleAttBool.TMSNOTE;
+        public const int NXA_PEN_COLOR = EleAttLong.PENCOLOR;
+        public const int NXA_TEXT_COLOR = EleAttLong.TEXTCOLOR;
+        public const int NXA_BACKCOLOR = EleAttLong.BACKCOLOR;
+        public const int NXA_PEN_WIDTH = EleAttLong.PENWIDTH;
+        public const int NXA_HIGHLIGHTBACK = EleAttBool.HIGHLIGHTBACKGROUND;
+        public const int NXA_TEXT = EleAttString.DISPLAYTEXT;
+        public const int NXA_POINTCOUNT = DefaultLayerAttribs.PointCount;
+        public const int NXA_BACKSTYLE = EleAttLong.BACKSTYLE;
+        public const int NXA_AUTOSIZE = EleAttLong.AUTOSIZE;
+        public const int NXA_TEXT_LOCKED = EleAttBool.LOCKED;
+        public const int NXA_HATCHSTYLE = EleAttLong.HATCHSTYLE;
+        public const int NXA_HATCHCOLOR = EleAttLong.HATCHCOLOR;
+        public const int NXA_TEXT_JUSTIFY = EleAttLong.TEXTJUSTIFY;
+        public const int NXA_WANGTYPE = EleAttLong.WANGTYPE;
+        public const int NXA_TMSNOTE = EleAttBool.TMSNOTE;
         public const int NXA_INTERACTMODE = (int)NotateTrait.InteractMode;
         public const int NXA_SETTYPE = 0x80;
         public const int NXA_TYPE = 0x81;
