@@ -104,7 +104,7 @@ namespace Drarivan.NotateXpressSdk
 						ErrorHandler.HandleNotateError(returnValue);
 				}
 				else
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				return Sel;
 			}
 		}
@@ -123,7 +123,7 @@ namespace Drarivan.NotateXpressSdk
 						ErrorHandler.HandleNotateError(returnValue);
 				}
 				else
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				return Avail;
 			}
 		}
@@ -144,7 +144,7 @@ namespace Drarivan.NotateXpressSdk
 				return ( this.FindElementID(element) );
 			}
 
-			ErrorHandler.HandleNotateError(3100);
+			ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 			return (null);
 		}
 
@@ -161,7 +161,7 @@ namespace Drarivan.NotateXpressSdk
 				return( this.FindElementID( element ) );	
 			}
 
-			ErrorHandler.HandleNotateError(3100);
+			ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 			return (null);
 		}
 
@@ -174,7 +174,7 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError (i);
 			}
 			else
-				ErrorHandler.HandleNotateError(3100);	
+				ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);	
 		}
 
 
@@ -188,7 +188,7 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError (i);
 			}
 			else
-				ErrorHandler.HandleNotateError(3100);
+				ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 		}
 
 		public void Copy()
@@ -201,7 +201,7 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError (i);
 			}
 			else
-				ErrorHandler.HandleNotateError(3100);
+				ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 		}
 
 
@@ -215,7 +215,7 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError (i);
 			}
 			else
-				ErrorHandler.HandleNotateError(3100);
+				ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 		}
 
 		public void BringToFront()
@@ -228,7 +228,7 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError (i);
 			}
 			else
-				ErrorHandler.HandleNotateError(3100);
+				ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 		}
 
 		public void SendToBack()
@@ -241,7 +241,7 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError (i);
 			}
 			else
-				ErrorHandler.HandleNotateError(3100);
+				ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 		}
 
 		public void Reverse()
@@ -254,7 +254,7 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError (i);
 			}
 			else
-				ErrorHandler.HandleNotateError(3100);
+				ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 		}
 
 		public void SelectAll(bool selection)
@@ -267,7 +267,7 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError (i);
 			}
 			else
-				ErrorHandler.HandleNotateError(3100);
+				ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 		}
 		#endregion
 
@@ -278,35 +278,35 @@ namespace Drarivan.NotateXpressSdk
 			int lclType;
 
 			if ( element is RectangleTool )
-				lclType = 4098;
+				lclType = (int)ElementType.AnnRectType;
 			else if ( element is FreeHandTool )
-				lclType = 4103;
+				lclType = (int)ElementType.AnnFreehandType;
 			else if ( element is LineTool )
-				lclType = 4102;
+				lclType = (int)ElementType.AnnLineType;
 			else if ( element is PolyLineTool )
-				lclType = 4101;
+				lclType = (int)ElementType.AnnPolylineType;
 			else if ( element is PolygonTool )
-				lclType = 4100;
+				lclType = (int)ElementType.AnnPolygonType;
 			else if ( element is EllipseTool )
-				lclType = 4099;
+				lclType = (int)ElementType.AnnEllipseType;
 			else if ( element is StampTool )
-				lclType = 4104;
+				lclType = (int)ElementType.AnnStampType;
 			else if ( element is TextTool )
-				lclType = 4097;
+				lclType = (int)ElementType.AnnTextType;
 			else if ( element is ImageTool )
-				lclType = 4105;
+				lclType = (int)ElementType.AnnImageType;
 			else if ( element is ButtonTool )
-				lclType = 4106;
+				lclType = (int)ElementType.AnnButtonType;
 			else if ( element is RulerTool )
-				lclType = 4107;
+				lclType = (int)ElementType.AnnRulerType;
 			else if ( element is ProtractorTool )
-				lclType = 4110;
+				lclType = (int)ElementType.AnnProtractorType;
 			else if ( element is BlockHighlightTool )
-				lclType = 4108;
+				lclType = (int)ElementType.AnnHighlightType;
 			else if ( element is NoteTool )
-				lclType = 4109;
+				lclType = (int)ElementType.AnnNoteType;
 			else
-				lclType = 4106;
+				lclType = (int)ElementType.AnnButtonType;
 
 			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( this.NotateId, element.ElementId, 0x80, (ulong)lclType );
 			if ( returnValue != 0 )
@@ -318,43 +318,43 @@ namespace Drarivan.NotateXpressSdk
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x13, element.Locked );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, (int)NotateXpressAttribId.Locked, element.Locked );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x15, element.Visible );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, (int)NotateXpressAttribId.Visible, element.Visible );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x18, element.ShowHandles );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, (int)NotateXpressAttribId.ShowHandles, element.ShowHandles );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x19, element.Moveable );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, (int)NotateXpressAttribId.Moveable, element.Moveable );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x1D, element.Selected );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, (int)NotateXpressAttribId.Selected, element.Selected );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x21, element.Sizeable );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, (int)NotateXpressAttribId.Resizeable, element.Sizeable );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x880, element.Fixed );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, (int)NotateXpressAttribId.Fixed, element.Fixed );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( this.NotateId, element.ElementId, 0x500, (ulong)element.UserLong );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( this.NotateId, element.ElementId, (int)NotateXpressAttribId.UserLong, (ulong)element.UserLong );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 			
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeString( this.NotateId, element.ElementId, 0x501, element.UserString );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeString( this.NotateId, element.ElementId, (int)NotateXpressAttribId.UserString, element.UserString );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);					
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeString( this.NotateId, element.ElementId, 0x883, element.ToolTipText );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeString( this.NotateId, element.ElementId, (int)NotateXpressAttribId.ToolTipText, element.ToolTipText );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
@@ -409,7 +409,7 @@ namespace Drarivan.NotateXpressSdk
 		{
 			switch (AnnType)
 			{
-				case 4097:   // text
+				case (int)ElementType.AnnTextType:   // text
 					TextTool el = new TextTool();
 					el.SetNotateID(this.NotateId);
 					el.SetLayerID(AnnEventCurrentLayer.LayerID);
@@ -418,7 +418,7 @@ namespace Drarivan.NotateXpressSdk
 					AnnEventCurrentLayer.Elements.AddInternal(el);
 					break;				
 				
-				case 4098:   // rectangle
+				case (int)ElementType.AnnRectType:   // rectangle
 					RectangleTool el1 = new RectangleTool();
 					el1.SetNotateID(this.NotateId);
 					el1.SetLayerID(AnnEventCurrentLayer.LayerID);
@@ -427,7 +427,7 @@ namespace Drarivan.NotateXpressSdk
 					AnnEventCurrentLayer.Elements.AddInternal(el1);
 					break;						
 
-				case 4099:	// ellipse
+				case (int)ElementType.AnnEllipseType:	// ellipse
 					EllipseTool el2 = new EllipseTool();
 					el2.SetNotateID(this.NotateId);
 					el2.SetLayerID(AnnEventCurrentLayer.LayerID);
@@ -436,7 +436,7 @@ namespace Drarivan.NotateXpressSdk
 					AnnEventCurrentLayer.Elements.AddInternal(el2);
 					break;
 
-				case 4100:	// polygon
+				case (int)ElementType.AnnPolygonType:	// polygon
 					PolygonTool el3 = new PolygonTool();
 					el3.SetNotateID(this.NotateId);
 					el3.SetLayerID(AnnEventCurrentLayer.LayerID);
@@ -445,7 +445,7 @@ namespace Drarivan.NotateXpressSdk
 					AnnEventCurrentLayer.Elements.AddInternal(el3);
 					break;
 
-				case 4101:	// polyline
+				case (int)ElementType.AnnPolylineType:	// polyline
 					PolyLineTool el4 = new PolyLineTool();
 					el4.SetNotateID(this.NotateId);
 					el4.SetLayerID(AnnEventCurrentLayer.LayerID);
@@ -454,7 +454,7 @@ namespace Drarivan.NotateXpressSdk
 					AnnEventCurrentLayer.Elements.AddInternal(el4);
 					break;
 
-				case 4102:	// line
+				case (int)ElementType.AnnLineType:	// line
 					LineTool el5 = new LineTool();
 					el5.SetNotateID(this.NotateId);
 					el5.SetLayerID(AnnEventCurrentLayer.LayerID);
@@ -463,7 +463,7 @@ namespace Drarivan.NotateXpressSdk
 					AnnEventCurrentLayer.Elements.AddInternal(el5);
 					break;
 				
-				case 4103:   // freehand
+				case (int)ElementType.AnnFreehandType:   // freehand
 					FreeHandTool el6 = new FreeHandTool();
 					el6.SetNotateID(this.NotateId);
 					el6.SetLayerID(AnnEventCurrentLayer.LayerID);
@@ -472,7 +472,7 @@ namespace Drarivan.NotateXpressSdk
 					AnnEventCurrentLayer.Elements.AddInternal(el6);
 					break;						
 
-				case 4104:	// stamp
+				case (int)ElementType.AnnStampType:	// stamp
 					StampTool el7 = new StampTool();
 					el7.SetNotateID(this.NotateId);
 					el7.SetLayerID(AnnEventCurrentLayer.LayerID);
@@ -481,7 +481,7 @@ namespace Drarivan.NotateXpressSdk
 					AnnEventCurrentLayer.Elements.AddInternal(el7);
 					break;
 			
-				case 4105:	// image
+				case (int)ElementType.AnnImageType:	// image
 					ImageTool el8 = new ImageTool();
 					el8.SetNotateID(this.NotateId);
 					el8.SetLayerID(AnnEventCurrentLayer.LayerID);
@@ -490,7 +490,7 @@ namespace Drarivan.NotateXpressSdk
 					AnnEventCurrentLayer.Elements.AddInternal(el8);
 					break;
 
-				case 4106:	// Linked Object (OLE) or Button
+				case (int)ElementType.AnnButtonType:	// Linked Object (OLE) or Button
 					ButtonTool el9 = new ButtonTool();
 					el9.SetNotateID(this.NotateId);
 					el9.SetLayerID(AnnEventCurrentLayer.LayerID);
@@ -499,7 +499,7 @@ namespace Drarivan.NotateXpressSdk
 					AnnEventCurrentLayer.Elements.AddInternal(el9);
 					break;
 
-				case 4107:	// Ruler
+				case (int)ElementType.AnnRulerType:	// Ruler
 					RulerTool el10 = new RulerTool();
 					el10.SetNotateID(this.NotateId);
 					el10.SetLayerID(AnnEventCurrentLayer.LayerID);
@@ -508,7 +508,7 @@ namespace Drarivan.NotateXpressSdk
 					AnnEventCurrentLayer.Elements.AddInternal(el10);
 					break;				
 
-				case 4110:	// Protractor
+				case (int)ElementType.AnnProtractorType:	// Protractor
 					ProtractorTool el13 = new ProtractorTool();
 					el13.SetNotateID(this.NotateId);
 					el13.SetLayerID(AnnEventCurrentLayer.LayerID);
@@ -517,7 +517,7 @@ namespace Drarivan.NotateXpressSdk
 					AnnEventCurrentLayer.Elements.AddInternal(el13);
 					break;
 
-				case 4108:	// BlockHighlight
+				case (int)ElementType.AnnHighlightType:	// BlockHighlight
 					BlockHighlightTool el11 = new BlockHighlightTool();
 					el11.SetNotateID(this.NotateId);
 					el11.SetLayerID(AnnEventCurrentLayer.LayerID);
@@ -526,7 +526,7 @@ namespace Drarivan.NotateXpressSdk
 					AnnEventCurrentLayer.Elements.AddInternal(el11);
 					break;
 
-				case 4109:  // Note
+				case (int)ElementType.AnnNoteType:  // Note
 					NoteTool el12 = new NoteTool();
 					el12.SetNotateID(this.NotateId);
 					el12.SetLayerID(AnnEventCurrentLayer.LayerID);
@@ -554,7 +554,7 @@ namespace Drarivan.NotateXpressSdk
 			{
 				long ElementType;
 
-				WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, tempElementID, 0x81, out ElementType );
+				WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, tempElementID, (int)NotateTrait.Type, out ElementType );
 				this.CreateAnElementEC ( (int)ElementType, this.Parent, tempElementID );	// Create an element, add to list
 
 				// Get next

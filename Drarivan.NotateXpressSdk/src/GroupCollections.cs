@@ -101,7 +101,7 @@ public class GroupCollection : System.Collections.CollectionBase, IDisposable
                 }
                 return AllowUserGroupingValue;
             }
-            ErrorHandler.HandleNotateError(3100);
+            ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
             return false;
         }
 
@@ -117,7 +117,7 @@ public class GroupCollection : System.Collections.CollectionBase, IDisposable
             }
             else
             {
-                ErrorHandler.HandleNotateError(3100);
+                ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
             }
         }
     }
@@ -623,7 +623,7 @@ public class GroupElementCollection : System.Collections.CollectionBase, IDispos
                 }
                 return BoundingRectangle;
             }
-            ErrorHandler.HandleNotateError(3100);
+            ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
             return BoundingRectangle;
         }
         set
@@ -639,7 +639,7 @@ public class GroupElementCollection : System.Collections.CollectionBase, IDispos
             }
             else
             {
-                ErrorHandler.HandleNotateError(3100);
+                ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
             }
         }
     }
@@ -663,7 +663,7 @@ public class GroupElementCollection : System.Collections.CollectionBase, IDispos
                 }
                 return GroupSelectedValue;
             }
-            ErrorHandler.HandleNotateError(3100);
+            ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
             return GroupSelectedValue;
         }
         set
@@ -678,7 +678,7 @@ public class GroupElementCollection : System.Collections.CollectionBase, IDispos
             }
             else
             {
-                ErrorHandler.HandleNotateError(3100);
+                ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
             }
         }
     }
@@ -922,7 +922,7 @@ public class GroupElementCollection : System.Collections.CollectionBase, IDispos
 
         if (element.NotateId == IntPtr.Zero)
         {
-            ErrorHandler.HandleNotateError(3100);
+            ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
         }
 
 

@@ -288,7 +288,7 @@ namespace Drarivan.NotateXpressSdk
 			// set the layer's active attribute
 			iReturn = WorkerImports.WrkrSetLayerAttributeBool(NotateId, 
 				layer.LayerID,
-				513, 
+				Constants.LBF_LAYER_ACTIVE, 
 				layer.Active);
 			if (iReturn != 0)
 				ErrorHandler.HandleNotateError(iReturn);
@@ -296,7 +296,7 @@ namespace Drarivan.NotateXpressSdk
 			// set the layer's visible attribute
 			iReturn = WorkerImports.WrkrSetLayerAttributeBool(NotateId, 
 				layer.LayerID,
-				21,
+				Constants.LBF_LAYER_VISIBLE,
 				layer.Visible);
 			if (iReturn != 0)
 				ErrorHandler.HandleNotateError(iReturn);
@@ -311,7 +311,7 @@ namespace Drarivan.NotateXpressSdk
 			// set layer's description
 			iReturn = WorkerImports.WrkrSetLayerAttributeString(NotateId, 
 				layer.LayerID,
-				772,
+				Constants.LBF_LAYER_DESCRIPTION,
 				layer.Description);
 			if (iReturn != 0)
 				ErrorHandler.HandleNotateError(iReturn);
@@ -319,7 +319,7 @@ namespace Drarivan.NotateXpressSdk
 			// set layer's name
 			iReturn = WorkerImports.WrkrSetLayerAttributeString(NotateId, 
 				layer.LayerID,
-				512,
+				Constants.LBF_LAYER_NAME,
 				layer.Name);
 			if (iReturn != 0)
 				ErrorHandler.HandleNotateError(iReturn);

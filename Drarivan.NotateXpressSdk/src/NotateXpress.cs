@@ -472,7 +472,7 @@ namespace Drarivan.NotateXpressSdk
             Layer AnnEventCurrentLayer = Layers.Selected();
             if (AnnEventCurrentLayer != null)
             {
-                if (Type == 1003)
+                if (Type == (int)AnnotationType.Deleted)
                 {
                     AnnotationDeletedEventArgs e = new AnnotationDeletedEventArgs();
                     e.Layer = null;
@@ -517,7 +517,7 @@ namespace Drarivan.NotateXpressSdk
                 //event which is coming up.  if this section does not execute
                 //the event will be fired for the wrong element, hence the
                 //app will blow up.
-                if (Type == 1001)
+                if (Type == (int)AnnotationType.Created)
                 {
                     Element e = null;
                     AnnEventCurrentLayer = Layers.FindLayerID(Layer);
