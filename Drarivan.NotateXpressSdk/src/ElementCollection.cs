@@ -410,129 +410,129 @@ namespace Drarivan.NotateXpressSdk
 			switch (AnnType)
 			{
 				case (int)ElementType.AnnTextType:   // text
-					TextTool el = new TextTool();
-					el.SetNotateID(this.NotateId);
-					el.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el.SetElementID(Data);
-					el.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el);
+					TextTool textCreated = new TextTool();
+					textCreated.SetNotateID(this.NotateId);
+					textCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					textCreated.SetElementID(Data);
+					textCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(textCreated);
 					break;				
 				
 				case (int)ElementType.AnnRectType:   // rectangle
-					RectangleTool el1 = new RectangleTool();
-					el1.SetNotateID(this.NotateId);
-					el1.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el1.SetElementID(Data);
-					el1.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el1);
+					RectangleTool rectangleCreated = new RectangleTool();
+					rectangleCreated.SetNotateID(this.NotateId);
+					rectangleCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					rectangleCreated.SetElementID(Data);
+					rectangleCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(rectangleCreated);
 					break;						
 
 				case (int)ElementType.AnnEllipseType:	// ellipse
-					EllipseTool el2 = new EllipseTool();
-					el2.SetNotateID(this.NotateId);
-					el2.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el2.SetElementID(Data);
-					el2.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el2);
+					EllipseTool ellipseCreated = new EllipseTool();
+					ellipseCreated.SetNotateID(this.NotateId);
+					ellipseCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					ellipseCreated.SetElementID(Data);
+					ellipseCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(ellipseCreated);
 					break;
 
 				case (int)ElementType.AnnPolygonType:	// polygon
-					PolygonTool el3 = new PolygonTool();
-					el3.SetNotateID(this.NotateId);
-					el3.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el3.SetElementID(Data);
-					el3.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el3);
+					PolygonTool polygonCreated = new PolygonTool();
+					polygonCreated.SetNotateID(this.NotateId);
+					polygonCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					polygonCreated.SetElementID(Data);
+					polygonCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(polygonCreated);
 					break;
 
 				case (int)ElementType.AnnPolylineType:	// polyline
-					PolyLineTool el4 = new PolyLineTool();
-					el4.SetNotateID(this.NotateId);
-					el4.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el4.SetElementID(Data);
-					el4.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el4);
+					PolyLineTool polylineCreated = new PolyLineTool();
+					polylineCreated.SetNotateID(this.NotateId);
+					polylineCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					polylineCreated.SetElementID(Data);
+					polylineCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(polylineCreated);
 					break;
 
 				case (int)ElementType.AnnLineType:	// line
-					LineTool el5 = new LineTool();
-					el5.SetNotateID(this.NotateId);
-					el5.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el5.SetElementID(Data);
-					el5.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el5);
+					LineTool lineCreated = new LineTool();
+					lineCreated.SetNotateID(this.NotateId);
+					lineCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					lineCreated.SetElementID(Data);
+					lineCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(lineCreated);
 					break;
 				
 				case (int)ElementType.AnnFreehandType:   // freehand
-					FreeHandTool el6 = new FreeHandTool();
-					el6.SetNotateID(this.NotateId);
-					el6.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el6.SetElementID(Data);
-					el6.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el6);
+					FreeHandTool freehandCreated = new FreeHandTool();
+					freehandCreated.SetNotateID(this.NotateId);
+					freehandCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					freehandCreated.SetElementID(Data);
+					freehandCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(freehandCreated);
 					break;						
 
 				case (int)ElementType.AnnStampType:	// stamp
-					StampTool el7 = new StampTool();
-					el7.SetNotateID(this.NotateId);
-					el7.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el7.SetElementID(Data);
-					el7.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el7);
+					StampTool stampCreated = new StampTool();
+					stampCreated.SetNotateID(this.NotateId);
+					stampCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					stampCreated.SetElementID(Data);
+					stampCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(stampCreated);
 					break;
 			
 				case (int)ElementType.AnnImageType:	// image
-					ImageTool el8 = new ImageTool();
-					el8.SetNotateID(this.NotateId);
-					el8.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el8.SetElementID(Data);
-					el8.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el8);
+					ImageTool imageCreated = new ImageTool();
+					imageCreated.SetNotateID(this.NotateId);
+					imageCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					imageCreated.SetElementID(Data);
+					imageCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(imageCreated);
 					break;
 
 				case (int)ElementType.AnnButtonType:	// Linked Object (OLE) or Button
-					ButtonTool el9 = new ButtonTool();
-					el9.SetNotateID(this.NotateId);
-					el9.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el9.SetElementID(Data);
-					el9.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el9);
+					ButtonTool buttonCreated = new ButtonTool();
+					buttonCreated.SetNotateID(this.NotateId);
+					buttonCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					buttonCreated.SetElementID(Data);
+					buttonCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(buttonCreated);
 					break;
 
 				case (int)ElementType.AnnRulerType:	// Ruler
-					RulerTool el10 = new RulerTool();
-					el10.SetNotateID(this.NotateId);
-					el10.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el10.SetElementID(Data);
-					el10.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el10);
+					RulerTool rulerCreated = new RulerTool();
+					rulerCreated.SetNotateID(this.NotateId);
+					rulerCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					rulerCreated.SetElementID(Data);
+					rulerCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(rulerCreated);
 					break;				
 
 				case (int)ElementType.AnnProtractorType:	// Protractor
-					ProtractorTool el13 = new ProtractorTool();
-					el13.SetNotateID(this.NotateId);
-					el13.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el13.SetElementID(Data);
-					el13.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el13);
+					ProtractorTool protractorCreated = new ProtractorTool();
+					protractorCreated.SetNotateID(this.NotateId);
+					protractorCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					protractorCreated.SetElementID(Data);
+					protractorCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(protractorCreated);
 					break;
 
 				case (int)ElementType.AnnHighlightType:	// BlockHighlight
-					BlockHighlightTool el11 = new BlockHighlightTool();
-					el11.SetNotateID(this.NotateId);
-					el11.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el11.SetElementID(Data);
-					el11.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el11);
+					BlockHighlightTool blockHighlightCreated = new BlockHighlightTool();
+					blockHighlightCreated.SetNotateID(this.NotateId);
+					blockHighlightCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					blockHighlightCreated.SetElementID(Data);
+					blockHighlightCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(blockHighlightCreated);
 					break;
 
 				case (int)ElementType.AnnNoteType:  // Note
-					NoteTool el12 = new NoteTool();
-					el12.SetNotateID(this.NotateId);
-					el12.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el12.SetElementID(Data);
-					el12.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el12);
+					NoteTool noteCreated = new NoteTool();
+					noteCreated.SetNotateID(this.NotateId);
+					noteCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					noteCreated.SetElementID(Data);
+					noteCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(noteCreated);
 					break;
 
 				default:	// Shouldn't happen
