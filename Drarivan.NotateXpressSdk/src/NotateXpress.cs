@@ -212,7 +212,7 @@ namespace Drarivan.NotateXpressSdk
                 ptrMappingOutputEventProc = new WorkerImports.MappingOutputEventProc(this.OnMappingOutput);
                 ptrToolbarCloseEventProc = new WorkerImports.ToolbarCloseEventProc(this.OnToolbarClose);
                 ptrToolbarOpenEventProc = new WorkerImports.ToolbarOpenEventProc(this.OnToolbarOpen);
-                ptrAnnotationsChangedEventProc = new WorkerImports.AnnotationsChangedEventProc(this.OnAnnotationsChnaged);
+                ptrAnnotationsChangedEventProc = new WorkerImports.AnnotationsChangedEventProc(this.OnAnnotationsChanged);
 
                 WorkerImports.WrkrSetRunmodeEvent(NotateId, (int)EventTypeSetup.RunmodeEvent, ptrRunmodeEventProc, USELESS_PARAM);
                 WorkerImports.WrkrSetGetLayerPasswordEvent(NotateId, (int)EventTypeSetup.GetLayerPasswordEvent, ptrGetLayerPasswordEventProc, USELESS_PARAM);
@@ -364,10 +364,10 @@ namespace Drarivan.NotateXpressSdk
             int Parm4
             )
         {
-            bool REMOVED;
+            bool eventsRefused;
             EventType edtEventType = (EventType)Type;
-            WorkerImports.WrkrGetIsRefuseEvents(NotateId, out REMOVED);
-            if (REMOVED == false && connected == true)
+            WorkerImports.WrkrGetIsRefuseEvents(NotateId, out eventsRefused);
+            if (eventsRefused == false && connected == true)
             {
                 switch (edtEventType)
                 {
@@ -524,19 +524,18 @@ namespace Drarivan.NotateXpressSdk
                     e = AnnEventCurrentLayer.Elements.FindElementID(SequenceNumber);
                     if (e == null)
                     {
-                        long Temp;
+                        long AddElementType;
                         int ReturnError = WorkerImports.WrkrGetObjectAttributeLong(
                          NotateId,
                          Layer,
                          SequenceNumber,
                           (int)NotateTrait.Type,
-                         out Temp
+                         out AddElementType
                          );
                         if (ReturnError != 0)
                         {
                             ErrorHandler.HandleNotateError(ReturnError);
                         }
-                        long AddElementType = Temp;
 
 
                         CreateAnElement((int)AddElementType, AnnEventCurrentLayer, SequenceNumber);
@@ -549,7 +548,7 @@ namespace Drarivan.NotateXpressSdk
 
 
 
-            if (REMOVED == false && connected == true)
+            if (eventsRefused == false && connected == true)
             {
                 switch ((AnnotationType)Type)
                 {
@@ -722,9 +721,9 @@ namespace Drarivan.NotateXpressSdk
             int LayerHandle
             )
         {
-            bool REMOVED;
-            WorkerImports.WrkrGetIsRefuseEvents(NotateId, out REMOVED);
-            if (REMOVED == false && CurrentLayerChange != null)
+            bool eventsRefused;
+            WorkerImports.WrkrGetIsRefuseEvents(NotateId, out eventsRefused);
+            if (eventsRefused == false && CurrentLayerChange != null)
             {
                 CurrentLayerChangeEventArgs e = new CurrentLayerChangeEventArgs();
                 e.Layer = Layers.FindLayerID(LayerHandle);
@@ -939,7 +938,7 @@ namespace Drarivan.NotateXpressSdk
             }
         }
 
-        private void OnAnnotationsChnaged(
+        private void OnAnnotationsChanged(
             IntPtr instance
             )
         {
