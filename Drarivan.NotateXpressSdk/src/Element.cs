@@ -494,7 +494,7 @@ namespace Drarivan.NotateXpressSdk
 						ErrorHandler.HandleNotateError(Result);
 					}
 					eGroupId=lclGID;
-					if(eGroupId!=(int)NotateXpressResult.Success)
+					if(eGroupId!=0)
 					{
 						IsMember=true;
 					}
@@ -526,7 +526,7 @@ namespace Drarivan.NotateXpressSdk
 					
 					eGroupId=lclGID;
 					int count;
-					if(eGroupId!=(int)NotateXpressResult.Success)
+					if(eGroupId!=0)
 					{
 						for(count=0;count<Parent.Parent.Groups.Count;count++)
 						{
