@@ -191,13 +191,13 @@ public class GroupCollection : System.Collections.CollectionBase, IDisposable
     {
         Group group;
         int NewID;
-        int GetGroupID;
+        int GetGroupIdRes;
 
         InnerList.Clear();
-        GetGroupID = WorkerImports.WrkrGrpGetFirstGroupID(NotateId, LayerId, out NewID);
-        if (GetGroupID != 0)
+        GetGroupIdRes = WorkerImports.WrkrGrpGetFirstGroupID(NotateId, LayerId, out NewID);
+        if (GetGroupIdRes != 0)
         {
-            ErrorHandler.HandleNotateError(GetGroupID);
+            ErrorHandler.HandleNotateError(GetGroupIdRes);
         }
         while (NewID != 0)
         {
@@ -209,10 +209,10 @@ public class GroupCollection : System.Collections.CollectionBase, IDisposable
             AddInternal(group);
             group.GroupElements.Reload(ParentLayer);
 
-            GetGroupID = WorkerImports.WrkrGrpGetNextGroupID(NotateId, LayerId, out NewID);
-            if (GetGroupID != 0)
+            GetGroupIdRes = WorkerImports.WrkrGrpGetNextGroupID(NotateId, LayerId, out NewID);
+            if (GetGroupIdRes != 0)
             {
-                ErrorHandler.HandleNotateError(GetGroupID);
+                ErrorHandler.HandleNotateError(GetGroupIdRes);
             }
         }
     }
