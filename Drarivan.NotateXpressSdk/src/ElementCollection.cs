@@ -104,7 +104,7 @@ namespace Drarivan.NotateXpressSdk
 						ErrorHandler.HandleNotateError(returnValue);
 				}
 				else
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				return Sel;
 			}
 		}
@@ -123,7 +123,7 @@ namespace Drarivan.NotateXpressSdk
 						ErrorHandler.HandleNotateError(returnValue);
 				}
 				else
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				return Avail;
 			}
 		}
@@ -144,7 +144,7 @@ namespace Drarivan.NotateXpressSdk
 				return ( this.FindElementID(element) );
 			}
 
-			ErrorHandler.HandleNotateError(3100);
+			ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 			return (null);
 		}
 
@@ -161,7 +161,7 @@ namespace Drarivan.NotateXpressSdk
 				return( this.FindElementID( element ) );	
 			}
 
-			ErrorHandler.HandleNotateError(3100);
+			ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 			return (null);
 		}
 
@@ -174,7 +174,7 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError (i);
 			}
 			else
-				ErrorHandler.HandleNotateError(3100);	
+				ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);	
 		}
 
 
@@ -188,7 +188,7 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError (i);
 			}
 			else
-				ErrorHandler.HandleNotateError(3100);
+				ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 		}
 
 		public void Copy()
@@ -201,7 +201,7 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError (i);
 			}
 			else
-				ErrorHandler.HandleNotateError(3100);
+				ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 		}
 
 
@@ -215,7 +215,7 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError (i);
 			}
 			else
-				ErrorHandler.HandleNotateError(3100);
+				ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 		}
 
 		public void BringToFront()
@@ -228,7 +228,7 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError (i);
 			}
 			else
-				ErrorHandler.HandleNotateError(3100);
+				ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 		}
 
 		public void SendToBack()
@@ -241,7 +241,7 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError (i);
 			}
 			else
-				ErrorHandler.HandleNotateError(3100);
+				ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 		}
 
 		public void Reverse()
@@ -254,7 +254,7 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError (i);
 			}
 			else
-				ErrorHandler.HandleNotateError(3100);
+				ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 		}
 
 		public void SelectAll(bool selection)
@@ -267,7 +267,7 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError (i);
 			}
 			else
-				ErrorHandler.HandleNotateError(3100);
+				ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 		}
 		#endregion
 
@@ -278,83 +278,83 @@ namespace Drarivan.NotateXpressSdk
 			int lclType;
 
 			if ( element is RectangleTool )
-				lclType = 4098;
+				lclType = (int)ElementType.AnnRectType;
 			else if ( element is FreeHandTool )
-				lclType = 4103;
+				lclType = (int)ElementType.AnnFreehandType;
 			else if ( element is LineTool )
-				lclType = 4102;
+				lclType = (int)ElementType.AnnLineType;
 			else if ( element is PolyLineTool )
-				lclType = 4101;
+				lclType = (int)ElementType.AnnPolylineType;
 			else if ( element is PolygonTool )
-				lclType = 4100;
+				lclType = (int)ElementType.AnnPolygonType;
 			else if ( element is EllipseTool )
-				lclType = 4099;
+				lclType = (int)ElementType.AnnEllipseType;
 			else if ( element is StampTool )
-				lclType = 4104;
+				lclType = (int)ElementType.AnnStampType;
 			else if ( element is TextTool )
-				lclType = 4097;
+				lclType = (int)ElementType.AnnTextType;
 			else if ( element is ImageTool )
-				lclType = 4105;
+				lclType = (int)ElementType.AnnImageType;
 			else if ( element is ButtonTool )
-				lclType = 4106;
+				lclType = (int)ElementType.AnnButtonType;
 			else if ( element is RulerTool )
-				lclType = 4107;
+				lclType = (int)ElementType.AnnRulerType;
 			else if ( element is ProtractorTool )
-				lclType = 4110;
+				lclType = (int)ElementType.AnnProtractorType;
 			else if ( element is BlockHighlightTool )
-				lclType = 4108;
+				lclType = (int)ElementType.AnnHighlightType;
 			else if ( element is NoteTool )
-				lclType = 4109;
+				lclType = (int)ElementType.AnnNoteType;
 			else
-				lclType = 4106;
+				lclType = (int)ElementType.AnnButtonType;
 
 			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( this.NotateId, element.ElementId, 0x80, (ulong)lclType );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);
 
-			Rectangle imageBounds = (Rectangle) element.BoundingRectangle;
+			Rectangle imageBounds = element.BoundingRectangle;
 			// Set the bounding rect
 			returnValue = WorkerImports.WrkrElementSetBoundingRect( this.NotateId, element.ElementId, imageBounds.Left, imageBounds.Top, imageBounds.Right, imageBounds.Bottom );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x13, element.Locked );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, (int)NotateXpressAttribId.Locked, element.Locked );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x15, element.Visible );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, (int)NotateXpressAttribId.Visible, element.Visible );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x18, element.ShowHandles );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, (int)NotateXpressAttribId.ShowHandles, element.ShowHandles );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x19, element.Moveable );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, (int)NotateXpressAttribId.Moveable, element.Moveable );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x1D, element.Selected );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, (int)NotateXpressAttribId.Selected, element.Selected );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x21, element.Sizeable );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, (int)NotateXpressAttribId.Resizeable, element.Sizeable );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, 0x880, element.Fixed );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeBool( this.NotateId, element.ElementId, (int)NotateXpressAttribId.Fixed, element.Fixed );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( this.NotateId, element.ElementId, 0x500, (ulong)element.UserLong );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( this.NotateId, element.ElementId, (int)NotateXpressAttribId.UserLong, (ulong)element.UserLong );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 			
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeString( this.NotateId, element.ElementId, 0x501, element.UserString );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeString( this.NotateId, element.ElementId, (int)NotateXpressAttribId.UserString, element.UserString );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);					
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeString( this.NotateId, element.ElementId, 0x883, element.ToolTipText );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeString( this.NotateId, element.ElementId, (int)NotateXpressAttribId.ToolTipText, element.ToolTipText );
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);			
 
@@ -409,130 +409,130 @@ namespace Drarivan.NotateXpressSdk
 		{
 			switch (AnnType)
 			{
-				case 4097:   // text
-					TextTool el = new TextTool();
-					el.SetNotateID(this.NotateId);
-					el.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el.SetElementID(Data);
-					el.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el);
+				case (int)ElementType.AnnTextType:   // text
+					TextTool textCreated = new TextTool();
+					textCreated.SetNotateID(this.NotateId);
+					textCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					textCreated.SetElementID(Data);
+					textCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(textCreated);
 					break;				
 				
-				case 4098:   // rectangle
-					RectangleTool el1 = new RectangleTool();
-					el1.SetNotateID(this.NotateId);
-					el1.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el1.SetElementID(Data);
-					el1.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el1);
+				case (int)ElementType.AnnRectType:   // rectangle
+					RectangleTool rectangleCreated = new RectangleTool();
+					rectangleCreated.SetNotateID(this.NotateId);
+					rectangleCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					rectangleCreated.SetElementID(Data);
+					rectangleCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(rectangleCreated);
 					break;						
 
-				case 4099:	// ellipse
-					EllipseTool el2 = new EllipseTool();
-					el2.SetNotateID(this.NotateId);
-					el2.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el2.SetElementID(Data);
-					el2.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el2);
+				case (int)ElementType.AnnEllipseType:	// ellipse
+					EllipseTool ellipseCreated = new EllipseTool();
+					ellipseCreated.SetNotateID(this.NotateId);
+					ellipseCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					ellipseCreated.SetElementID(Data);
+					ellipseCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(ellipseCreated);
 					break;
 
-				case 4100:	// polygon
-					PolygonTool el3 = new PolygonTool();
-					el3.SetNotateID(this.NotateId);
-					el3.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el3.SetElementID(Data);
-					el3.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el3);
+				case (int)ElementType.AnnPolygonType:	// polygon
+					PolygonTool polygonCreated = new PolygonTool();
+					polygonCreated.SetNotateID(this.NotateId);
+					polygonCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					polygonCreated.SetElementID(Data);
+					polygonCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(polygonCreated);
 					break;
 
-				case 4101:	// polyline
-					PolyLineTool el4 = new PolyLineTool();
-					el4.SetNotateID(this.NotateId);
-					el4.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el4.SetElementID(Data);
-					el4.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el4);
+				case (int)ElementType.AnnPolylineType:	// polyline
+					PolyLineTool polylineCreated = new PolyLineTool();
+					polylineCreated.SetNotateID(this.NotateId);
+					polylineCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					polylineCreated.SetElementID(Data);
+					polylineCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(polylineCreated);
 					break;
 
-				case 4102:	// line
-					LineTool el5 = new LineTool();
-					el5.SetNotateID(this.NotateId);
-					el5.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el5.SetElementID(Data);
-					el5.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el5);
+				case (int)ElementType.AnnLineType:	// line
+					LineTool lineCreated = new LineTool();
+					lineCreated.SetNotateID(this.NotateId);
+					lineCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					lineCreated.SetElementID(Data);
+					lineCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(lineCreated);
 					break;
 				
-				case 4103:   // freehand
-					FreeHandTool el6 = new FreeHandTool();
-					el6.SetNotateID(this.NotateId);
-					el6.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el6.SetElementID(Data);
-					el6.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el6);
+				case (int)ElementType.AnnFreehandType:   // freehand
+					FreeHandTool freehandCreated = new FreeHandTool();
+					freehandCreated.SetNotateID(this.NotateId);
+					freehandCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					freehandCreated.SetElementID(Data);
+					freehandCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(freehandCreated);
 					break;						
 
-				case 4104:	// stamp
-					StampTool el7 = new StampTool();
-					el7.SetNotateID(this.NotateId);
-					el7.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el7.SetElementID(Data);
-					el7.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el7);
+				case (int)ElementType.AnnStampType:	// stamp
+					StampTool stampCreated = new StampTool();
+					stampCreated.SetNotateID(this.NotateId);
+					stampCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					stampCreated.SetElementID(Data);
+					stampCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(stampCreated);
 					break;
 			
-				case 4105:	// image
-					ImageTool el8 = new ImageTool();
-					el8.SetNotateID(this.NotateId);
-					el8.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el8.SetElementID(Data);
-					el8.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el8);
+				case (int)ElementType.AnnImageType:	// image
+					ImageTool imageCreated = new ImageTool();
+					imageCreated.SetNotateID(this.NotateId);
+					imageCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					imageCreated.SetElementID(Data);
+					imageCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(imageCreated);
 					break;
 
-				case 4106:	// Linked Object (OLE) or Button
-					ButtonTool el9 = new ButtonTool();
-					el9.SetNotateID(this.NotateId);
-					el9.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el9.SetElementID(Data);
-					el9.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el9);
+				case (int)ElementType.AnnButtonType:	// Linked Object (OLE) or Button
+					ButtonTool buttonCreated = new ButtonTool();
+					buttonCreated.SetNotateID(this.NotateId);
+					buttonCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					buttonCreated.SetElementID(Data);
+					buttonCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(buttonCreated);
 					break;
 
-				case 4107:	// Ruler
-					RulerTool el10 = new RulerTool();
-					el10.SetNotateID(this.NotateId);
-					el10.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el10.SetElementID(Data);
-					el10.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el10);
+				case (int)ElementType.AnnRulerType:	// Ruler
+					RulerTool rulerCreated = new RulerTool();
+					rulerCreated.SetNotateID(this.NotateId);
+					rulerCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					rulerCreated.SetElementID(Data);
+					rulerCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(rulerCreated);
 					break;				
 
-				case 4110:	// Protractor
-					ProtractorTool el13 = new ProtractorTool();
-					el13.SetNotateID(this.NotateId);
-					el13.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el13.SetElementID(Data);
-					el13.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el13);
+				case (int)ElementType.AnnProtractorType:	// Protractor
+					ProtractorTool protractorCreated = new ProtractorTool();
+					protractorCreated.SetNotateID(this.NotateId);
+					protractorCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					protractorCreated.SetElementID(Data);
+					protractorCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(protractorCreated);
 					break;
 
-				case 4108:	// BlockHighlight
-					BlockHighlightTool el11 = new BlockHighlightTool();
-					el11.SetNotateID(this.NotateId);
-					el11.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el11.SetElementID(Data);
-					el11.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el11);
+				case (int)ElementType.AnnHighlightType:	// BlockHighlight
+					BlockHighlightTool blockHighlightCreated = new BlockHighlightTool();
+					blockHighlightCreated.SetNotateID(this.NotateId);
+					blockHighlightCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					blockHighlightCreated.SetElementID(Data);
+					blockHighlightCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(blockHighlightCreated);
 					break;
 
-				case 4109:  // Note
-					NoteTool el12 = new NoteTool();
-					el12.SetNotateID(this.NotateId);
-					el12.SetLayerID(AnnEventCurrentLayer.LayerID);
-					el12.SetElementID(Data);
-					el12.SetParent(AnnEventCurrentLayer.Elements);
-					AnnEventCurrentLayer.Elements.AddInternal(el12);
+				case (int)ElementType.AnnNoteType:  // Note
+					NoteTool noteCreated = new NoteTool();
+					noteCreated.SetNotateID(this.NotateId);
+					noteCreated.SetLayerID(AnnEventCurrentLayer.LayerID);
+					noteCreated.SetElementID(Data);
+					noteCreated.SetParent(AnnEventCurrentLayer.Elements);
+					AnnEventCurrentLayer.Elements.AddInternal(noteCreated);
 					break;
 
 				default:	// Shouldn't happen
@@ -554,7 +554,7 @@ namespace Drarivan.NotateXpressSdk
 			{
 				long ElementType;
 
-				WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, tempElementID, 0x81, out ElementType );
+				WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, tempElementID, (int)NotateTrait.Type, out ElementType );
 				this.CreateAnElementEC ( (int)ElementType, this.Parent, tempElementID );	// Create an element, add to list
 
 				// Get next

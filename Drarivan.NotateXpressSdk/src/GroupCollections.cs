@@ -101,7 +101,7 @@ public class GroupCollection : System.Collections.CollectionBase, IDisposable
                 }
                 return AllowUserGroupingValue;
             }
-            ErrorHandler.HandleNotateError(3100);
+            ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
             return false;
         }
 
@@ -117,7 +117,7 @@ public class GroupCollection : System.Collections.CollectionBase, IDisposable
             }
             else
             {
-                ErrorHandler.HandleNotateError(3100);
+                ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
             }
         }
     }
@@ -191,13 +191,13 @@ public class GroupCollection : System.Collections.CollectionBase, IDisposable
     {
         Group group;
         int NewID;
-        int GetGroupID;
+        int GetGroupIdRes;
 
         InnerList.Clear();
-        GetGroupID = WorkerImports.WrkrGrpGetFirstGroupID(NotateId, LayerId, out NewID);
-        if (GetGroupID != 0)
+        GetGroupIdRes = WorkerImports.WrkrGrpGetFirstGroupID(NotateId, LayerId, out NewID);
+        if (GetGroupIdRes != 0)
         {
-            ErrorHandler.HandleNotateError(GetGroupID);
+            ErrorHandler.HandleNotateError(GetGroupIdRes);
         }
         while (NewID != 0)
         {
@@ -209,10 +209,10 @@ public class GroupCollection : System.Collections.CollectionBase, IDisposable
             AddInternal(group);
             group.GroupElements.Reload(ParentLayer);
 
-            GetGroupID = WorkerImports.WrkrGrpGetNextGroupID(NotateId, LayerId, out NewID);
-            if (GetGroupID != 0)
+            GetGroupIdRes = WorkerImports.WrkrGrpGetNextGroupID(NotateId, LayerId, out NewID);
+            if (GetGroupIdRes != 0)
             {
-                ErrorHandler.HandleNotateError(GetGroupID);
+                ErrorHandler.HandleNotateError(GetGroupIdRes);
             }
         }
     }
@@ -415,7 +415,7 @@ public class GroupCollection : System.Collections.CollectionBase, IDisposable
         var LoopCount = Count;
         for (i = 0; i < LoopCount; i++)
         {
-            if (((Group)this[i]) == group) break;
+            if (this[i] == group) break;
         }
         if (i < LoopCount)
         {
@@ -435,7 +435,7 @@ public class GroupCollection : System.Collections.CollectionBase, IDisposable
         var LoopCount = Count;
         for (i = 0; i < LoopCount; i++)
         {
-            if (((Group)this[i]) == group)
+            if (this[i] == group)
             {
                 return true;
             }
@@ -623,7 +623,7 @@ public class GroupElementCollection : System.Collections.CollectionBase, IDispos
                 }
                 return BoundingRectangle;
             }
-            ErrorHandler.HandleNotateError(3100);
+            ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
             return BoundingRectangle;
         }
         set
@@ -639,7 +639,7 @@ public class GroupElementCollection : System.Collections.CollectionBase, IDispos
             }
             else
             {
-                ErrorHandler.HandleNotateError(3100);
+                ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
             }
         }
     }
@@ -663,7 +663,7 @@ public class GroupElementCollection : System.Collections.CollectionBase, IDispos
                 }
                 return GroupSelectedValue;
             }
-            ErrorHandler.HandleNotateError(3100);
+            ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
             return GroupSelectedValue;
         }
         set
@@ -678,7 +678,7 @@ public class GroupElementCollection : System.Collections.CollectionBase, IDispos
             }
             else
             {
-                ErrorHandler.HandleNotateError(3100);
+                ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
             }
         }
     }
@@ -922,7 +922,7 @@ public class GroupElementCollection : System.Collections.CollectionBase, IDispos
 
         if (element.NotateId == IntPtr.Zero)
         {
-            ErrorHandler.HandleNotateError(3100);
+            ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
         }
 
 
@@ -1085,7 +1085,7 @@ public class GroupElementCollection : System.Collections.CollectionBase, IDispos
         var LoopCount = Count;
         for (i = 0; i < LoopCount; i++)
         {
-            if (((Element)this[i]) == element) break;
+            if (this[i] == element) break;
         }
         if (i < LoopCount)
         {
@@ -1105,7 +1105,7 @@ public class GroupElementCollection : System.Collections.CollectionBase, IDispos
         var LoopCount = Count;
         for (i = 0; i < LoopCount; i++)
         {
-            if (((Element)this[i]) == element)
+            if (this[i] == element)
             {
                 return true;
             }
