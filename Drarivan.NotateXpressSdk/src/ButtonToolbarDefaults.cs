@@ -44,7 +44,7 @@ namespace Drarivan.NotateXpressSdk
                 }
                 else
                 {
-                    ErrorHandler.HandleNotateError(3100);
+                    ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
                 }
                 return 0;
             }
@@ -69,7 +69,7 @@ namespace Drarivan.NotateXpressSdk
                 }
                 else
                 {
-                    ErrorHandler.HandleNotateError(3100);
+                    ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
                 }
             }
         }
@@ -101,7 +101,7 @@ namespace Drarivan.NotateXpressSdk
                 }
                 else
                 {
-                    ErrorHandler.HandleNotateError(3100);
+                    ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
                 }
                 return "";
             }
@@ -126,7 +126,7 @@ namespace Drarivan.NotateXpressSdk
                 }
                 else
                 {
-                    ErrorHandler.HandleNotateError(3100);
+                    ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
                 }
             }
         }
@@ -162,7 +162,7 @@ namespace Drarivan.NotateXpressSdk
                 }
                 else
                 {
-                    ErrorHandler.HandleNotateError(3100);
+                    ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
                 }
                 return tmpLogFont;
             }
@@ -195,7 +195,7 @@ namespace Drarivan.NotateXpressSdk
                 }
                 else
                 {
-                    ErrorHandler.HandleNotateError(3100);
+                    ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
                 }
             }
         }
@@ -230,7 +230,7 @@ namespace Drarivan.NotateXpressSdk
                 }
                 else
                 {
-                    ErrorHandler.HandleNotateError(3100);
+                    ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
                 }
                 return dColor;
             }
@@ -255,7 +255,7 @@ namespace Drarivan.NotateXpressSdk
                 }
                 else
                 {
-                    ErrorHandler.HandleNotateError(3100);
+                    ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
                 }
             }
         }
@@ -290,7 +290,7 @@ namespace Drarivan.NotateXpressSdk
                 }
                 else
                 {
-                    ErrorHandler.HandleNotateError(3100);
+                    ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
                 }
                 return dColor;
             }
@@ -315,7 +315,7 @@ namespace Drarivan.NotateXpressSdk
                 }
                 else
                 {
-                    ErrorHandler.HandleNotateError(3100);
+                    ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
                 }
             }
         }
@@ -350,7 +350,7 @@ namespace Drarivan.NotateXpressSdk
                 }
                 else
                 {
-                    ErrorHandler.HandleNotateError(3100);
+                    ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
                 }
                 return dColor;
             }
@@ -375,7 +375,7 @@ namespace Drarivan.NotateXpressSdk
                 }
                 else
                 {
-                    ErrorHandler.HandleNotateError(3100);
+                    ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
                 }
             }
         }
@@ -410,7 +410,7 @@ namespace Drarivan.NotateXpressSdk
                 }
                 else
                 {
-                    ErrorHandler.HandleNotateError(3100);
+                    ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
                 }
                 return dColor;
             }
@@ -435,7 +435,7 @@ namespace Drarivan.NotateXpressSdk
                 }
                 else
                 {
-                    ErrorHandler.HandleNotateError(3100);
+                    ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
                 }
             }
         }
@@ -469,7 +469,7 @@ namespace Drarivan.NotateXpressSdk
                 }
                 else
                 {
-                    ErrorHandler.HandleNotateError(3100);
+                    ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
                 }
                 return AutoSize.None;
             }
@@ -494,7 +494,7 @@ namespace Drarivan.NotateXpressSdk
                 }
                 else
                 {
-                    ErrorHandler.HandleNotateError(3100);
+                    ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
                 }
             }
         }

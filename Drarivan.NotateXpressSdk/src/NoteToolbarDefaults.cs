@@ -65,7 +65,7 @@ namespace Drarivan.NotateXpressSdk
 					return lclFont;
 				}
 				else 
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 
 				return lclFont;
 			}
@@ -98,7 +98,7 @@ namespace Drarivan.NotateXpressSdk
 						ErrorHandler.HandleNotateError(iResult);
 				}
 				else
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 			}
 		}
 
@@ -133,7 +133,7 @@ namespace Drarivan.NotateXpressSdk
 					return lclTempColor;
 				}
 				else 
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 
 				return lclTempColor;
 			}
@@ -155,7 +155,7 @@ namespace Drarivan.NotateXpressSdk
 						ErrorHandler.HandleNotateError(iResult);
 				}
 				else
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 			}
 		}
 
@@ -189,7 +189,7 @@ namespace Drarivan.NotateXpressSdk
 					return lclTempColor;
 				}
 				else 
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 
 				return lclTempColor;
 			}
@@ -212,7 +212,7 @@ namespace Drarivan.NotateXpressSdk
 						ErrorHandler.HandleNotateError(iResult);
 				}
 				else
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 			}
 		}
 
@@ -241,7 +241,7 @@ namespace Drarivan.NotateXpressSdk
 					return lclTextJustification;
 					}
 				else 
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 
 				return (TextJustification)TextJustification.Left;
 			}
@@ -264,7 +264,7 @@ namespace Drarivan.NotateXpressSdk
 						ErrorHandler.HandleNotateError(iResult);
 				}
 				else
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 			}
 		}
 
@@ -292,7 +292,7 @@ namespace Drarivan.NotateXpressSdk
 					return lclWangtype;
 				}
 				else 
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 
 				return (WangType)WangType.Normal;
 			}
@@ -314,7 +314,7 @@ namespace Drarivan.NotateXpressSdk
 						ErrorHandler.HandleNotateError(iResult);
 				}
 				else
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 			}
 		}
 
@@ -343,7 +343,7 @@ namespace Drarivan.NotateXpressSdk
 					return lclIsLocked;
 				}
 				else 
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				return false;
 			}
 			
@@ -365,7 +365,7 @@ namespace Drarivan.NotateXpressSdk
 						ErrorHandler.HandleNotateError(iResult);
 				}
 				else
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 			}
 		}
 		#endregion

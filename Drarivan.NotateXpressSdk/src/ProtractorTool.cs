@@ -136,7 +136,7 @@ namespace Drarivan.NotateXpressSdk
             }
             else
             {
-                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(3100);
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(Drarivan.NotateXpressSdk.NotateXpressResult.Error_ObjectNotConnected);
             }
         }
         public string GetAbbreviation(Drarivan.NotateXpressSdk.AngleUnit AngleUnit)
@@ -153,7 +153,7 @@ namespace Drarivan.NotateXpressSdk
             }
                 else
                 {
-                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(3100);
+                Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(Drarivan.NotateXpressSdk.NotateXpressResult.Error_ObjectNotConnected);
             }
             return abbreviation;
         }

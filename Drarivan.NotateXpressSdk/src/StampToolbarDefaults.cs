@@ -39,7 +39,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return 0;
 				}
 
@@ -61,7 +61,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				}
 
 			}
@@ -91,7 +91,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return TextOrientation.Degree0;
 				}
 			}
@@ -112,7 +112,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				}
 			}
 		}
@@ -141,7 +141,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return "";
 				}
 			}
@@ -162,7 +162,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				}
 			}
 		}
@@ -195,7 +195,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return clonedFont;
 				}
 			}
@@ -225,7 +225,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				}
 			}
 		
@@ -255,7 +255,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return false;
 				}
 
@@ -277,7 +277,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				}
 
 			}
@@ -310,7 +310,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return tempColor;
 				}
 			}
@@ -331,7 +331,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				}
 
 			}
@@ -364,7 +364,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return tempColor;
 				}		
 			}
@@ -385,7 +385,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				}
 
 			}
@@ -418,7 +418,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return tempColor;
 				}
 
@@ -440,7 +440,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				}
 
 			}
@@ -473,7 +473,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return tempColor;
 				}
 
@@ -495,7 +495,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				}
 
 			}
@@ -527,7 +527,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return 0;
 				}
 			}
@@ -548,7 +548,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				}
 			}
 		}
@@ -579,7 +579,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return 0;
 				}
 			}
@@ -600,7 +600,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				}
 			}
 		}
@@ -631,7 +631,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return AutoSize.None;
 				}
 			}
@@ -652,7 +652,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				}
 			}
 		}

@@ -105,7 +105,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return 0;
 				}
 			}
@@ -122,7 +122,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				}
 			}
 		}
@@ -146,7 +146,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return 0;
 				}
 			}
@@ -163,7 +163,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				}
 			}
 		}
@@ -188,7 +188,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return false;
 				}
 			}
@@ -205,7 +205,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				}
 			}
 		}
@@ -236,7 +236,7 @@ namespace Drarivan.NotateXpressSdk
 						return ToolbarIconSize.Small;
 					return ToolbarIconSize.Medium;
 				} else {
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return ToolbarIconSize.Large;
 				}
 			}
@@ -261,7 +261,7 @@ namespace Drarivan.NotateXpressSdk
 					if (err != 0) 
 						ErrorHandler.HandleNotateError(err);
 				} else {
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 				}
 			}
 		}
@@ -285,7 +285,7 @@ namespace Drarivan.NotateXpressSdk
 				}
 				else
 				{
-					ErrorHandler.HandleNotateError(3100);
+					ErrorHandler.HandleNotateError(NotateXpressResult.Error_ObjectNotConnected);
 					return 0;
 				}
 			}
