@@ -30,11 +30,11 @@ namespace Drarivan.NotateXpressSdk
                     int err;
                     if (LayerBased)
                     {
-                        err = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_PENWIDTH, out data);
+                        err = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_PENWIDTH, out data);
                     }
                     else
                     {
-                        err = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_PENWIDTH, out data);
+                        err = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_PENWIDTH, out data);
                     }
                     if (err != 0)
                     {
@@ -55,11 +55,11 @@ namespace Drarivan.NotateXpressSdk
                     int err;
                     if (LayerBased)
                     {
-                        err = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_PENWIDTH, (ulong)value);
+                        err = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_PENWIDTH, (ulong)value);
                     }
                     else
                     {
-                        err = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_PENWIDTH, (ulong)value);
+                        err = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_PENWIDTH, (ulong)value);
                     }
                     if (err != 0)
                     {
@@ -87,11 +87,11 @@ namespace Drarivan.NotateXpressSdk
                     int err;
                     if (LayerBased)
                     {
-                        err = WorkerImports.WrkrGetToolAttributeString(NotateId, LayerId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_TEXT, ref outData);
+                        err = WorkerImports.WrkrGetToolAttributeString(NotateId, LayerId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_TEXT, ref outData);
                     }
                     else
                     {
-                        err = WorkerImports.WrkrGetToolDefaultAttributeString(NotateId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_TEXT, ref outData);
+                        err = WorkerImports.WrkrGetToolDefaultAttributeString(NotateId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_TEXT, ref outData);
                     }
                     if (err != 0)
                     {
@@ -112,11 +112,11 @@ namespace Drarivan.NotateXpressSdk
                     int err;
                     if (LayerBased)
                     {
-                        err = WorkerImports.WrkrSetToolAttributeString(NotateId, LayerId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_TEXT, value);
+                        err = WorkerImports.WrkrSetToolAttributeString(NotateId, LayerId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_TEXT, value);
                     }
                     else
                     {
-                        err = WorkerImports.WrkrSetToolDefaultAttributeString(NotateId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_TEXT, value);
+                        err = WorkerImports.WrkrSetToolDefaultAttributeString(NotateId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_TEXT, value);
                     }
                     if (err != 0)
                     {
@@ -145,7 +145,7 @@ namespace Drarivan.NotateXpressSdk
                 {
                     if (LayerBased)
                     {
-                        err = WorkerImports.WrkrGetLayerFont(NotateId, LayerId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, out hFont);
+                        err = WorkerImports.WrkrGetLayerFont(NotateId, LayerId, ToolType.ANNOTATION_UNICODE_BUTTON, out hFont);
                     }
                     else
                     {
@@ -178,7 +178,7 @@ namespace Drarivan.NotateXpressSdk
                     if (LayerBased)
                     {
                         IntPtr hFont = value.ToHfont();
-                        err = WorkerImports.WrkrSetLayerFont(NotateId, LayerId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, hFont);
+                        err = WorkerImports.WrkrSetLayerFont(NotateId, LayerId, ToolType.ANNOTATION_UNICODE_BUTTON, hFont);
                         WorkerImports.DeleteObject(hFont);
                     }
                     else
@@ -215,11 +215,11 @@ namespace Drarivan.NotateXpressSdk
                     int err;
                     if (LayerBased)
                     {
-                        err = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BEVEL_LIGHT_COLOR, out data);
+                        err = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BEVEL_LIGHT_COLOR, out data);
                     }
                     else
                     {
-                        err = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BEVEL_LIGHT_COLOR, out data);
+                        err = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BEVEL_LIGHT_COLOR, out data);
                     }
                     dColor = ColorTranslator.FromOle((int)data);
                     if (err != 0)
@@ -241,11 +241,11 @@ namespace Drarivan.NotateXpressSdk
                     int err;
                     if (LayerBased)
                     {
-                        err = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BEVEL_LIGHT_COLOR, (ulong)ColorTranslator.ToWin32(value));
+                        err = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BEVEL_LIGHT_COLOR, (ulong)ColorTranslator.ToWin32(value));
                     }
                     else
                     {
-                        err = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BEVEL_LIGHT_COLOR, (ulong)ColorTranslator.ToWin32(value));
+                        err = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BEVEL_LIGHT_COLOR, (ulong)ColorTranslator.ToWin32(value));
                     }
                     if (err != 0)
                     {
@@ -275,11 +275,11 @@ namespace Drarivan.NotateXpressSdk
                     int err;
                     if (LayerBased)
                     {
-                        err = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_TEXTCOLOR, out data);
+                        err = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_TEXTCOLOR, out data);
                     }
                     else
                     {
-                        err = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_TEXTCOLOR, out data);
+                        err = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_TEXTCOLOR, out data);
                     }
                     dColor = ColorTranslator.FromOle((int)data);
                     if (err != 0)
@@ -301,11 +301,11 @@ namespace Drarivan.NotateXpressSdk
                     int err;
                     if (LayerBased)
                     {
-                        err = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_TEXTCOLOR, (ulong)ColorTranslator.ToWin32(value));
+                        err = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_TEXTCOLOR, (ulong)ColorTranslator.ToWin32(value));
                     }
                     else
                     {
-                        err = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_TEXTCOLOR, (ulong)ColorTranslator.ToWin32(value));
+                        err = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_TEXTCOLOR, (ulong)ColorTranslator.ToWin32(value));
                     }
                     if (err != 0)
                     {
@@ -335,11 +335,11 @@ namespace Drarivan.NotateXpressSdk
                     int err;
                     if (LayerBased)
                     {
-                        err = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BACKCOLOR, out data);
+                        err = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BACKCOLOR, out data);
                     }
                     else
                     {
-                        err = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BACKCOLOR, out data);
+                        err = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BACKCOLOR, out data);
                     }
                     dColor = ColorTranslator.FromOle((int)data);
                     if (err != 0)
@@ -361,11 +361,11 @@ namespace Drarivan.NotateXpressSdk
                     int err;
                     if (LayerBased)
                     {
-                        err = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BACKCOLOR, (ulong)ColorTranslator.ToWin32(value));
+                        err = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BACKCOLOR, (ulong)ColorTranslator.ToWin32(value));
                     }
                     else
                     {
-                        err = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BACKCOLOR, (ulong)ColorTranslator.ToWin32(value));
+                        err = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BACKCOLOR, (ulong)ColorTranslator.ToWin32(value));
                     }
                     if (err != 0)
                     {
@@ -395,11 +395,11 @@ namespace Drarivan.NotateXpressSdk
                     int err;
                     if (LayerBased)
                     {
-                        err = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BEVEL_SHADOW_COLOR, out data);
+                        err = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BEVEL_SHADOW_COLOR, out data);
                     }
                     else
                     {
-                        err = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BEVEL_SHADOW_COLOR, out data);
+                        err = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BEVEL_SHADOW_COLOR, out data);
                     }
                     dColor = ColorTranslator.FromOle((int)data);
                     if (err != 0)
@@ -421,11 +421,11 @@ namespace Drarivan.NotateXpressSdk
                     int err;
                     if (LayerBased)
                     {
-                        err = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BEVEL_SHADOW_COLOR, (ulong)ColorTranslator.ToWin32(value));
+                        err = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BEVEL_SHADOW_COLOR, (ulong)ColorTranslator.ToWin32(value));
                     }
                     else
                     {
-                        err = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BEVEL_SHADOW_COLOR, (ulong)ColorTranslator.ToWin32(value));
+                        err = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_BEVEL_SHADOW_COLOR, (ulong)ColorTranslator.ToWin32(value));
                     }
                     if (err != 0)
                     {
@@ -454,11 +454,11 @@ namespace Drarivan.NotateXpressSdk
                     int err;
                     if (LayerBased)
                     {
-                        err = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_AUTOSIZE, out tmpData);
+                        err = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_AUTOSIZE, out tmpData);
                     }
                     else
                     {
-                        err = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_AUTOSIZE, out tmpData);
+                        err = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_AUTOSIZE, out tmpData);
                     }
                     if (err != 0)
                     {
@@ -480,11 +480,11 @@ namespace Drarivan.NotateXpressSdk
                     int err;
                     if (LayerBased)
                     {
-                        err = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_AUTOSIZE, (ulong)(int)value);
+                        err = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_AUTOSIZE, (ulong)(int)value);
                     }
                     else
                     {
-                        err = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_AUTOSIZE, (ulong)(int)value);
+                        err = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, ToolType.ANNOTATION_UNICODE_BUTTON, (int)AnnotationType.TYPE_UBUTTON_AUTOSIZE, (ulong)(int)value);
                     }
                     if (err != 0)
                     {

@@ -54,47 +54,47 @@ namespace Drarivan.NotateXpressSdk
 		{
 			int XNstat;
 				
-			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)Constants.LBF_IMAGE_PEN_SIZE, (UInt64)this.lclPenWidth);
+			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, Constants.LBF_IMAGE_PEN_SIZE, (UInt64)this.lclPenWidth);
 			if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 			{
 				ErrorHandler.HandleNotateError(XNstat);
 			}
-			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)Constants.LBF_IMAGE_IMAGE, (UInt64)this.lclDibHandle.ToInt64());
+			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, Constants.LBF_IMAGE_IMAGE, (UInt64)this.lclDibHandle.ToInt64());
 			if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 			{
 				ErrorHandler.HandleNotateError(XNstat);
 			}
-			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)Constants.LBF_IMAGE_PEN_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(this.lclPenColor));
+			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, Constants.LBF_IMAGE_PEN_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(this.lclPenColor));
 			if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 			{
 				ErrorHandler.HandleNotateError(XNstat);
 			}
-			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)Constants.LBF_IMAGE_FILL_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(this.lclFillColor));
+			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, Constants.LBF_IMAGE_FILL_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(this.lclFillColor));
 			if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 			{
 				ErrorHandler.HandleNotateError(XNstat);
 			}
-			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)Constants.LBF_TRANSPARENT_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(this.lclTransparentColor));
+			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, Constants.LBF_TRANSPARENT_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(this.lclTransparentColor));
 			if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 			{
 				ErrorHandler.HandleNotateError(XNstat);
 			}
-			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)Constants.LBF_HATCH_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(this.lclHatchColor));
+			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, Constants.LBF_HATCH_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(this.lclHatchColor));
 			if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 			{
 				ErrorHandler.HandleNotateError(XNstat);
 			}
-			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)Constants.LBF_BACK_STYLE, (UInt64)this.lclBackStyle);
+			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, Constants.LBF_BACK_STYLE, (UInt64)this.lclBackStyle);
 			if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 			{
 				ErrorHandler.HandleNotateError(XNstat);
 			}
-			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)Constants.LBF_HATCH_STYLE, (UInt64)this.lclHatchStyle);
+			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, Constants.LBF_HATCH_STYLE, (UInt64)this.lclHatchStyle);
 			if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 			{
 				ErrorHandler.HandleNotateError(XNstat);
 			}
-			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)Constants.LBF_IMAGE_AUTO_SIZE, (UInt64)this.lclAutoSize);
+			XNstat=WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, Constants.LBF_IMAGE_AUTO_SIZE, (UInt64)this.lclAutoSize);
 			if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 			{
 				ErrorHandler.HandleNotateError(XNstat);
@@ -124,7 +124,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					if (NotateId!=IntPtr.Zero)
 					{
-						int XNstat=WorkerImports.WrkrGetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_IMAGE_PEN_SIZE, out this.lclPenWidth);
+						int XNstat=WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_IMAGE_PEN_SIZE, out this.lclPenWidth);
 						if ((int)NotateXpressResult.Success!=XNstat)
 						{
 							ErrorHandler.HandleNotateError(XNstat);
@@ -138,7 +138,7 @@ namespace Drarivan.NotateXpressSdk
 				this.lclPenWidth=value;
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrSetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_IMAGE_PEN_SIZE, value);
+					int XNstat=WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_IMAGE_PEN_SIZE, value);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -157,7 +157,7 @@ namespace Drarivan.NotateXpressSdk
 				Int64 ValReturned=new Int64();
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrGetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_IMAGE_IMAGE, out ValReturned);
+					int XNstat=WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_IMAGE_IMAGE, out ValReturned);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -171,7 +171,7 @@ namespace Drarivan.NotateXpressSdk
 				lclDibHandle=value;
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrSetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_IMAGE_IMAGE, value.ToInt64());
+					int XNstat=WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_IMAGE_IMAGE, value.ToInt64());
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -194,7 +194,7 @@ namespace Drarivan.NotateXpressSdk
 				if (NotateId!=IntPtr.Zero)
 				{
 					Int64 lclColor;
-					int XNstat=WorkerImports.WrkrGetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_IMAGE_PEN_COLOR, out lclColor);
+					int XNstat=WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_IMAGE_PEN_COLOR, out lclColor);
 					lclPenColor=System.Drawing.ColorTranslator.FromOle((int)lclColor);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
@@ -209,7 +209,7 @@ namespace Drarivan.NotateXpressSdk
 				lclPenColor=value;
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrSetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_IMAGE_PEN_COLOR, System.Drawing.ColorTranslator.ToWin32(this.lclPenColor));
+					int XNstat=WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_IMAGE_PEN_COLOR, System.Drawing.ColorTranslator.ToWin32(this.lclPenColor));
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -231,7 +231,7 @@ namespace Drarivan.NotateXpressSdk
 				if (NotateId!=IntPtr.Zero)
 				{
 					Int64 lclColor;
-					int XNstat=WorkerImports.WrkrGetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_IMAGE_FILL_COLOR, out lclColor);
+					int XNstat=WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_IMAGE_FILL_COLOR, out lclColor);
 					lclFillColor=System.Drawing.ColorTranslator.FromOle((int)lclColor);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
@@ -246,7 +246,7 @@ namespace Drarivan.NotateXpressSdk
 				lclFillColor=value;
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrSetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_IMAGE_FILL_COLOR, System.Drawing.ColorTranslator.ToWin32(this.lclFillColor));
+					int XNstat=WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_IMAGE_FILL_COLOR, System.Drawing.ColorTranslator.ToWin32(this.lclFillColor));
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -268,7 +268,7 @@ namespace Drarivan.NotateXpressSdk
 				if (NotateId!=IntPtr.Zero)
 				{
 					Int64 lclColor;
-					int XNstat=WorkerImports.WrkrGetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_TRANSPARENT_COLOR, out lclColor);
+					int XNstat=WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_TRANSPARENT_COLOR, out lclColor);
 					lclTransparentColor=System.Drawing.ColorTranslator.FromOle((int)lclColor);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
@@ -283,7 +283,7 @@ namespace Drarivan.NotateXpressSdk
 				lclTransparentColor=value;
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrSetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_TRANSPARENT_COLOR, System.Drawing.ColorTranslator.ToWin32(this.lclTransparentColor));
+					int XNstat=WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_TRANSPARENT_COLOR, System.Drawing.ColorTranslator.ToWin32(this.lclTransparentColor));
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -305,7 +305,7 @@ namespace Drarivan.NotateXpressSdk
 				if (NotateId!=IntPtr.Zero)
 				{
 					Int64 lclColor;
-					int XNstat=WorkerImports.WrkrGetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_HATCH_COLOR, out lclColor);
+					int XNstat=WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_HATCH_COLOR, out lclColor);
 					lclHatchColor=System.Drawing.ColorTranslator.FromOle((int)lclColor);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
@@ -320,7 +320,7 @@ namespace Drarivan.NotateXpressSdk
 				lclHatchColor=value;
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrSetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_HATCH_COLOR, System.Drawing.ColorTranslator.ToWin32(this.lclHatchColor));
+					int XNstat=WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_HATCH_COLOR, System.Drawing.ColorTranslator.ToWin32(this.lclHatchColor));
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -344,7 +344,7 @@ namespace Drarivan.NotateXpressSdk
 				if (NotateId!=IntPtr.Zero)
 				{
 					ValReturned=(Int32)lclBackStyle;
-					int XNstat=WorkerImports.WrkrGetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_BACK_STYLE, out ValReturned);
+					int XNstat=WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_BACK_STYLE, out ValReturned);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -358,7 +358,7 @@ namespace Drarivan.NotateXpressSdk
 				lclBackStyle=value;
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrSetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_BACK_STYLE, (int)value);
+					int XNstat=WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_BACK_STYLE, (int)value);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -385,7 +385,7 @@ namespace Drarivan.NotateXpressSdk
 				if (NotateId!=IntPtr.Zero)
 				{
 					ValReturned=(Int32)lclHatchStyle;
-					int XNstat=WorkerImports.WrkrGetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_HATCH_STYLE, out ValReturned);
+					int XNstat=WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_HATCH_STYLE, out ValReturned);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -399,7 +399,7 @@ namespace Drarivan.NotateXpressSdk
 				lclHatchStyle=value;
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrSetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_HATCH_STYLE, (int)value);
+					int XNstat=WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_HATCH_STYLE, (int)value);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -424,7 +424,7 @@ namespace Drarivan.NotateXpressSdk
 				if (NotateId!=IntPtr.Zero)
 				{
 					ValReturned=(Int32)lclAutoSize;
-					int XNstat=WorkerImports.WrkrGetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_IMAGE_AUTO_SIZE, out ValReturned);
+					int XNstat=WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_IMAGE_AUTO_SIZE, out ValReturned);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);
@@ -438,7 +438,7 @@ namespace Drarivan.NotateXpressSdk
 				lclAutoSize=value;
 				if (NotateId!=IntPtr.Zero)
 				{
-					int XNstat=WorkerImports.WrkrSetObjectAttributeLong((IntPtr)NotateId, (int)LayerId, (int)ElementId, (int)Constants.LBF_IMAGE_AUTO_SIZE, (int)value);
+					int XNstat=WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_IMAGE_AUTO_SIZE, (int)value);
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
 						ErrorHandler.HandleNotateError(XNstat);

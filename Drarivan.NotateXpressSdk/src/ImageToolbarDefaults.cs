@@ -45,11 +45,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_PEN_SIZE, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_PEN_SIZE, out ValReturned);
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_PEN_SIZE, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_PEN_SIZE, out ValReturned);
 					}
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
@@ -67,11 +67,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_PEN_SIZE, (UInt64)value);
+						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_PEN_SIZE, (UInt64)value);
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_PEN_SIZE, (UInt64)value);
+						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_PEN_SIZE, (UInt64)value);
 					}
 					if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 					{
@@ -103,11 +103,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_IMAGE, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_IMAGE, out ValReturned);
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_IMAGE, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_IMAGE, out ValReturned);
 					}
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
@@ -125,11 +125,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_IMAGE, (UInt64)value.ToInt64());
+						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_IMAGE, (UInt64)value.ToInt64());
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_IMAGE, (UInt64)value.ToInt64());
+						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_IMAGE, (UInt64)value.ToInt64());
 					}
 					if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 					{
@@ -160,11 +160,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_PEN_COLOR, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_PEN_COLOR, out ValReturned);
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_PEN_COLOR, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_PEN_COLOR, out ValReturned);
 					}
 					Value=System.Drawing.ColorTranslator.FromOle((int)ValReturned);
 					if ((int)NotateXpressResult.Success!=XNstat)
@@ -184,11 +184,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_PEN_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(value));
+						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_PEN_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(value));
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_PEN_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(value));
+						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_PEN_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(value));
 					}
 					if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 					{
@@ -219,11 +219,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_FILL_COLOR, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_FILL_COLOR, out ValReturned);
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_FILL_COLOR, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_FILL_COLOR, out ValReturned);
 					}
 					Value=System.Drawing.ColorTranslator.FromOle((int)ValReturned);
 					if ((int)NotateXpressResult.Success!=XNstat)
@@ -243,11 +243,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_FILL_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(value));
+						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_FILL_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(value));
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_FILL_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(value));
+						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_FILL_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(value));
 					}
 					if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 					{
@@ -278,11 +278,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_HATCH_COLOR, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_HATCH_COLOR, out ValReturned);
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_HATCH_COLOR, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_HATCH_COLOR, out ValReturned);
 					}
 					Value=System.Drawing.ColorTranslator.FromOle((int)ValReturned);
 					if ((int)NotateXpressResult.Success!=XNstat)
@@ -302,11 +302,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_HATCH_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(value));
+						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_HATCH_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(value));
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_HATCH_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(value));
+						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_HATCH_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(value));
 					}
 					if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 					{
@@ -340,11 +340,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_BACK_STYLE, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_BACK_STYLE, out ValReturned);
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_BACK_STYLE, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_BACK_STYLE, out ValReturned);
 					}
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
@@ -363,11 +363,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_BACK_STYLE, (UInt64)((Int32)value));
+						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_BACK_STYLE, (UInt64)((Int32)value));
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_BACK_STYLE, (UInt64)((Int32)value));
+						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_BACK_STYLE, (UInt64)((Int32)value));
 					}
 					if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 					{
@@ -400,11 +400,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_HATCH_STYLE, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_HATCH_STYLE, out ValReturned);
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_HATCH_STYLE, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_HATCH_STYLE, out ValReturned);
 					}
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
@@ -423,11 +423,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_HATCH_STYLE, (UInt64)(Int32)value);
+						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_HATCH_STYLE, (UInt64)(Int32)value);
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_HATCH_STYLE, (UInt64)(Int32)value);
+						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_HATCH_STYLE, (UInt64)(Int32)value);
 					}
 					if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 					{
@@ -458,11 +458,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_AUTO_SIZE, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_AUTO_SIZE, out ValReturned);
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_AUTO_SIZE, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_AUTO_SIZE, out ValReturned);
 					}
 					if ((int)NotateXpressResult.Success!=XNstat)
 					{
@@ -481,11 +481,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_AUTO_SIZE, (UInt64)((Int32)value));
+						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_AUTO_SIZE, (UInt64)((Int32)value));
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_IMAGE_AUTO_SIZE, (UInt64)((Int32)value));
+						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_IMAGE_AUTO_SIZE, (UInt64)((Int32)value));
 					}
 					if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 					{
@@ -513,11 +513,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId,(int)LayerId, (int)Constants.FBF_IMAGE_TOOL,(int)Constants.LBF_TRANSPARENT_COLOR, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolAttributeLong(NotateId,LayerId, Constants.FBF_IMAGE_TOOL,Constants.LBF_TRANSPARENT_COLOR, out ValReturned);
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_TRANSPARENT_COLOR, out ValReturned);
+						XNstat=WorkerImports.WrkrGetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_TRANSPARENT_COLOR, out ValReturned);
 					}
 					Value=System.Drawing.ColorTranslator.FromOle((int)ValReturned);
 					if ((int)NotateXpressResult.Success!=XNstat)
@@ -537,11 +537,11 @@ namespace Drarivan.NotateXpressSdk
 					Int32 XNstat;
 					if (LayerBased)
 					{
-						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, (int)LayerId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_TRANSPARENT_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(value));
+						XNstat=WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, Constants.FBF_IMAGE_TOOL, Constants.LBF_TRANSPARENT_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(value));
 					}
 					else
 					{
-						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)Constants.FBF_IMAGE_TOOL, (int)Constants.LBF_TRANSPARENT_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(value));
+						XNstat=WorkerImports.WrkrSetToolDefaultAttribute(NotateId, Constants.FBF_IMAGE_TOOL, Constants.LBF_TRANSPARENT_COLOR, (UInt64)System.Drawing.ColorTranslator.ToWin32(value));
 					}
 					if (NotateXpressResult.Success!=(NotateXpressResult)XNstat)
 					{

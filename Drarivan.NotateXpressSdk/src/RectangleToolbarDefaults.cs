@@ -26,11 +26,11 @@ namespace Drarivan.NotateXpressSdk
 					int iErr;
 					if(LayerBased)
 					{
-						iErr = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrPenWidth, out lValue);
+						iErr = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrPenWidth, out lValue);
 					}
 					else
 					{
-						iErr = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrPenWidth, out lValue);
+						iErr = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrPenWidth, out lValue);
 					}
 					if (iErr != 0)
 					{
@@ -51,11 +51,11 @@ namespace Drarivan.NotateXpressSdk
 					int iErr;
 					if(LayerBased)
 					{
-						iErr = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrPenWidth, (ulong)value);
+						iErr = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrPenWidth, (ulong)value);
 					}
 					else
 					{
-						iErr = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrPenWidth, (ulong)value);
+						iErr = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrPenWidth, (ulong)value);
 					}
 					if(iErr != 0)
 					{
@@ -84,11 +84,11 @@ namespace Drarivan.NotateXpressSdk
 					int iErr;
 					if(LayerBased)
 					{
-						iErr = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrColor, out win32Color);
+						iErr = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrColor, out win32Color);
 					}
 					else
 					{
-						iErr = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrColor, out win32Color);
+						iErr = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrColor, out win32Color);
 					}
 					Color = ColorTranslator.FromOle((int)win32Color);
 					if(iErr != 0)
@@ -110,11 +110,11 @@ namespace Drarivan.NotateXpressSdk
 					int iErr;
 					if(LayerBased)
 					{
-						iErr = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrColor, (ulong)ColorTranslator.ToWin32(value));
+						iErr = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrColor, (ulong)ColorTranslator.ToWin32(value));
 					}
 					else
 					{
-						iErr = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrColor, (ulong)ColorTranslator.ToWin32(value));
+						iErr = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrColor, (ulong)ColorTranslator.ToWin32(value));
 					}
 					if(iErr != 0)
 					{
@@ -143,11 +143,11 @@ namespace Drarivan.NotateXpressSdk
 					int iErr;
 					if(LayerBased)
 					{
-						iErr = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrFillColor, out win32Color);
+						iErr = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrFillColor, out win32Color);
 					}
 					else
 					{
-						iErr = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrFillColor, out win32Color);
+						iErr = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrFillColor, out win32Color);
 					}
 					Color = ColorTranslator.FromOle((int)win32Color);
 					if(iErr != 0)
@@ -169,11 +169,11 @@ namespace Drarivan.NotateXpressSdk
 					int iErr;
 					if(LayerBased)
 					{
-						iErr = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrFillColor, (ulong)ColorTranslator.ToWin32(value));
+						iErr = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrFillColor, (ulong)ColorTranslator.ToWin32(value));
 					}
 					else
 					{
-						iErr = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrFillColor, (ulong)ColorTranslator.ToWin32(value));
+						iErr = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrFillColor, (ulong)ColorTranslator.ToWin32(value));
 					}
 					if(iErr != 0)
 					{
@@ -201,11 +201,11 @@ namespace Drarivan.NotateXpressSdk
 					int iErr;
 					if(LayerBased)
 					{
-						iErr = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrBackStyle, out lTempValue);
+						iErr = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrBackStyle, out lTempValue);
 					}
 					else
 					{
-						iErr = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrBackStyle, out lTempValue);
+						iErr = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrBackStyle, out lTempValue);
 					}
 					if(iErr != 0)
 					{
@@ -227,11 +227,11 @@ namespace Drarivan.NotateXpressSdk
 					int iErr;
 					if(LayerBased)
 					{
-						iErr = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrBackStyle, (ulong)(int)value);
+						iErr = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrBackStyle, (ulong)(int)value);
 					}
 					else
 					{
-						iErr = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrBackStyle, (ulong)(int)value);
+						iErr = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrBackStyle, (ulong)(int)value);
 					}		
 					if(iErr != 0)
 					{
@@ -259,11 +259,11 @@ namespace Drarivan.NotateXpressSdk
 					int iErr;
 					if(LayerBased)
 					{
-						iErr = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrHatchStyle, out lTempValue);
+						iErr = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrHatchStyle, out lTempValue);
 					}
 					else
 					{
-						iErr = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrHatchStyle, out lTempValue);
+						iErr = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrHatchStyle, out lTempValue);
 					}
 					if(iErr != 0)
 					{
@@ -285,11 +285,11 @@ namespace Drarivan.NotateXpressSdk
 					int iErr;
 					if(LayerBased)
 					{
-						iErr = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrHatchStyle, (ulong)(int)value);
+						iErr = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrHatchStyle, (ulong)(int)value);
 					}
 					else
 					{
-						iErr = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrHatchStyle, (ulong)(int)value);
+						iErr = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrHatchStyle, (ulong)(int)value);
 					}	
 					if(iErr != 0)
 					{
@@ -318,11 +318,11 @@ namespace Drarivan.NotateXpressSdk
 					int iErr;
 					if(LayerBased)
 					{
-						iErr = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrHatchColor, out win32Color);
+						iErr = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrHatchColor, out win32Color);
 					}
 					else
 					{
-						iErr = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrHatchColor, out win32Color);
+						iErr = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrHatchColor, out win32Color);
 					}
 					Color = ColorTranslator.FromOle((int)win32Color);
 					if(iErr != 0)
@@ -344,11 +344,11 @@ namespace Drarivan.NotateXpressSdk
 					int iErr;
 					if(LayerBased)
 					{
-						iErr = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrHatchColor, (ulong)ColorTranslator.ToWin32(value));
+						iErr = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrHatchColor, (ulong)ColorTranslator.ToWin32(value));
 					}
 					else
 					{
-						iErr = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrHatchColor, (ulong)ColorTranslator.ToWin32(value));
+						iErr = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrHatchColor, (ulong)ColorTranslator.ToWin32(value));
 					}
 					if(iErr != 0)
 					{
@@ -375,11 +375,11 @@ namespace Drarivan.NotateXpressSdk
 					int iErr;
 					if(LayerBased)
 					{
-						iErr = WorkerImports.WrkrGetToolAttributeBool(NotateId, LayerId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrHighlightFill, out bValue);
+						iErr = WorkerImports.WrkrGetToolAttributeBool(NotateId, LayerId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrHighlightFill, out bValue);
 					}
 					else
 					{
-						iErr = WorkerImports.WrkrGetToolDefaultAttributeBool(NotateId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrHighlightFill, out bValue);
+						iErr = WorkerImports.WrkrGetToolDefaultAttributeBool(NotateId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrHighlightFill, out bValue);
 					}
 					if(iErr != 0)
 					{
@@ -400,11 +400,11 @@ namespace Drarivan.NotateXpressSdk
 					int iErr;
 					if(LayerBased)
 					{
-						iErr = WorkerImports.WrkrSetToolAttributeBool(NotateId, LayerId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrHighlightFill, value);
+						iErr = WorkerImports.WrkrSetToolAttributeBool(NotateId, LayerId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrHighlightFill, value);
 					}
 					else
 					{
-						iErr = WorkerImports.WrkrSetToolDefaultAttributeBool(NotateId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrHighlightFill, value);
+						iErr = WorkerImports.WrkrSetToolDefaultAttributeBool(NotateId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrHighlightFill, value);
 					}	
 					if(iErr != 0)
 					{
@@ -431,11 +431,11 @@ namespace Drarivan.NotateXpressSdk
 					int iErr;
 					if(LayerBased)
 					{
-						iErr = WorkerImports.WrkrGetToolAttributeBool(NotateId, LayerId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrUserDraw, out bValue);
+						iErr = WorkerImports.WrkrGetToolAttributeBool(NotateId, LayerId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrUserDraw, out bValue);
 					}
 					else
 					{
-						iErr = WorkerImports.WrkrGetToolDefaultAttributeBool(NotateId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrUserDraw, out bValue);
+						iErr = WorkerImports.WrkrGetToolDefaultAttributeBool(NotateId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrUserDraw, out bValue);
 					}
 					if(iErr != 0)
 					{
@@ -456,11 +456,11 @@ namespace Drarivan.NotateXpressSdk
 					int iErr;
 					if(LayerBased)
 					{
-						iErr = WorkerImports.WrkrSetToolAttributeBool(NotateId, LayerId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrUserDraw, value);
+						iErr = WorkerImports.WrkrSetToolAttributeBool(NotateId, LayerId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrUserDraw, value);
 					}
 					else
 					{
-						iErr = WorkerImports.WrkrSetToolDefaultAttributeBool(NotateId, (int)WorkerDefines.WRKR_TOOL_RECTANGLE, (int)AttributeConstants.AttrUserDraw, value);
+						iErr = WorkerImports.WrkrSetToolDefaultAttributeBool(NotateId, WorkerDefines.WRKR_TOOL_RECTANGLE, AttributeConstants.AttrUserDraw, value);
 					}
 					if(iErr != 0)
 					{

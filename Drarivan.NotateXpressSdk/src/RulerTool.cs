@@ -45,7 +45,7 @@ namespace Drarivan.NotateXpressSdk
 
 			// set the width of the ruler
 
-			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENWIDTH, (ulong)lclPenWidth);
+			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENWIDTH, (ulong)lclPenWidth);
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
@@ -65,7 +65,7 @@ namespace Drarivan.NotateXpressSdk
 
 			// set the gauge length
 
-			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_GAUGELENGTH, (ulong)lclGaugeLength);
+			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_GAUGELENGTH, (ulong)lclGaugeLength);
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
@@ -73,7 +73,7 @@ namespace Drarivan.NotateXpressSdk
 
 			// set the precision
 
-			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PRECISION, (ulong)lclPrecision);
+			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PRECISION, (ulong)lclPrecision);
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
@@ -81,7 +81,7 @@ namespace Drarivan.NotateXpressSdk
 			
 			// set the ShowAbbreviation
 
-			iErr = WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWFULLNAME, lclShowAbbreviation);
+			iErr = WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWFULLNAME, lclShowAbbreviation);
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
@@ -89,7 +89,7 @@ namespace Drarivan.NotateXpressSdk
 
 			// set the ShowLength
 
-			iErr = WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWLENGTH, lclShowLength);
+			iErr = WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWLENGTH, lclShowLength);
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
@@ -97,7 +97,7 @@ namespace Drarivan.NotateXpressSdk
 
 			// set the ShowGauge
 
-			iErr = WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWGAUGE, lclShowGauge);
+			iErr = WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWGAUGE, lclShowGauge);
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
@@ -115,14 +115,14 @@ namespace Drarivan.NotateXpressSdk
 
 			// set the color
 
-			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_COLOR, (ulong)ColorTranslator.ToWin32(lclPenColor));
+			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_COLOR, (ulong)ColorTranslator.ToWin32(lclPenColor));
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
 			}
 			// set the text color
 
-			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_TEXTCOLOR, (ulong)ColorTranslator.ToWin32(lclTextColor));
+			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_TEXTCOLOR, (ulong)ColorTranslator.ToWin32(lclTextColor));
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
@@ -130,7 +130,7 @@ namespace Drarivan.NotateXpressSdk
 
 			// set the fill color
 
-			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_FILLCOLOR, (ulong)ColorTranslator.ToWin32(lclBackColor));
+			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_FILLCOLOR, (ulong)ColorTranslator.ToWin32(lclBackColor));
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
@@ -138,7 +138,7 @@ namespace Drarivan.NotateXpressSdk
 
 			// set the background fill style
 
-			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_BACKSTYLE, (ulong)(int)lclBackStyle);
+			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_BACKSTYLE, (ulong)(int)lclBackStyle);
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
@@ -146,7 +146,7 @@ namespace Drarivan.NotateXpressSdk
 
 			// set the BeginPointStyle
 
-			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEBEGIN, (ulong)(int)lclBeginPointStyle);
+			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEBEGIN, (ulong)(int)lclBeginPointStyle);
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
@@ -154,7 +154,7 @@ namespace Drarivan.NotateXpressSdk
 
 			// set the EndPointStyle
 
-			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEEND, (ulong)(int)lclEndPointStyle);
+			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEEND, (ulong)(int)lclEndPointStyle);
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
@@ -162,7 +162,7 @@ namespace Drarivan.NotateXpressSdk
 
 			// set the PenStyle
 
-			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENSTYLE, (ulong)(int)lclPenStyle);
+			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENSTYLE, (ulong)(int)lclPenStyle);
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
@@ -170,7 +170,7 @@ namespace Drarivan.NotateXpressSdk
 
 			// set the PenFillStyle
 
-			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENFILLSTYLE, (ulong)(int)lclPenFillStyle);
+			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENFILLSTYLE, (ulong)(int)lclPenFillStyle);
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
@@ -178,7 +178,7 @@ namespace Drarivan.NotateXpressSdk
 			
 			// set the MeasurementUnit
 
-			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_MEASUREMENTUNITS, (ulong)(int)lclMeasurementUnit);
+			iErr = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_MEASUREMENTUNITS, (ulong)(int)lclMeasurementUnit);
 			if(iErr != 0)
 			{
 				ErrorHandler.HandleNotateError(iErr);
@@ -194,7 +194,7 @@ namespace Drarivan.NotateXpressSdk
 			{
 				int iErr = 0;
 
-                iErr = WorkerImports.WrkrSetDefaultAttributeString(NotateId, (int)WorkerDefines.YZAAV_DEFAULTS_GUAGEUNITNAMES - (int)(WorkerDefines.RULER_UNIT_POINTS) + (int)measurementUnit, abbreviation);
+                iErr = WorkerImports.WrkrSetDefaultAttributeString(NotateId, WorkerDefines.YZAAV_DEFAULTS_GUAGEUNITNAMES - WorkerDefines.RULER_UNIT_POINTS + (int)measurementUnit, abbreviation);
 				if(iErr != 0)
 				{
 					ErrorHandler.HandleNotateError(iErr);
@@ -217,7 +217,7 @@ namespace Drarivan.NotateXpressSdk
 			{
 				int iErr = 0;
 
-                iErr = WorkerImports.WrkrGetDefaultAttributeString(NotateId, (int)WorkerDefines.YZAAV_DEFAULTS_GUAGEUNITNAMES - (int)WorkerDefines.RULER_UNIT_POINTS + (int)measurementUnit, ref abbreviation);
+                iErr = WorkerImports.WrkrGetDefaultAttributeString(NotateId, WorkerDefines.YZAAV_DEFAULTS_GUAGEUNITNAMES - WorkerDefines.RULER_UNIT_POINTS + (int)measurementUnit, ref abbreviation);
 				if(iErr != 0)
 				{
 					ErrorHandler.HandleNotateError(iErr);
@@ -241,7 +241,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENWIDTH, out lclPenWidth);
+					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENWIDTH, out lclPenWidth);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -258,7 +258,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENWIDTH, value);
+					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENWIDTH, value);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -278,7 +278,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_GAUGELENGTH, out lclGaugeLength);
+					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_GAUGELENGTH, out lclGaugeLength);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -294,7 +294,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_GAUGELENGTH, value);
+					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_GAUGELENGTH, value);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -313,7 +313,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PRECISION, out lclPrecision);
+					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PRECISION, out lclPrecision);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -329,7 +329,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PRECISION, value);
+					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PRECISION, value);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -348,7 +348,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrGetObjectAttributeBool(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWFULLNAME, out lclShowAbbreviation);
+					iErr = WorkerImports.WrkrGetObjectAttributeBool(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWFULLNAME, out lclShowAbbreviation);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -365,7 +365,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrSetObjectAttributeBool(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWFULLNAME, value);
+					iErr = WorkerImports.WrkrSetObjectAttributeBool(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWFULLNAME, value);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -385,7 +385,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrGetObjectAttributeBool(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWLENGTH, out lclShowLength);
+					iErr = WorkerImports.WrkrGetObjectAttributeBool(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWLENGTH, out lclShowLength);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -401,7 +401,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrSetObjectAttributeBool(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWLENGTH, value);
+					iErr = WorkerImports.WrkrSetObjectAttributeBool(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWLENGTH, value);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -420,7 +420,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrGetObjectAttributeBool(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWGAUGE, out lclShowGauge);
+					iErr = WorkerImports.WrkrGetObjectAttributeBool(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWGAUGE, out lclShowGauge);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -436,7 +436,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrSetObjectAttributeBool(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWGAUGE, value);
+					iErr = WorkerImports.WrkrSetObjectAttributeBool(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWGAUGE, value);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -506,7 +506,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					long Color;
 					int iErr;
-					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_COLOR, out Color);
+					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_COLOR, out Color);
 					lclPenColor = ColorTranslator.FromOle((int)Color);
 					if(iErr != 0)
 					{
@@ -522,7 +522,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_COLOR, ColorTranslator.ToWin32(lclPenColor));
+					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_COLOR, ColorTranslator.ToWin32(lclPenColor));
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -542,7 +542,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					long Color;
 					int iErr;
-					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_TEXTCOLOR, out Color);
+					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_TEXTCOLOR, out Color);
 					lclTextColor = ColorTranslator.FromOle((int)Color);
 					if(iErr != 0)
 					{
@@ -558,7 +558,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_TEXTCOLOR, ColorTranslator.ToWin32(lclTextColor));
+					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_TEXTCOLOR, ColorTranslator.ToWin32(lclTextColor));
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -578,7 +578,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					long Color;
 					int iErr;
-					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_FILLCOLOR, out Color);
+					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_FILLCOLOR, out Color);
 					lclBackColor = ColorTranslator.FromOle((int)Color);
 					if(iErr != 0)
 					{
@@ -594,7 +594,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_FILLCOLOR, ColorTranslator.ToWin32(lclBackColor));
+					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_FILLCOLOR, ColorTranslator.ToWin32(lclBackColor));
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -615,7 +615,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					lclValue = (int)lclBackStyle;
 					int iErr;
-					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_BACKSTYLE, out lclValue);
+					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_BACKSTYLE, out lclValue);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -631,7 +631,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_BACKSTYLE, (int)value);
+					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_BACKSTYLE, (int)value);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -652,7 +652,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					lclValue = (int)lclPenFillStyle;
 					int iErr;
-					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEBEGIN, out lclValue);
+					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEBEGIN, out lclValue);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -670,7 +670,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEBEGIN, (int)value);
+					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEBEGIN, (int)value);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -692,7 +692,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					lclValue = (int)lclPenFillStyle;
 					int iErr;
-					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEEND, out lclValue);
+					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEEND, out lclValue);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -710,7 +710,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEEND, (int)value);
+					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEEND, (int)value);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -729,7 +729,7 @@ namespace Drarivan.NotateXpressSdk
 				Point[] lclPts;
 				Point currentPoint=new Point(0);
 				long lngCount;
-				int iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTCOUNT, out lngCount);
+				int iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTCOUNT, out lngCount);
 				if(iErr != 0)
 				{
 					ErrorHandler.HandleNotateError(iErr);
@@ -792,7 +792,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					lclValue = (int)lclPenStyle;
 					int iErr;
-					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENSTYLE, out lclValue);
+					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENSTYLE, out lclValue);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -810,7 +810,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENSTYLE, (int)value);
+					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENSTYLE, (int)value);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -832,7 +832,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					lclValue = (int)lclPenFillStyle;
 					int iErr;
-					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENFILLSTYLE, out lclValue);
+					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENFILLSTYLE, out lclValue);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -850,7 +850,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENFILLSTYLE, (int)value);
+					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENFILLSTYLE, (int)value);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -871,7 +871,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					lclValue = (int)lclMeasurementUnit;
 					int iErr;
-					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_MEASUREMENTUNITS, out lclValue);
+					iErr = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_MEASUREMENTUNITS, out lclValue);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
@@ -889,7 +889,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != System.IntPtr.Zero)
 				{
 					int iErr;
-					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, (int)WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_MEASUREMENTUNITS, (int)value);
+					iErr = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_MEASUREMENTUNITS, (int)value);
 					if(iErr != 0)
 					{
 						ErrorHandler.HandleNotateError(iErr);
