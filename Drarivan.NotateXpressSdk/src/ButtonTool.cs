@@ -98,7 +98,7 @@ namespace Drarivan.NotateXpressSdk
                 lclPenWidth = value;
                 if (NotateId != IntPtr.Zero)
                 {
-                    int err = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, (int)AnnotationType.TYPE_UBUTTON_PENWIDTH, (int)value);
+                    int err = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, (int)AnnotationType.TYPE_UBUTTON_PENWIDTH, value);
                     if (err != 0)
                     {
                         ErrorHandler.HandleNotateError(err);

@@ -81,7 +81,7 @@ namespace Drarivan.NotateXpressSdk
 			}
 			set
 			{
-				lclPenWidth = (long)(value);
+				lclPenWidth = value;
 				if ( this.NotateId != (System.IntPtr)0 )
 				{
 					int returnValue;
@@ -116,7 +116,7 @@ namespace Drarivan.NotateXpressSdk
 				if ( this.NotateId != (System.IntPtr)0 )
 				{
 					int returnValue;
-					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x01, (int)ColorTranslator.ToWin32(lclPenColor) );
+					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x01, ColorTranslator.ToWin32(lclPenColor) );
 					if ( returnValue != 0 )
 						ErrorHandler.HandleNotateError(returnValue);
 				}
@@ -145,7 +145,7 @@ namespace Drarivan.NotateXpressSdk
 				if ( this.NotateId != (System.IntPtr)0 )
 				{
 					int returnValue;
-					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x04, (int)ColorTranslator.ToWin32(lclFillColor) );
+					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x04, ColorTranslator.ToWin32(lclFillColor) );
 					if ( returnValue != 0 )
 						ErrorHandler.HandleNotateError(returnValue);
 				}
@@ -175,7 +175,7 @@ namespace Drarivan.NotateXpressSdk
 				if ( this.NotateId != (System.IntPtr)0 )
 				{
 					int returnValue;
-					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x27, (int)ColorTranslator.ToWin32(lclHatchColor) );
+					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x27, ColorTranslator.ToWin32(lclHatchColor) );
 
 					if ( returnValue != 0 )
 						ErrorHandler.HandleNotateError(returnValue);

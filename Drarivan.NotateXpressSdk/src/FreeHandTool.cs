@@ -105,7 +105,7 @@ namespace Drarivan.NotateXpressSdk
 			}
 			set
 			{
-				lclPenWidth = (long)value;
+				lclPenWidth = value;
 				if(NotateId != IntPtr.Zero)
 				{
 					int returnCode = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, 5, value);

@@ -131,7 +131,7 @@ namespace Drarivan.NotateXpressSdk
 						this.LayerId,
 						this.ElementId,
 						5,
-						(int)value);
+						value);
 					if (iReturn != 0)
 						ErrorHandler.HandleNotateError(iReturn);
 				}
@@ -188,7 +188,7 @@ namespace Drarivan.NotateXpressSdk
 				long currentPenStyle = (int)lclPenStyle;
 				if (NotateId != IntPtr.Zero)
 				{
-					currentPenStyle = (int)(long)lclPenStyle;
+					currentPenStyle = (int)lclPenStyle;
 					int iReturn;
 					iReturn = WorkerImports.WrkrGetObjectAttributeLong(NotateId,
 						this.LayerId,
@@ -229,7 +229,7 @@ namespace Drarivan.NotateXpressSdk
 				long currentPenfillStyle = (int)lclPenFillStyle;
 				if (NotateId != IntPtr.Zero)
 				{
-					currentPenfillStyle = (int)(long)lclPenFillStyle;
+					currentPenfillStyle = (int)lclPenFillStyle;
 					int iReturn;
 					iReturn = WorkerImports.WrkrGetObjectAttributeLong(NotateId,
 						this.LayerId,
@@ -270,7 +270,7 @@ namespace Drarivan.NotateXpressSdk
 				long currentEndPointStyle = (int)lclBeginPointStyle;
 				if (NotateId != IntPtr.Zero)
 				{
-					currentEndPointStyle = (int)(long)lclPenFillStyle;
+					currentEndPointStyle = (int)lclPenFillStyle;
 					int iReturn;
 					iReturn = WorkerImports.WrkrGetObjectAttributeLong(NotateId,
 						this.LayerId,
@@ -311,7 +311,7 @@ namespace Drarivan.NotateXpressSdk
 				long currentEndPointStyle = (int)lclEndPointStyle;
 				if (NotateId != IntPtr.Zero)
 				{
-					currentEndPointStyle = (int)(long)lclPenFillStyle;
+					currentEndPointStyle = (int)lclPenFillStyle;
 					int iReturn;
 					iReturn = WorkerImports.WrkrGetObjectAttributeLong(NotateId,
 						this.LayerId,

@@ -23,7 +23,7 @@ namespace Drarivan.NotateXpressSdk {
     /// </summary>
     public class PolygonTool : Element {
         
-        private long lclPenWidth = ((long)(2));
+        private long lclPenWidth = 2;
         
         private System.Drawing.Color lclPenColor = new System.Drawing.Color();
         
@@ -337,9 +337,9 @@ namespace Drarivan.NotateXpressSdk {
                     if ((e != 0)) {
                         ErrorHandler.HandleNotateError(e);
                     }
-                    aPoint.X = ((int)(xValue));
-                    aPoint.Y = ((int)(yValue));
-                    tempPoint.SetValue(aPoint, ((int)(i)));
+                    aPoint.X = xValue;
+                    aPoint.Y = yValue;
+                    tempPoint.SetValue(aPoint, i);
                 }
                 this.lclPoints = tempPoint;
             }

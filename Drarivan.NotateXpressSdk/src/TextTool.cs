@@ -157,7 +157,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != IntPtr.Zero)
 				{
 					int tempI32;
-					tempI32 = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, EleAttLong.PENWIDTH, (int)value);
+					tempI32 = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, EleAttLong.PENWIDTH, value);
 
 					if(tempI32 != 0)
 					{
