@@ -209,8 +209,7 @@ namespace Drarivan.NotateXpressSdk
 				else
 				{
 					ErrorHandler.HandleNotateError((int)NotateXpressResult.Error_InvalidEngine);
-					string lclErrorString="";
-					return lclErrorString;
+					return "";
 				}
 			}
 			set
@@ -269,8 +268,7 @@ namespace Drarivan.NotateXpressSdk
 				else
 				{
 					ErrorHandler.HandleNotateError((int)NotateXpressResult.Error_InvalidEngine);
-					bool lclErrorBool=false;
-					return lclErrorBool;
+					return false;
 				}
 			}
 			set
@@ -329,8 +327,7 @@ namespace Drarivan.NotateXpressSdk
 				else
 				{
 					ErrorHandler.HandleNotateError((int)NotateXpressResult.Error_InvalidEngine);
-					bool lclErrorBool=false;
-					return lclErrorBool;
+					return false;
 				}
 			}
 			set
@@ -390,8 +387,7 @@ namespace Drarivan.NotateXpressSdk
 				else
 				{
 					ErrorHandler.HandleNotateError((int)NotateXpressResult.Error_InvalidEngine);
-					bool lclErrorBool=false;
-					return lclErrorBool;
+					return false;
 				}
 			}
 			set
@@ -451,8 +447,7 @@ namespace Drarivan.NotateXpressSdk
 				else
 				{
 					ErrorHandler.HandleNotateError((int)NotateXpressResult.Error_InvalidEngine);
-					bool lclErrorBool=false;
-					return lclErrorBool;
+					return false;
 				}
 			}
 			set
@@ -512,8 +507,7 @@ namespace Drarivan.NotateXpressSdk
 				else
 				{
 					ErrorHandler.HandleNotateError((int)NotateXpressResult.Error_InvalidEngine);
-					bool lclErrorBool=false;
-					return lclErrorBool;
+					return false;
 				}
 			}
 			set
@@ -573,8 +567,7 @@ namespace Drarivan.NotateXpressSdk
 				else
 				{
 					ErrorHandler.HandleNotateError((int)NotateXpressResult.Error_InvalidEngine);
-					bool lclErrorBool=false;
-					return lclErrorBool;
+					return false;
 				}
 			}
 			set
@@ -634,8 +627,7 @@ namespace Drarivan.NotateXpressSdk
 				else
 				{
 					ErrorHandler.HandleNotateError((int)NotateXpressResult.Error_InvalidEngine);
-					bool lclErrorBool=false;
-					return lclErrorBool;
+					return false;
 				}
 			}
 			set
@@ -695,8 +687,7 @@ namespace Drarivan.NotateXpressSdk
 				else
 				{
 					ErrorHandler.HandleNotateError((int)NotateXpressResult.Error_InvalidEngine);
-					string lclErrorString="";
-					return lclErrorString;
+					return "";
 				}
 			}
 			set

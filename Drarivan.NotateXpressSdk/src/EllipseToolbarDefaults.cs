@@ -41,7 +41,7 @@ namespace Drarivan.NotateXpressSdk
 				else
 				{
 					ErrorHandler.HandleNotateError(NotateXpressResult.Error_NoImageConnected);
-					return new int();
+					return 0;
 				}
 			}
 			set

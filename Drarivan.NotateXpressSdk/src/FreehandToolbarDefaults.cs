@@ -45,7 +45,7 @@ namespace Drarivan.NotateXpressSdk
 				else
 				{
 					ErrorHandler.HandleNotateError(NotateXpressResult.Error_NoImageConnected);
-					return (new int());
+					return 0;
 				}
 			}
 			set
