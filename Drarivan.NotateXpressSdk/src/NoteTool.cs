@@ -301,17 +301,17 @@ namespace Drarivan.NotateXpressSdk
 		{
 			get 
 			{ 
-				long iResult = (int) lclTextJustify;
+				long lResult = (int) lclTextJustify;
 			
 				if (NotateId != IntPtr.Zero)
 				{
-					iResult = (int) lclTextJustify;
-					int iResult2 = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, TextJustifyAttribute, out iResult);
-					if (iResult2 != 0)
-						ErrorHandler.HandleNotateError(iResult2);
+					lResult = (int) lclTextJustify;
+					int iResult = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, TextJustifyAttribute, out lResult);
+					if (iResult != 0)
+						ErrorHandler.HandleNotateError(iResult);
 				}
 
-				lclTextJustify = (TextJustification) (int) iResult;
+				lclTextJustify = (TextJustification) (int) lResult;
 				return lclTextJustify;
 			}
 			set 
@@ -333,17 +333,17 @@ namespace Drarivan.NotateXpressSdk
 		{
 			get 
 			{ 
-				long iResult = (int) lclWangType;
+				long lResult = (int) lclWangType;
 			
 				if (NotateId != IntPtr.Zero)
 				{
-					iResult = (int) lclWangType;
-					int iResult2 = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, WangTypeAttribute, out iResult);
-					if (iResult2 != 0)
-						ErrorHandler.HandleNotateError(iResult2);
+					lResult = (int) lclWangType;
+					int iResult = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, WangTypeAttribute, out lResult);
+					if (iResult != 0)
+						ErrorHandler.HandleNotateError(iResult);
 				}
 
-				lclWangType = (WangType) (int) iResult;
+				lclWangType = (WangType) (int) lResult;
 				return lclWangType;
 			}
 			set 
