@@ -32,32 +32,32 @@ namespace Drarivan.NotateXpressSdk
 		{
 			int returnValue;
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( internalNotateId, ElementId, 0x05, (ulong)lclPenWidth );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( internalNotateId, ElementId, DefaultLayerAttribs.Width, (ulong)lclPenWidth );
 
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);		
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( internalNotateId, ElementId, 0x01, (ulong)ColorTranslator.ToWin32(lclPenColor) );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( internalNotateId, ElementId, DefaultLayerAttribs.PenColor, (ulong)ColorTranslator.ToWin32(lclPenColor) );
 
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);		
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( internalNotateId, ElementId, 0x04, (ulong)ColorTranslator.ToWin32(lclFillColor) );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( internalNotateId, ElementId, DefaultLayerAttribs.FillColor, (ulong)ColorTranslator.ToWin32(lclFillColor) );
 
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);		
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( internalNotateId, ElementId, 0x27, (ulong)ColorTranslator.ToWin32(lclHatchColor) );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( internalNotateId, ElementId, DefaultLayerAttribs.HatchColor, (ulong)ColorTranslator.ToWin32(lclHatchColor) );
 
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( internalNotateId, ElementId, 0x10, (ulong)(int)lclBackStyle );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( internalNotateId, ElementId, DefaultLayerAttribs.BackStyle, (ulong)(int)lclBackStyle );
 
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);		
 
-			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( internalNotateId, ElementId, 0x26, (ulong)(int)lclHatchStyle );
+			returnValue = WorkerImports.WrkrPrgSetElementAttributeLong( internalNotateId, ElementId, DefaultLayerAttribs.HatchStyle, (ulong)(int)lclHatchStyle );
 
 			if ( returnValue != 0 )
 				ErrorHandler.HandleNotateError(returnValue);		
@@ -73,7 +73,7 @@ namespace Drarivan.NotateXpressSdk
 				if ( this.NotateId != (System.IntPtr)0 )
 				{
 					int returnValue;
-					returnValue = WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x05, out lclPenWidth );
+					returnValue = WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, DefaultLayerAttribs.Width, out lclPenWidth );
 					if ( returnValue != 0 )
 						ErrorHandler.HandleNotateError(returnValue);
 				}
@@ -85,7 +85,7 @@ namespace Drarivan.NotateXpressSdk
 				if ( this.NotateId != (System.IntPtr)0 )
 				{
 					int returnValue;
-					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x05, value );
+					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, DefaultLayerAttribs.Width, value );
 					if ( returnValue != 0 )
 						ErrorHandler.HandleNotateError(returnValue);
 				}
@@ -101,7 +101,7 @@ namespace Drarivan.NotateXpressSdk
 					long AlphaColor;
 					int returnValue;
 
-					returnValue = WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x01, out AlphaColor );
+					returnValue = WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, DefaultLayerAttribs.PenColor, out AlphaColor );
 					lclPenColor = ColorTranslator.FromOle((int)AlphaColor);
 					if ( returnValue != 0 )
 						ErrorHandler.HandleNotateError(returnValue);
@@ -116,7 +116,7 @@ namespace Drarivan.NotateXpressSdk
 				if ( this.NotateId != (System.IntPtr)0 )
 				{
 					int returnValue;
-					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x01, ColorTranslator.ToWin32(lclPenColor) );
+					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, DefaultLayerAttribs.PenColor, ColorTranslator.ToWin32(lclPenColor) );
 					if ( returnValue != 0 )
 						ErrorHandler.HandleNotateError(returnValue);
 				}
@@ -132,7 +132,7 @@ namespace Drarivan.NotateXpressSdk
 					long AlphaColor;
 					int returnValue;
 
-					returnValue = WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x04, out AlphaColor );
+					returnValue = WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, DefaultLayerAttribs.FillColor, out AlphaColor );
 					lclFillColor = ColorTranslator.FromOle((int)AlphaColor);
 					if ( returnValue != 0 )
 						ErrorHandler.HandleNotateError(returnValue);
@@ -145,7 +145,7 @@ namespace Drarivan.NotateXpressSdk
 				if ( this.NotateId != (System.IntPtr)0 )
 				{
 					int returnValue;
-					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x04, ColorTranslator.ToWin32(lclFillColor) );
+					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, DefaultLayerAttribs.FillColor, ColorTranslator.ToWin32(lclFillColor) );
 					if ( returnValue != 0 )
 						ErrorHandler.HandleNotateError(returnValue);
 				}
@@ -161,7 +161,7 @@ namespace Drarivan.NotateXpressSdk
 					long AlphaColor;
 					int returnValue;
 
-					returnValue = WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x27, out AlphaColor );
+					returnValue = WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, DefaultLayerAttribs.HatchColor, out AlphaColor );
 					lclHatchColor = ColorTranslator.FromOle((int)AlphaColor);
 					if ( returnValue != 0 )
 						ErrorHandler.HandleNotateError(returnValue);
@@ -175,7 +175,7 @@ namespace Drarivan.NotateXpressSdk
 				if ( this.NotateId != (System.IntPtr)0 )
 				{
 					int returnValue;
-					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x27, ColorTranslator.ToWin32(lclHatchColor) );
+					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, DefaultLayerAttribs.HatchColor, ColorTranslator.ToWin32(lclHatchColor) );
 
 					if ( returnValue != 0 )
 						ErrorHandler.HandleNotateError(returnValue);
@@ -192,7 +192,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					temp = (int)lclBackStyle;
 					int returnValue;
-					returnValue = WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x10, out temp );
+					returnValue = WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, DefaultLayerAttribs.BackStyle, out temp );
 					if ( returnValue != 0 )
 						ErrorHandler.HandleNotateError(returnValue);
 				}
@@ -206,7 +206,7 @@ namespace Drarivan.NotateXpressSdk
 				if ( this.NotateId != (System.IntPtr)0 )
 				{
 					int returnValue;
-					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x10, (int)value );
+					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, DefaultLayerAttribs.BackStyle, (int)value );
 					if ( returnValue != 0 )
 						ErrorHandler.HandleNotateError(returnValue);
 				}
@@ -222,7 +222,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					temp = (int)lclHatchStyle;
 					int returnValue;
-					returnValue = WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x26, out temp );
+					returnValue = WorkerImports.WrkrGetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, DefaultLayerAttribs.HatchStyle, out temp );
 					if ( returnValue != 0 )
 						ErrorHandler.HandleNotateError(returnValue);
 				}
@@ -236,7 +236,7 @@ namespace Drarivan.NotateXpressSdk
 				if ( this.NotateId != (System.IntPtr)0 )
 				{
 					int returnValue;
-					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, 0x26, (int)value );
+					returnValue = WorkerImports.WrkrSetObjectAttributeLong( this.NotateId, this.LayerId, this.ElementId, DefaultLayerAttribs.HatchStyle, (int)value );
 					if ( returnValue != 0 )
 						ErrorHandler.HandleNotateError(returnValue);
 				}

@@ -24,11 +24,11 @@ namespace Drarivan.NotateXpressSdk
 					int returnCode;
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 5, out tmpRetVal);
+						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.Width, out tmpRetVal);
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 5, out tmpRetVal);
+						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.Width, out tmpRetVal);
 					}
 					
 					if(returnCode != 0)
@@ -51,11 +51,11 @@ namespace Drarivan.NotateXpressSdk
 					int returnCode;
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 5, (ulong)value);
+						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.Width, (ulong)value);
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 5, (ulong)value);
+						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.Width, (ulong)value);
 					}
 
 					if(returnCode != 0)
@@ -88,11 +88,11 @@ namespace Drarivan.NotateXpressSdk
 					
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 1, out tmpPenColor);
+						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.PenColor, out tmpPenColor);
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 1, out tmpPenColor);
+						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.PenColor, out tmpPenColor);
 					}
 
 					tmpRetVal = ColorTranslator.FromOle((int)tmpPenColor);
@@ -116,11 +116,11 @@ namespace Drarivan.NotateXpressSdk
 					int returnCode;
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 1, (ulong)ColorTranslator.ToWin32(value));
+						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.PenColor, (ulong)ColorTranslator.ToWin32(value));
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 1, (ulong)ColorTranslator.ToWin32(value));
+						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.PenColor, (ulong)ColorTranslator.ToWin32(value));
 					}
 					
 					if(returnCode != 0)
@@ -153,11 +153,11 @@ namespace Drarivan.NotateXpressSdk
 				
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 4, out tmpFillColor);
+						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.FillColor, out tmpFillColor);
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 4, out tmpFillColor);
+						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.FillColor, out tmpFillColor);
 					}
 
 					tmpRetVal = ColorTranslator.FromOle((int)tmpFillColor);
@@ -182,11 +182,11 @@ namespace Drarivan.NotateXpressSdk
 
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 4, (ulong)ColorTranslator.ToWin32(value));
+						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.FillColor, (ulong)ColorTranslator.ToWin32(value));
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 4, (ulong)ColorTranslator.ToWin32(value));
+						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.FillColor, (ulong)ColorTranslator.ToWin32(value));
 					}
 
 					if(returnCode != 0)
@@ -216,11 +216,11 @@ namespace Drarivan.NotateXpressSdk
 
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 16, out tmpBackStyle);
+						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.BackStyle, out tmpBackStyle);
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 16, out tmpBackStyle);
+						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.BackStyle, out tmpBackStyle);
 					}
 
 					if(returnCode != 0)
@@ -246,11 +246,11 @@ namespace Drarivan.NotateXpressSdk
 
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 16, (ulong)value);
+						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.BackStyle, (ulong)value);
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 16, (ulong)value);
+						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.BackStyle, (ulong)value);
 					}
 
 					if(returnCode != 0)
@@ -280,11 +280,11 @@ namespace Drarivan.NotateXpressSdk
 
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 38, out tmpHatchStyle);
+						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.HatchStyle, out tmpHatchStyle);
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 38, out tmpHatchStyle);
+						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.HatchStyle, out tmpHatchStyle);
 					}
 
 					if(returnCode != 0)
@@ -310,11 +310,11 @@ namespace Drarivan.NotateXpressSdk
 
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 38, (ulong)value);
+						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.HatchStyle, (ulong)value);
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 38, (ulong)value);
+						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.HatchStyle, (ulong)value);
 					}
 
 					if(returnCode != 0)
@@ -347,11 +347,11 @@ namespace Drarivan.NotateXpressSdk
 				
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 39, out tmpHatchColor);
+						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.HatchColor, out tmpHatchColor);
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 39, out tmpHatchColor);
+						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.HatchColor, out tmpHatchColor);
 					}
 
 					tmpRetVal = ColorTranslator.FromOle((int)tmpHatchColor);
@@ -375,11 +375,11 @@ namespace Drarivan.NotateXpressSdk
 					
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 39, (ulong)ColorTranslator.ToWin32(value));
+						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.HatchColor, (ulong)ColorTranslator.ToWin32(value));
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, 39, (ulong)ColorTranslator.ToWin32(value));
+						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.ELLIPSE_TOOL, DefaultLayerAttribs.HatchColor, (ulong)ColorTranslator.ToWin32(value));
 					}
 					
 					if(returnCode != 0)

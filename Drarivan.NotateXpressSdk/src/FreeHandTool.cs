@@ -54,12 +54,12 @@ namespace Drarivan.NotateXpressSdk
 		{
 			// Not connected we just need to set historical properties in the class
 			//...set the property that was set before the object was created.
-			int returnCode = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, 5, (ulong)lclPenWidth);
+			int returnCode = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, DefaultLayerAttribs.Width, (ulong)lclPenWidth);
 			if(returnCode != 0)
 			{
 				ErrorHandler.HandleNotateError(returnCode);
 			}
-			returnCode = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, 1, (ulong)ColorTranslator.ToWin32(lclPenColor));
+			returnCode = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, DefaultLayerAttribs.PenColor, (ulong)ColorTranslator.ToWin32(lclPenColor));
 			if(returnCode != 0)
 			{
 				ErrorHandler.HandleNotateError(returnCode);
@@ -73,12 +73,12 @@ namespace Drarivan.NotateXpressSdk
 					ErrorHandler.HandleNotateError(returnCode);
 				}
 			}
-			returnCode = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, 26, (ulong)lclPenStyle);
+			returnCode = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, DefaultLayerAttribs.PenStyle, (ulong)lclPenStyle);
 			if(returnCode != 0)
 			{
 				ErrorHandler.HandleNotateError(returnCode);
 			}
-			returnCode = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, 27, (ulong)lclPenFillStyle);
+			returnCode = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, DefaultLayerAttribs.PenFillStyle, (ulong)lclPenFillStyle);
 			if(returnCode != 0)
 			{
 				ErrorHandler.HandleNotateError(returnCode);
@@ -95,7 +95,7 @@ namespace Drarivan.NotateXpressSdk
 			{
 				if(NotateId != IntPtr.Zero)
 				{
-					int returnCode = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, 5, out lclPenWidth);
+					int returnCode = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, DefaultLayerAttribs.Width, out lclPenWidth);
 					if(returnCode != 0)
 					{
 						ErrorHandler.HandleNotateError(returnCode);
@@ -108,7 +108,7 @@ namespace Drarivan.NotateXpressSdk
 				lclPenWidth = value;
 				if(NotateId != IntPtr.Zero)
 				{
-					int returnCode = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, 5, value);
+					int returnCode = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, DefaultLayerAttribs.Width, value);
 					if(returnCode != 0)
 					{
 						ErrorHandler.HandleNotateError(returnCode);
@@ -128,7 +128,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != IntPtr.Zero)
 				{
 					long tmpVal;
-					int returnCode = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, 1, out tmpVal);
+					int returnCode = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, DefaultLayerAttribs.PenColor, out tmpVal);
 					lclPenColor = ColorTranslator.FromOle((int)tmpVal);
 					if(returnCode != 0)
 					{
@@ -142,7 +142,7 @@ namespace Drarivan.NotateXpressSdk
 				lclPenColor = value;
 				if(NotateId != IntPtr.Zero)
 				{
-					int returnCode = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, 1, ColorTranslator.ToWin32(lclPenColor));
+					int returnCode = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, DefaultLayerAttribs.PenColor, ColorTranslator.ToWin32(lclPenColor));
 					if(returnCode != 0)
 					{
 						ErrorHandler.HandleNotateError(returnCode);
@@ -163,7 +163,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != IntPtr.Zero)
 				{
 					tmpVal = (int)lclPenStyle;
-					int returnCode = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, 26, out tmpVal);
+					int returnCode = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, DefaultLayerAttribs.PenStyle, out tmpVal);
 					if(returnCode != 0)
 					{
 						ErrorHandler.HandleNotateError(returnCode);
@@ -177,7 +177,7 @@ namespace Drarivan.NotateXpressSdk
 				lclPenStyle = value;
 				if(NotateId != IntPtr.Zero)
 				{
-					int returnCode = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, 26, (int)value);
+					int returnCode = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, DefaultLayerAttribs.PenStyle, (int)value);
 					if(returnCode != 0)
 					{
 						ErrorHandler.HandleNotateError(returnCode);
@@ -198,7 +198,7 @@ namespace Drarivan.NotateXpressSdk
 				if(NotateId != IntPtr.Zero)
 				{
 					tmpVal = (int)lclPenFillStyle;
-					int returnCode = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, 27, out tmpVal);
+					int returnCode = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, DefaultLayerAttribs.PenFillStyle, out tmpVal);
 					if(returnCode != 0)
 					{
 						ErrorHandler.HandleNotateError(returnCode);
@@ -212,7 +212,7 @@ namespace Drarivan.NotateXpressSdk
 				lclPenFillStyle = value;
 				if(NotateId != IntPtr.Zero)
 				{
-					int returnCode = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, 27, (int)value);
+					int returnCode = WorkerImports.WrkrSetObjectAttributeLong(NotateId, LayerId, ElementId, DefaultLayerAttribs.PenFillStyle, (int)value);
 					if(returnCode != 0)
 					{
 						ErrorHandler.HandleNotateError(returnCode);
@@ -233,7 +233,7 @@ namespace Drarivan.NotateXpressSdk
 				Point tmpPoint = new Point(0);
 				
 				long tmpSize;
-				int returnCode = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, 12, out tmpSize);
+				int returnCode = WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, DefaultLayerAttribs.PointCount, out tmpSize);
 				if(returnCode != 0)
 				{
 					ErrorHandler.HandleNotateError(returnCode);

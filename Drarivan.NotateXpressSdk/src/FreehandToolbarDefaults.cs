@@ -28,11 +28,11 @@ namespace Drarivan.NotateXpressSdk
 					int returnCode;
 					if(LayerBased)
 					{
-						 returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, 5, out tmpRetVal);
+						 returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, DefaultLayerAttribs.Width, out tmpRetVal);
 					}
 					else
 					{
-						 returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, 5, out tmpRetVal);
+						 returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, DefaultLayerAttribs.Width, out tmpRetVal);
 					}
 
 					if(returnCode != 0)
@@ -55,11 +55,11 @@ namespace Drarivan.NotateXpressSdk
 					int returnCode;
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, 5, (ulong)value);
+						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, DefaultLayerAttribs.Width, (ulong)value);
 					}
 					else
 					{
-						 returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, 5, (ulong)value);
+						 returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, DefaultLayerAttribs.Width, (ulong)value);
 					}
 					if(returnCode != 0)
 					{
@@ -91,11 +91,11 @@ namespace Drarivan.NotateXpressSdk
 					int returnCode;
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, 1, out tmpPenColor);
+						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, DefaultLayerAttribs.PenColor, out tmpPenColor);
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, 1, out tmpPenColor);
+						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, DefaultLayerAttribs.PenColor, out tmpPenColor);
 					}
 
 					tmpRetVal = ColorTranslator.FromOle((int)tmpPenColor);
@@ -119,11 +119,11 @@ namespace Drarivan.NotateXpressSdk
 					int returnCode;
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, 1, (ulong) ColorTranslator.ToWin32(value));
+						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, DefaultLayerAttribs.PenColor, (ulong) ColorTranslator.ToWin32(value));
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, 1, (ulong) ColorTranslator.ToWin32(value));
+						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, DefaultLayerAttribs.PenColor, (ulong) ColorTranslator.ToWin32(value));
 					}
 
 					if(returnCode != 0)
@@ -154,11 +154,11 @@ namespace Drarivan.NotateXpressSdk
 					int returnCode;
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, 26, out tmpPenStyle);
+						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, DefaultLayerAttribs.PenStyle, out tmpPenStyle);
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, 26, out tmpPenStyle);
+						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, DefaultLayerAttribs.PenStyle, out tmpPenStyle);
 					}
 
 					if(returnCode != 0)
@@ -183,11 +183,11 @@ namespace Drarivan.NotateXpressSdk
 					int returnCode;
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, 26, (ulong)value);
+						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, DefaultLayerAttribs.PenStyle, (ulong)value);
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, 26, (ulong)value);
+						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, DefaultLayerAttribs.PenStyle, (ulong)value);
 					}
 
 					if(returnCode != 0)
@@ -218,11 +218,11 @@ namespace Drarivan.NotateXpressSdk
 					int returnCode;
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, 27, out tmpPenFillStyle);
+						returnCode = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, DefaultLayerAttribs.PenFillStyle, out tmpPenFillStyle);
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, 27, out tmpPenFillStyle);
+						returnCode = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, DefaultLayerAttribs.PenFillStyle, out tmpPenFillStyle);
 					}
 
 					if(returnCode != 0)
@@ -247,11 +247,11 @@ namespace Drarivan.NotateXpressSdk
 					int returnCode;
 					if(LayerBased)
 					{
-						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, 27, (ulong)value);
+						returnCode = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, DefaultLayerAttribs.PenFillStyle, (ulong)value);
 					}
 					else
 					{
-						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, 27, (ulong)value);
+						returnCode = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, NotateXpressSdk.ToolTypes.FREEHAND_TOOL, DefaultLayerAttribs.PenFillStyle, (ulong)value);
 					}
 
 					if(returnCode != 0)

@@ -46,7 +46,7 @@ namespace Drarivan.NotateXpressSdk
 			// set the width of the pen
 			iReturn = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId,
 				this.ElementId,
-				5,
+				(int)Line.PenWidth,
 				(ulong)lclPenWidth);
 			if (iReturn != 0)
 				ErrorHandler.HandleNotateError(iReturn);
@@ -54,7 +54,7 @@ namespace Drarivan.NotateXpressSdk
 			// set the color of the pen
 			iReturn = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId,
 				this.ElementId,
-				1,
+				(int)Line.PenColor,
 				(ulong)ColorTranslator.ToWin32(lclPenColor));
 			if (iReturn != 0)
 				ErrorHandler.HandleNotateError(iReturn);
@@ -73,28 +73,28 @@ namespace Drarivan.NotateXpressSdk
 
 			iReturn = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId,
 				this.ElementId,
-				26,
+				(int)Line.PenStyle,
 				(ulong)lclPenStyle);
 			if (iReturn != 0)
 				ErrorHandler.HandleNotateError(iReturn);
 
 			iReturn = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId,
 				this.ElementId,
-				27,
+				(int)Line.PenFillStyle,
 				(ulong)lclPenFillStyle);
 			if (iReturn != 0)
 				ErrorHandler.HandleNotateError(iReturn);
 
 			iReturn = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId,
 				this.ElementId,
-				14,
+				(int)Line.EndPointStyle,
 				(ulong)lclEndPointStyle);
 			if (iReturn != 0)
 				ErrorHandler.HandleNotateError(iReturn);
 
 			iReturn = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId,
 				this.ElementId,
-				13,
+				(int)Line.BeginPointStyle,
 				(ulong)lclBeginPointStyle);
 			if (iReturn != 0)
 				ErrorHandler.HandleNotateError(iReturn);
@@ -114,7 +114,7 @@ namespace Drarivan.NotateXpressSdk
 					iReturn = WorkerImports.WrkrGetObjectAttributeLong(NotateId,
 						this.LayerId,
 						this.ElementId,
-						5,
+						(int)Line.PenWidth,
 						out lclPenWidth);
 					if (iReturn != 0)
 						ErrorHandler.HandleNotateError(iReturn);
@@ -130,7 +130,7 @@ namespace Drarivan.NotateXpressSdk
 					int iReturn = WorkerImports.WrkrSetObjectAttributeLong(NotateId, 
 						this.LayerId,
 						this.ElementId,
-						5,
+						(int)Line.PenWidth,
 						value);
 					if (iReturn != 0)
 						ErrorHandler.HandleNotateError(iReturn);
@@ -153,7 +153,7 @@ namespace Drarivan.NotateXpressSdk
 					iReturn = WorkerImports.WrkrGetObjectAttributeLong(NotateId,
 						this.LayerId,
 						this.ElementId,
-						1,
+						(int)Line.PenColor,
 						out penColor);
 					lclPenColor = ColorTranslator.FromOle((int)penColor);
 					if (iReturn != 0)
@@ -170,7 +170,7 @@ namespace Drarivan.NotateXpressSdk
 					int iReturn = WorkerImports.WrkrSetObjectAttributeLong(NotateId,
 						this.LayerId,
 						this.ElementId,
-						1,
+						(int)Line.PenColor,
 						ColorTranslator.ToWin32(lclPenColor));
 					if (iReturn != 0)
 						ErrorHandler.HandleNotateError(iReturn);
@@ -193,7 +193,7 @@ namespace Drarivan.NotateXpressSdk
 					iReturn = WorkerImports.WrkrGetObjectAttributeLong(NotateId,
 						this.LayerId,
 						this.ElementId,
-						26,
+						(int)Line.PenStyle,
 						out currentPenStyle);
 					if (iReturn != 0)
 						ErrorHandler.HandleNotateError(iReturn);
@@ -210,7 +210,7 @@ namespace Drarivan.NotateXpressSdk
 					int iReturn = WorkerImports.WrkrSetObjectAttributeLong(NotateId,
 						this.LayerId,
 						this.ElementId,
-						26,
+						(int)Line.PenStyle,
 						(int)value);
 					if (iReturn != 0)
 						ErrorHandler.HandleNotateError(iReturn);
@@ -234,7 +234,7 @@ namespace Drarivan.NotateXpressSdk
 					iReturn = WorkerImports.WrkrGetObjectAttributeLong(NotateId,
 						this.LayerId,
 						this.ElementId,
-						27,
+						(int)Line.PenFillStyle,
 						out currentPenfillStyle);
 					if (iReturn != 0)
 						ErrorHandler.HandleNotateError(iReturn);
@@ -251,7 +251,7 @@ namespace Drarivan.NotateXpressSdk
 					int iReturn = WorkerImports.WrkrSetObjectAttributeLong(NotateId,
 						this.LayerId,
 						this.ElementId,
-						27,
+						(int)Line.PenFillStyle,
 						(int)value);
 					if (iReturn != 0)
 						ErrorHandler.HandleNotateError(iReturn);
@@ -275,7 +275,7 @@ namespace Drarivan.NotateXpressSdk
 					iReturn = WorkerImports.WrkrGetObjectAttributeLong(NotateId,
 						this.LayerId,
 						this.ElementId,
-						13,
+						(int)Line.BeginPointStyle,
 						out currentEndPointStyle);
 					if (iReturn != 0)
 						ErrorHandler.HandleNotateError(iReturn);
@@ -292,7 +292,7 @@ namespace Drarivan.NotateXpressSdk
 					int iReturn = WorkerImports.WrkrSetObjectAttributeLong(NotateId,
 						this.LayerId,
 						this.ElementId,
-						13,
+						(int)Line.BeginPointStyle,
 						(int)value);
 					if (iReturn != 0)
 						ErrorHandler.HandleNotateError(iReturn);
@@ -316,7 +316,7 @@ namespace Drarivan.NotateXpressSdk
 					iReturn = WorkerImports.WrkrGetObjectAttributeLong(NotateId,
 						this.LayerId,
 						this.ElementId,
-						14,
+						(int)Line.EndPointStyle,
 						out currentEndPointStyle);
 					if (iReturn != 0)
 						ErrorHandler.HandleNotateError(iReturn);
@@ -333,7 +333,7 @@ namespace Drarivan.NotateXpressSdk
 					int iReturn = WorkerImports.WrkrSetObjectAttributeLong(NotateId,
 						this.LayerId,
 						this.ElementId,
-						14,
+						(int)Line.EndPointStyle,
 						(int)value);
 					if (iReturn != 0)
 						ErrorHandler.HandleNotateError(iReturn);
@@ -357,7 +357,7 @@ namespace Drarivan.NotateXpressSdk
 				iReturn = WorkerImports.WrkrGetObjectAttributeLong(NotateId,
 					this.LayerId,
 					this.ElementId,
-					12,
+					(int)NotateXpressAttribId.NumberPoints,
 					out lPointCount);
 				if (iReturn != 0)
 					ErrorHandler.HandleNotateError(iReturn);
