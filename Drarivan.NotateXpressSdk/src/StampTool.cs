@@ -43,31 +43,31 @@ namespace Drarivan.NotateXpressSdk
 			int result;
 			System.IntPtr hfont;
 
-			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, 5, (ulong) lclPenWidth);
+			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, EleAttLong.PENWIDTH, (ulong) lclPenWidth);
 			if(result != 0) ErrorHandler.HandleNotateError(result);
-			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, 28, (ulong) lclTextOrientation);
+			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, EleAttLong.TEXTORIENTATION, (ulong) lclTextOrientation);
 			if(result != 0) ErrorHandler.HandleNotateError(result);
-			result = WorkerImports.WrkrPrgSetElementAttributeString(internalNotateId, ElementId, 10, lclText);
+			result = WorkerImports.WrkrPrgSetElementAttributeString(internalNotateId, ElementId, EleAttString.DISPLAYTEXT, lclText);
 			if(result != 0) ErrorHandler.HandleNotateError(result);
 			hfont = (lclLogFont.ToHfont());
 			result = WorkerImports.WrkrElementSetFont(internalNotateId, ElementId, hfont);
 			WorkerImports.DeleteObject(hfont);
 			if(result != 0) ErrorHandler.HandleNotateError(result);
-			result = WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, ElementId, 8, lclHighlightBack);
+			result = WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, ElementId, EleAttBool.HIGHLIGHTBACKGROUND, lclHighlightBack);
 			if(result != 0) ErrorHandler.HandleNotateError(result);
-			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, 1, (ulong) System.Drawing.ColorTranslator.ToWin32(lclPenColor));
+			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, EleAttLong.PENCOLOR, (ulong) System.Drawing.ColorTranslator.ToWin32(lclPenColor));
 			if(result != 0) ErrorHandler.HandleNotateError(result);
-			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, 2, (ulong) System.Drawing.ColorTranslator.ToWin32(lclTextColor));
+			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, EleAttLong.TEXTCOLOR, (ulong) System.Drawing.ColorTranslator.ToWin32(lclTextColor));
 			if(result != 0) ErrorHandler.HandleNotateError(result);
-			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, 3, (ulong) System.Drawing.ColorTranslator.ToWin32(lclBackColor));
+			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, EleAttLong.BACKCOLOR, (ulong) System.Drawing.ColorTranslator.ToWin32(lclBackColor));
 			if(result != 0) ErrorHandler.HandleNotateError(result);
-			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, 39, (ulong) System.Drawing.ColorTranslator.ToWin32(lclHatchColor));
+			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, EleAttLong.HATCHCOLOR, (ulong) System.Drawing.ColorTranslator.ToWin32(lclHatchColor));
 			if(result != 0) ErrorHandler.HandleNotateError(result);
-			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, 16, (ulong) lclBackStyle);
+			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, EleAttLong.BACKSTYLE, (ulong) lclBackStyle);
 			if(result != 0) ErrorHandler.HandleNotateError(result);
-			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, 38, (ulong) lclHatchStyle);
+			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, EleAttLong.HATCHSTYLE, (ulong) lclHatchStyle);
 			if(result != 0) ErrorHandler.HandleNotateError(result);
-			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, 20, (ulong) lclAutoSize);
+			result = WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, ElementId, EleAttLong.AUTOSIZE, (ulong) lclAutoSize);
 			if(result != 0) ErrorHandler.HandleNotateError(result);
 		}
 
@@ -81,7 +81,7 @@ namespace Drarivan.NotateXpressSdk
 				if (this.NotateId != System.IntPtr.Zero)
 				{
 					int result;
-					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 5, out this.lclPenWidth);
+					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.PENWIDTH, out this.lclPenWidth);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 				return (int) this.lclPenWidth;
@@ -92,7 +92,7 @@ namespace Drarivan.NotateXpressSdk
 				if (this.NotateId != System.IntPtr.Zero)
 				{
 					int result;
-					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 5, (int) this.lclPenWidth);
+					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.PENWIDTH, (int) this.lclPenWidth);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 			}
@@ -110,7 +110,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					value = (long) lclTextOrientation;
 					int result;
-					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 28, out value);
+					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.TEXTORIENTATION, out value);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 				lclTextOrientation = (TextOrientation) (int) value;
@@ -122,7 +122,7 @@ namespace Drarivan.NotateXpressSdk
 				if (this.NotateId != System.IntPtr.Zero)
 				{
 					int result;
-					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 28, (int) value);
+					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.TEXTORIENTATION, (int) value);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 			}
@@ -139,7 +139,7 @@ namespace Drarivan.NotateXpressSdk
 				if (this.NotateId != System.IntPtr.Zero)
 				{
 					int result;
-					result = WorkerImports.WrkrGetObjectAttributeString(this.NotateId, this.LayerId, this.ElementId, 10, out this.lclText);
+					result = WorkerImports.WrkrGetObjectAttributeString(this.NotateId, this.LayerId, this.ElementId, EleAttString.DISPLAYTEXT, out this.lclText);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 				return this.lclText;
@@ -150,7 +150,7 @@ namespace Drarivan.NotateXpressSdk
 				if (this.NotateId != System.IntPtr.Zero)
 				{
 					int result;
-					result = WorkerImports.WrkrSetObjectAttributeString(this.NotateId, this.LayerId, this.ElementId, 10, value);
+					result = WorkerImports.WrkrSetObjectAttributeString(this.NotateId, this.LayerId, this.ElementId, EleAttString.DISPLAYTEXT, value);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 			}
@@ -206,7 +206,7 @@ namespace Drarivan.NotateXpressSdk
 				if (this.NotateId != System.IntPtr.Zero)
 				{
 					int result;
-					result = WorkerImports.WrkrGetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, 8, out this.lclHighlightBack);
+					result = WorkerImports.WrkrGetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, EleAttBool.HIGHLIGHTBACKGROUND, out this.lclHighlightBack);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 				return this.lclHighlightBack;
@@ -217,7 +217,7 @@ namespace Drarivan.NotateXpressSdk
 				if (this.NotateId != System.IntPtr.Zero)
 				{
 					int result;
-					result = WorkerImports.WrkrSetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, 8, this.lclHighlightBack);
+					result = WorkerImports.WrkrSetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, EleAttBool.HIGHLIGHTBACKGROUND, this.lclHighlightBack);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 			}
@@ -234,7 +234,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					long value;
 					int result;
-					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 1, out value);
+					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.PENCOLOR, out value);
 					this.lclPenColor = System.Drawing.ColorTranslator.FromOle((int) value);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
@@ -246,7 +246,7 @@ namespace Drarivan.NotateXpressSdk
 				if (this.NotateId != System.IntPtr.Zero)
 				{
 					int result;
-					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 1, System.Drawing.ColorTranslator.ToWin32(this.lclPenColor));
+					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.PENCOLOR, System.Drawing.ColorTranslator.ToWin32(this.lclPenColor));
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 			}
@@ -263,7 +263,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					long value;
 					int result;
-					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2, out value);
+					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.TEXTCOLOR, out value);
 					this.lclTextColor = System.Drawing.ColorTranslator.FromOle((int) value);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
@@ -275,7 +275,7 @@ namespace Drarivan.NotateXpressSdk
 				if (this.NotateId != System.IntPtr.Zero)
 				{
 					int result;
-					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2, System.Drawing.ColorTranslator.ToWin32(this.lclTextColor));
+					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.TEXTCOLOR, System.Drawing.ColorTranslator.ToWin32(this.lclTextColor));
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 			}
@@ -292,7 +292,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					long value;
 					int result;
-					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 3, out value);
+					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.BACKCOLOR, out value);
 					this.lclBackColor = System.Drawing.ColorTranslator.FromOle((int) value);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
@@ -304,7 +304,7 @@ namespace Drarivan.NotateXpressSdk
 				if (this.NotateId != System.IntPtr.Zero)
 				{
 					int result;
-					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 3, System.Drawing.ColorTranslator.ToWin32(this.lclBackColor));
+					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.BACKCOLOR, System.Drawing.ColorTranslator.ToWin32(this.lclBackColor));
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 			}
@@ -321,7 +321,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					long value;
 					int result;
-					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 39, out value);
+					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.HATCHCOLOR, out value);
 					this.lclHatchColor = System.Drawing.ColorTranslator.FromOle((int) value);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
@@ -333,7 +333,7 @@ namespace Drarivan.NotateXpressSdk
 				if (this.NotateId != System.IntPtr.Zero)
 				{
 					int result;
-					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 39, System.Drawing.ColorTranslator.ToWin32(this.lclHatchColor));
+					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.HATCHCOLOR, System.Drawing.ColorTranslator.ToWin32(this.lclHatchColor));
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 			}
@@ -352,7 +352,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					tempBackStyle = (int) lclBackStyle;
 					int result;
-					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 16, out tempBackStyle);
+					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.BACKSTYLE, out tempBackStyle);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 				lclBackStyle = (BackStyle) (int) tempBackStyle;
@@ -364,7 +364,7 @@ namespace Drarivan.NotateXpressSdk
 				if (this.NotateId != System.IntPtr.Zero)
 				{
 					int result;
-					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 16, (int) value);
+					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.BACKSTYLE, (int) value);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 			}
@@ -383,7 +383,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					tempHatchStyle = (int) lclHatchStyle;
 					int result;
-					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 38, out tempHatchStyle);
+					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.HATCHSTYLE, out tempHatchStyle);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 				this.lclHatchStyle = (HatchStyle) (int) tempHatchStyle;
@@ -395,7 +395,7 @@ namespace Drarivan.NotateXpressSdk
 				if (this.NotateId != System.IntPtr.Zero)
 				{
 					int result;
-					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 38, (int) value);
+					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.HATCHSTYLE, (int) value);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 			}
@@ -414,7 +414,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					tempAutoSize = (int) lclAutoSize;
 					int result;
-					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 20, out tempAutoSize);
+					result = WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.AUTOSIZE, out tempAutoSize);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 				this.lclAutoSize = (AutoSize) (int) tempAutoSize;
@@ -426,7 +426,7 @@ namespace Drarivan.NotateXpressSdk
 				if (this.NotateId != System.IntPtr.Zero)
 				{
 					int result;
-					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 20,  (int) value);
+					result = WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, EleAttLong.AUTOSIZE,  (int) value);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
 			}

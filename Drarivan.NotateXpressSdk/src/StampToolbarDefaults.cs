@@ -28,11 +28,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, 4104, 5, out data);
+						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.PENWIDTH, out data);
 					}
 					else
 					{
-						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, 4104, 5, out data);
+						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.PENWIDTH, out data);
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 					return (int) data;
@@ -51,11 +51,11 @@ namespace Drarivan.NotateXpressSdk
 				int result;
 				if (LayerBased)
 				{
-					result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, 4104, 5, (ulong) value);
+					result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.PENWIDTH, (ulong) value);
 				}
 				else
 				{
-					result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, 4104, 5, (ulong) value);
+					result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.PENWIDTH, (ulong) value);
 				}
 				if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
@@ -80,11 +80,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, 4104, 28, out data);
+						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.TEXTORIENTATION, out data);
 					}
 					else
 					{
-						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, 4104, 28, out data);
+						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.TEXTORIENTATION, out data);
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 					return (TextOrientation) data;
@@ -102,11 +102,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, 4104, 28, (ulong) value);
+						result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.TEXTORIENTATION, (ulong) value);
 					}
 					else
 					{
-						result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, 4104, 28, (ulong) value);
+						result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.TEXTORIENTATION, (ulong) value);
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
@@ -130,11 +130,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrGetToolAttributeString(NotateId, LayerId, 4104, 10, ref data);
+						result = WorkerImports.WrkrGetToolAttributeString(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttString.DISPLAYTEXT, ref data);
 					}
 					else
 					{
-						result = WorkerImports.WrkrGetToolDefaultAttributeString(NotateId, 4104, 10, ref data);
+						result = WorkerImports.WrkrGetToolDefaultAttributeString(NotateId, (int)NotateXpressToolId.Stamp, EleAttString.DISPLAYTEXT, ref data);
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 					return data;
@@ -152,11 +152,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrSetToolAttributeString(NotateId, LayerId, 4104, 10, value);
+						result = WorkerImports.WrkrSetToolAttributeString(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttString.DISPLAYTEXT, value);
 					}
 					else
 					{
-						result = WorkerImports.WrkrSetToolDefaultAttributeString(NotateId, 4104, 10, value);
+						result = WorkerImports.WrkrSetToolDefaultAttributeString(NotateId, (int)NotateXpressToolId.Stamp, EleAttString.DISPLAYTEXT, value);
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
@@ -181,7 +181,7 @@ namespace Drarivan.NotateXpressSdk
 				{
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrGetLayerFont(NotateId, LayerId, 4104, out hfont);
+						result = WorkerImports.WrkrGetLayerFont(NotateId, LayerId, (int)NotateXpressToolId.Stamp, out hfont);
 					}
 					else
 					{
@@ -212,7 +212,7 @@ namespace Drarivan.NotateXpressSdk
 					if (LayerBased)
 					{
 						System.IntPtr hfont = value.ToHfont();
-						result = WorkerImports.WrkrSetLayerFont(NotateId, LayerId, 4104, hfont);
+						result = WorkerImports.WrkrSetLayerFont(NotateId, LayerId, (int)NotateXpressToolId.Stamp, hfont);
 						WorkerImports.DeleteObject(hfont);
 					}
 					else
@@ -244,11 +244,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrGetToolAttributeBool(NotateId, LayerId, 4104, 8, out data);
+						result = WorkerImports.WrkrGetToolAttributeBool(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttBool.HIGHLIGHTBACKGROUND, out data);
 					}
 					else
 					{
-						result = WorkerImports.WrkrGetToolDefaultAttributeBool(NotateId, 4104, 8, out data);
+						result = WorkerImports.WrkrGetToolDefaultAttributeBool(NotateId, (int)NotateXpressToolId.Stamp, EleAttBool.HIGHLIGHTBACKGROUND, out data);
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 					return data;
@@ -267,11 +267,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrSetToolAttributeBool(NotateId, LayerId, 4104, 8, value);
+						result = WorkerImports.WrkrSetToolAttributeBool(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttBool.HIGHLIGHTBACKGROUND, value);
 					}
 					else
 					{
-						result = WorkerImports.WrkrSetToolDefaultAttributeBool(NotateId, 4104, 8, value);
+						result = WorkerImports.WrkrSetToolDefaultAttributeBool(NotateId, (int)NotateXpressToolId.Stamp, EleAttBool.HIGHLIGHTBACKGROUND, value);
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
@@ -298,11 +298,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, 4104, 1, out data);
+						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.PENCOLOR, out data);
 					}
 					else
 					{
-						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, 4104, 1, out data);
+						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.PENCOLOR, out data);
 					}
 					tempColor = System.Drawing.ColorTranslator.FromOle((int) data);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
@@ -321,11 +321,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, 4104, 1, (ulong) System.Drawing.ColorTranslator.ToWin32(value));
+						result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.PENCOLOR, (ulong) System.Drawing.ColorTranslator.ToWin32(value));
 					}
 					else
 					{
-						result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, 4104, 1, (ulong) System.Drawing.ColorTranslator.ToWin32(value));
+						result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.PENCOLOR, (ulong) System.Drawing.ColorTranslator.ToWin32(value));
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
@@ -352,11 +352,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, 4104, 2, out data);
+						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.TEXTCOLOR, out data);
 					}
 					else
 					{
-						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, 4104, 2, out data);
+						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.TEXTCOLOR, out data);
 					}
 					tempColor = System.Drawing.ColorTranslator.FromOle((int) data);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
@@ -375,11 +375,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, 4104, 2, (ulong) System.Drawing.ColorTranslator.ToWin32(value));
+						result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.TEXTCOLOR, (ulong) System.Drawing.ColorTranslator.ToWin32(value));
 					}
 					else
 					{
-						result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, 4104, 2, (ulong) System.Drawing.ColorTranslator.ToWin32(value));
+						result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.TEXTCOLOR, (ulong) System.Drawing.ColorTranslator.ToWin32(value));
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
@@ -406,11 +406,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, 4104, 3, out data);
+						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.BACKCOLOR, out data);
 					}
 					else
 					{
-						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, 4104, 3, out data);
+						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.BACKCOLOR, out data);
 					}
 					tempColor = System.Drawing.ColorTranslator.FromOle((int) data);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
@@ -430,11 +430,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, 4104, 3, (ulong) System.Drawing.ColorTranslator.ToWin32(value));
+						result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.BACKCOLOR, (ulong) System.Drawing.ColorTranslator.ToWin32(value));
 					}
 					else
 					{
-						result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, 4104, 3, (ulong) System.Drawing.ColorTranslator.ToWin32(value));
+						result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.BACKCOLOR, (ulong) System.Drawing.ColorTranslator.ToWin32(value));
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
@@ -461,11 +461,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, 4104, 39, out data);
+						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.HATCHCOLOR, out data);
 					}
 					else
 					{
-						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, 4104, 39, out data);
+						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.HATCHCOLOR, out data);
 					}
 					tempColor = System.Drawing.ColorTranslator.FromOle((int) data);
 					if(result != 0) ErrorHandler.HandleNotateError(result);
@@ -485,11 +485,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, 4104, 39, (ulong) System.Drawing.ColorTranslator.ToWin32(value));
+						result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.HATCHCOLOR, (ulong) System.Drawing.ColorTranslator.ToWin32(value));
 					}
 					else
 					{
-						result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, 4104, 39, (ulong) System.Drawing.ColorTranslator.ToWin32(value));
+						result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.HATCHCOLOR, (ulong) System.Drawing.ColorTranslator.ToWin32(value));
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
@@ -515,11 +515,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, 4104, 16, out data);
+						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.BACKSTYLE, out data);
 					}
 					else
 					{
-						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, 4104, 16, out data);
+						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.BACKSTYLE, out data);
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 					tempBackStyle = (BackStyle) (int) data;
@@ -538,11 +538,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, 4104, 16, (ulong) value);
+						result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.BACKSTYLE, (ulong) value);
 					}
 					else
 					{
-						result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, 4104, 16, (ulong) value);
+						result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.BACKSTYLE, (ulong) value);
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
@@ -567,11 +567,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, 4104, 38, out data);
+						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.HATCHSTYLE, out data);
 					}
 					else
 					{
-						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, 4104, 38, out data);
+						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.HATCHSTYLE, out data);
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 					tempHatchStyle = (HatchStyle) (int) data;
@@ -590,11 +590,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, 4104, 38, (ulong) value);
+						result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.HATCHSTYLE, (ulong) value);
 					}
 					else
 					{
-						result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, 4104, 38, (ulong) value);
+						result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.HATCHSTYLE, (ulong) value);
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
@@ -619,11 +619,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, 4104, 20, out data);
+						result = WorkerImports.WrkrGetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.AUTOSIZE, out data);
 					}
 					else
 					{
-						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, 4104, 20, out data);
+						result = WorkerImports.WrkrGetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.AUTOSIZE, out data);
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 					tempAutoSize = (AutoSize) (int) data;
@@ -642,11 +642,11 @@ namespace Drarivan.NotateXpressSdk
 					int result;
 					if (LayerBased)
 					{
-						result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, 4104, 20, (ulong) value);
+						result = WorkerImports.WrkrSetToolAttributeLong(NotateId, LayerId, (int)NotateXpressToolId.Stamp, EleAttLong.AUTOSIZE, (ulong) value);
 					}
 					else
 					{
-						result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, 4104, 20, (ulong) value);
+						result = WorkerImports.WrkrSetToolDefaultAttribute(NotateId, (int)NotateXpressToolId.Stamp, EleAttLong.AUTOSIZE, (ulong) value);
 					}
 					if(result != 0) ErrorHandler.HandleNotateError(result);
 				}
