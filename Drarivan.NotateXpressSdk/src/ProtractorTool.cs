@@ -31,22 +31,22 @@ namespace Drarivan.NotateXpressSdk
         protected internal override void SetSpecificElement(System.IntPtr internalNotateId)
         {
             int res;
-            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 5, (ulong) (this.lclPenWidth));
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENWIDTH, (ulong) (this.lclPenWidth));
             if (res != 0)
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
             }
-            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 2115, (ulong) (this.lclGaugeLength));
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_GAUGELENGTH, (ulong) (this.lclGaugeLength));
             if (res != 0)
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
             }
-            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 2116, (ulong) (this.lclPrecision));
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PRECISION, (ulong) (this.lclPrecision));
             if (res != 0)
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
             }
-            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, this.ElementId, 2112, this.lclShowAbbreviation);
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWFULLNAME, this.lclShowAbbreviation);
             if (res != 0)
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
@@ -56,7 +56,7 @@ namespace Drarivan.NotateXpressSdk
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
             }
-            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, this.ElementId, 2117, this.lclShowGauge);
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeBool(internalNotateId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWGAUGE, this.lclShowGauge);
             if (res != 0)
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
@@ -68,47 +68,47 @@ namespace Drarivan.NotateXpressSdk
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
             }
-            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 1, (ulong) (System.Drawing.ColorTranslator.ToWin32(this.lclPenColor)));
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_COLOR, (ulong) (System.Drawing.ColorTranslator.ToWin32(this.lclPenColor)));
             if (res != 0)
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
             }
-            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 2, (ulong) (System.Drawing.ColorTranslator.ToWin32(this.lclTextColor)));
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_TEXTCOLOR, (ulong) (System.Drawing.ColorTranslator.ToWin32(this.lclTextColor)));
             if (res != 0)
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
             }
-            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 3, (ulong) (System.Drawing.ColorTranslator.ToWin32(this.lclBackColor)));
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_FILLCOLOR, (ulong) (System.Drawing.ColorTranslator.ToWin32(this.lclBackColor)));
             if (res != 0)
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
             }
-            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 16, (ulong) ((int) this.lclBackStyle));
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_BACKSTYLE, (ulong) ((int) this.lclBackStyle));
             if (res != 0)
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
             }
-            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 13, (ulong) ((int) this.lclBeginPointStyle));
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEBEGIN, (ulong) ((int) this.lclBeginPointStyle));
             if (res != 0)
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
             }
-            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 14, (ulong) ((int) this.lclEndPointStyle));
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEEND, (ulong) ((int) this.lclEndPointStyle));
             if (res != 0)
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
             }
-            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 26, (ulong) ((int) this.lclPenStyle));
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENSTYLE, (ulong) ((int) this.lclPenStyle));
             if (res != 0)
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
             }
-            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 27, (ulong) ((int) this.lclPenFillStyle));
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENFILLSTYLE, (ulong) ((int) this.lclPenFillStyle));
             if (res != 0)
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
             }
-            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, 2113, (ulong) ((int) this.lclAngleUnit));
+            res = Drarivan.NotateXpressSdk.WorkerImports.WrkrPrgSetElementAttributeLong(internalNotateId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_MEASUREMENTUNITS, (ulong) ((int) this.lclAngleUnit));
             if (res != 0)
             {
                 Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(res);
@@ -127,7 +127,7 @@ namespace Drarivan.NotateXpressSdk
             if (this.NotateId != System.IntPtr.Zero)
             {
                 int notateRes = 0;
-                notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetDefaultAttributeString(this.NotateId, 2081 + (int) AngleUnit - 2063, abbreviation);
+                notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetDefaultAttributeString(this.NotateId, 2081 + (int) AngleUnit - (int) Drarivan.NotateXpressSdk.AngleUnit.Degrees, abbreviation);
                 if (notateRes != 0)
                 {
                     Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -145,7 +145,7 @@ namespace Drarivan.NotateXpressSdk
             if (this.NotateId != System.IntPtr.Zero)
             {
                 int notateRes = 0;
-                notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetDefaultAttributeString(this.NotateId, 2081 + (int) AngleUnit - 2063, ref abbreviation);
+                notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetDefaultAttributeString(this.NotateId, 2081 + (int) AngleUnit - (int) Drarivan.NotateXpressSdk.AngleUnit.Degrees, ref abbreviation);
                 if (notateRes != 0)
                 {
                     Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -164,7 +164,7 @@ namespace Drarivan.NotateXpressSdk
                 this.lclPenWidth = value;
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 5, value);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENWIDTH, value);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -175,7 +175,7 @@ namespace Drarivan.NotateXpressSdk
             {
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 5, out this.lclPenWidth);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENWIDTH, out this.lclPenWidth);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -191,7 +191,7 @@ namespace Drarivan.NotateXpressSdk
                 this.lclGaugeLength = value;
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2115, value);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_GAUGELENGTH, value);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -202,7 +202,7 @@ namespace Drarivan.NotateXpressSdk
             {
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2115, out this.lclGaugeLength);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_GAUGELENGTH, out this.lclGaugeLength);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -218,7 +218,7 @@ namespace Drarivan.NotateXpressSdk
                 this.lclPrecision = value;
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2116, value);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PRECISION, value);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -229,7 +229,7 @@ namespace Drarivan.NotateXpressSdk
             {
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2116, out this.lclPrecision);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PRECISION, out this.lclPrecision);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -245,7 +245,7 @@ namespace Drarivan.NotateXpressSdk
                 this.lclShowAbbreviation = value;
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, 2112, value);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWFULLNAME, value);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -256,7 +256,7 @@ namespace Drarivan.NotateXpressSdk
             {
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, 2112, out this.lclShowAbbreviation);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWFULLNAME, out this.lclShowAbbreviation);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -299,7 +299,7 @@ namespace Drarivan.NotateXpressSdk
                 this.lclShowGauge = value;
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, 2117, value);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWGAUGE, value);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -310,7 +310,7 @@ namespace Drarivan.NotateXpressSdk
             {
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, 2117, out this.lclShowGauge);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeBool(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_SHOWGAUGE, out this.lclShowGauge);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -370,7 +370,7 @@ namespace Drarivan.NotateXpressSdk
                 this.lclPenColor = value;
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 1, System.Drawing.ColorTranslator.ToWin32(this.lclPenColor));
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_COLOR, System.Drawing.ColorTranslator.ToWin32(this.lclPenColor));
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -382,7 +382,7 @@ namespace Drarivan.NotateXpressSdk
                 if (this.NotateId != System.IntPtr.Zero)
                 {
                     long colorInt;
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 1, out colorInt);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_COLOR, out colorInt);
                     this.lclPenColor = System.Drawing.ColorTranslator.FromOle((int) colorInt);
                     if (notateRes != 0)
                     {
@@ -399,7 +399,7 @@ namespace Drarivan.NotateXpressSdk
                 this.lclTextColor = value;
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2, System.Drawing.ColorTranslator.ToWin32(this.lclTextColor));
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_TEXTCOLOR, System.Drawing.ColorTranslator.ToWin32(this.lclTextColor));
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -411,7 +411,7 @@ namespace Drarivan.NotateXpressSdk
                 if (this.NotateId != System.IntPtr.Zero)
                 {
                     long colorInt;
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2, out colorInt);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_TEXTCOLOR, out colorInt);
                     this.lclTextColor = System.Drawing.ColorTranslator.FromOle((int) colorInt);
                     if (notateRes != 0)
                     {
@@ -428,7 +428,7 @@ namespace Drarivan.NotateXpressSdk
                 this.lclBackColor = value;
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 3, System.Drawing.ColorTranslator.ToWin32(this.lclBackColor));
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_FILLCOLOR, System.Drawing.ColorTranslator.ToWin32(this.lclBackColor));
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -440,7 +440,7 @@ namespace Drarivan.NotateXpressSdk
                 if (this.NotateId != System.IntPtr.Zero)
                 {
                     long colorInt;
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 3, out colorInt);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_FILLCOLOR, out colorInt);
                     this.lclBackColor = System.Drawing.ColorTranslator.FromOle((int) colorInt);
                     if (notateRes != 0)
                     {
@@ -457,7 +457,7 @@ namespace Drarivan.NotateXpressSdk
                 this.lclBackStyle = value;
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 16, (int) value);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_BACKSTYLE, (int) value);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -470,7 +470,7 @@ namespace Drarivan.NotateXpressSdk
                 if (this.NotateId != System.IntPtr.Zero)
                 {
                     enumInt = (int) this.lclBackStyle;
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 16, out enumInt);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_BACKSTYLE, out enumInt);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -487,7 +487,7 @@ namespace Drarivan.NotateXpressSdk
                 this.lclBeginPointStyle = value;
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 13, (int) value);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEBEGIN, (int) value);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -500,7 +500,7 @@ namespace Drarivan.NotateXpressSdk
                 if (this.NotateId != System.IntPtr.Zero)
                 {
                     enumInt = (int) this.lclPenFillStyle;
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 13, out enumInt);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEBEGIN, out enumInt);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -517,7 +517,7 @@ namespace Drarivan.NotateXpressSdk
                 this.lclEndPointStyle = value;
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 14, (int) value);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEEND, (int) value);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -530,7 +530,7 @@ namespace Drarivan.NotateXpressSdk
                 if (this.NotateId != System.IntPtr.Zero)
                 {
                     enumInt = (int) this.lclPenFillStyle;
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 14, out enumInt);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTSTYLEEND, out enumInt);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -547,7 +547,7 @@ namespace Drarivan.NotateXpressSdk
                 this.lclPenStyle = value;
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 26, (int) value);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENSTYLE, (int) value);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -560,7 +560,7 @@ namespace Drarivan.NotateXpressSdk
                 if (this.NotateId != System.IntPtr.Zero)
                 {
                     enumInt = (int) this.lclPenStyle;
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 26, out enumInt);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENSTYLE, out enumInt);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -577,7 +577,7 @@ namespace Drarivan.NotateXpressSdk
                 this.lclPenFillStyle = value;
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 27, (int) value);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENFILLSTYLE, (int) value);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -590,7 +590,7 @@ namespace Drarivan.NotateXpressSdk
                 if (this.NotateId != System.IntPtr.Zero)
                 {
                     enumInt = (int) this.lclPenFillStyle;
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 27, out enumInt);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_PENFILLSTYLE, out enumInt);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -607,7 +607,7 @@ namespace Drarivan.NotateXpressSdk
                 this.lclAngleUnit = value;
                 if (this.NotateId != System.IntPtr.Zero)
                 {
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2113, (int) value);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrSetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_MEASUREMENTUNITS, (int) value);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -620,7 +620,7 @@ namespace Drarivan.NotateXpressSdk
                 if (this.NotateId != System.IntPtr.Zero)
                 {
                     enumInt = (int) this.lclAngleUnit;
-                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 2113, out enumInt);
+                    int notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_MEASUREMENTUNITS, out enumInt);
                     if (notateRes != 0)
                     {
                         Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
@@ -654,7 +654,7 @@ namespace Drarivan.NotateXpressSdk
                 long countOfPoints;
                 int notateRes;
                 int iPointNumber;
-                notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, 12, out countOfPoints);
+                notateRes = Drarivan.NotateXpressSdk.WorkerImports.WrkrGetObjectAttributeLong(this.NotateId, this.LayerId, this.ElementId, Drarivan.NotateXpressSdk.WorkerDefines.WRKR_DATA_USER_ROUTINE_ATTR_POINTCOUNT, out countOfPoints);
                 if (notateRes != 0)
                 {
                     Drarivan.NotateXpressSdk.ErrorHandler.HandleNotateError(notateRes);
