@@ -154,7 +154,7 @@ namespace Drarivan.NotateXpressSdk
 		{
 			get
 			{
-				Int64 ValReturned=new Int64();
+				Int64 ValReturned=0;
 				if (NotateId!=IntPtr.Zero)
 				{
 					int XNstat=WorkerImports.WrkrGetObjectAttributeLong(NotateId, LayerId, ElementId, Constants.LBF_IMAGE_IMAGE, out ValReturned);
