@@ -61,10 +61,10 @@ Partial Public Class frmAktar
             Else
                 ' In silent mode the log goes to log.txt in the temp folder and the form stays
                 ' open. tmpTemizle deletes it at the start of the next run that processes a file.
-                Dim writer2 As IO.TextWriter = New IO.StreamWriter(tmpPath & "log.txt")
-                writer2.Write(txtLog.Text)
-                writer2.Flush()
-                writer2.Close()
+                Dim writer As IO.TextWriter = New IO.StreamWriter(tmpPath & "log.txt")
+                writer.Write(txtLog.Text)
+                writer.Flush()
+                writer.Close()
             End If
         Else
             Me.Close()
@@ -303,8 +303,8 @@ Partial Public Class frmAktar
                                             writeXml.WriteElementString("UserLong", elem.GetType.GetProperty("UserLong").GetValue(elem, Nothing))
                                             Dim tColor As Color = elem.GetType.GetProperty("FillColor").GetValue(elem, Nothing)
                                             writeXml.WriteElementString("FillColor", tColor.ToString)
-                                            Dim tColor3 As Color = elem.GetType.GetProperty("TransparentColor").GetValue(elem, Nothing)
-                                            writeXml.WriteElementString("TransparentColor", tColor3.ToString)
+                                            Dim transColor As Color = elem.GetType.GetProperty("TransparentColor").GetValue(elem, Nothing)
+                                            writeXml.WriteElementString("TransparentColor", transColor.ToString)
 
                                             Dim rec As Rectangle = elem.GetType.GetProperty("BoundingRectangle").GetValue(elem, Nothing)
                                             writeXml.WriteElementString("BoundingRectangle", rec.ToString)
@@ -312,7 +312,7 @@ Partial Public Class frmAktar
                                             Dim hndl As IntPtr = elem.GetType.GetProperty("DibHandle").GetValue(elem, Nothing)
                                             Dim OpGif As New Drarivan.ImagXpressSdk.SaveOptions
                                             OpGif.Format = Drarivan.ImagXpressSdk.ImageXFormat.Gif
-                                            OpGif.Gif.TransparencyColor = tColor3
+                                            OpGif.Gif.TransparencyColor = transColor
                                             OpGif.Gif.TransparencyMatch = Drarivan.ImagXpressSdk.TransparencyMatch.SpecificColor
                                             ' The element's DIB is saved as a GIF using its own
                                             ' transparent colour, and the handle is released right

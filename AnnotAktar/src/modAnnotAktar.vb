@@ -244,8 +244,8 @@ Module modAnnotAktar
                                             .WriteElementString("UserLong", CStr(elem.GetType.GetProperty("UserLong").GetValue(elem, Nothing)))
                                             Dim Color As Color = CType(elem.GetType.GetProperty("FillColor").GetValue(elem, Nothing), System.Drawing.Color)
                                             .WriteElementString("FillColor", Color.ToString)
-                                            Dim Color1 As Color = CType(elem.GetType.GetProperty("TransparentColor").GetValue(elem, Nothing), System.Drawing.Color)
-                                            .WriteElementString("TransparentColor", Color1.ToString)
+                                            Dim TransColor As Color = CType(elem.GetType.GetProperty("TransparentColor").GetValue(elem, Nothing), System.Drawing.Color)
+                                            .WriteElementString("TransparentColor", TransColor.ToString)
                                             Dim rec As Rectangle = CType(elem.GetType.GetProperty("BoundingRectangle").GetValue(elem, Nothing), Rectangle)
                                             .WriteElementString("BoundingRectangle", rec.ToString)
                                             .WriteEndElement()
@@ -254,7 +254,7 @@ Module modAnnotAktar
                                             'Save the image via the DIB handle
                                             Dim Options As New Drarivan.ImagXpressSdk.SaveOptions()
                                             Options.Format = ImageXFormat.Gif
-                                            Options.Gif.TransparencyColor = Color1
+                                            Options.Gif.TransparencyColor = TransColor
                                             Options.Gif.TransparencyMatch = TransparencyMatch.Tolerance
                                             ' The image is written to disk first because the PDF
                                             ' stamp below is built from that file. The DIB handle
