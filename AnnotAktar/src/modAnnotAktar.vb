@@ -172,15 +172,15 @@ Module modAnnotAktar
                                             ' The width is the measured text width plus 10. For
                                             ' example, a string measuring 60 gives a 70-wide
                                             ' rectangle at the original left and top.
-                                            Dim fuzzyness As Double = tmpFont.MeasureString(tmpText)
-                                            fuzzyness = fuzzyness + 10
+                                            Dim textWidth As Double = tmpFont.MeasureString(tmpText)
+                                            textWidth = textWidth + 10
                                             ' For the "o" and "5" kinds the stored box is kept and
                                             ' grown by 5 in each direction instead of using the
                                             ' measured width.
                                             If TxtTyp = "o" Or TxtTyp = "5" Then
                                                 annot.DisplayRectangle = New DisplayRectangle(rec.Left, rec.Top, rec.Width + 5, rec.Height + 5)
                                             Else
-                                                annot.DisplayRectangle = New DisplayRectangle(rec.Left, rec.Top, fuzzyness, rec.Height)
+                                                annot.DisplayRectangle = New DisplayRectangle(rec.Left, rec.Top, textWidth, rec.Height)
                                             End If
                                             '# Add the text annotation to the page
                                             pdfDoc.Pages(pg - 1).Annotations.Add(annot)
@@ -223,8 +223,8 @@ Module modAnnotAktar
                                             annot.Font = tmpFont
 
                                             annot.Contents = tmpText
-                                            Dim fuzzyness As Double = tmpFont.MeasureString(tmpText)
-                                            fuzzyness = fuzzyness + 10
+                                            Dim textWidth As Double = tmpFont.MeasureString(tmpText)
+                                            textWidth = textWidth + 10
                                             annot.DisplayRectangle = New DisplayRectangle(rec.Left, rec.Top, rec.Width + 5, rec.Height + 5)
 
                                             '# Add the text annotation to the page
