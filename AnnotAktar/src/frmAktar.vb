@@ -138,8 +138,8 @@ Partial Public Class frmAktar
     ''' </summary>
     Private Sub ImzaAktar(ByVal strFName As String)
         tmpTemizle()
-        Dim startPath As String = IO.Path.GetFileNameWithoutExtension(strFName)
-        Dim strOut As String = tmpPath & startPath
+        Dim Fname As String = IO.Path.GetFileNameWithoutExtension(strFName)
+        Dim strOut As String = tmpPath & Fname
         If DecryptFile(strFName, strOut & ".tmp") Then
             Me.imageXView1.Image = Drarivan.ImagXpressSdk.ImageX.FromFile(Me.imagXpress1, strOut & ".tmp")
 
@@ -171,8 +171,8 @@ Partial Public Class frmAktar
         tmpTemizle()
 
         Dim Aktar As String = ""
-        Dim startPath As String = IO.Path.GetFileNameWithoutExtension(strFName)
-        Dim strOut As String = tmpPath & startPath
+        Dim Fname As String = IO.Path.GetFileNameWithoutExtension(strFName)
+        Dim strOut As String = tmpPath & Fname
         If DecryptFile(strFName, strOut & ".tmp") Then
             If Not ZipKontrol(strOut & ".tmp") Then
                 ' The two unzip patterns are separated by vbCr.
@@ -180,7 +180,7 @@ Partial Public Class frmAktar
                     Dim doc As New O2S.Components.PDFView4NET.PDFDocument()
                     doc.SerialNumber = "YOUR_PDFVIEW4NET_SERIAL"
                     ' The PDF is expected under the same base name as the .dat file.
-                    doc.Load(tmpPath & startPath & ".evr")
+                    doc.Load(tmpPath & Fname & ".evr")
                     ' Aktar is the newline-separated list of files passed to ZipFile. It always
                     ' starts with aktar.txt from the startup folder, and each new file is put in
                     ' front.
@@ -188,7 +188,7 @@ Partial Public Class frmAktar
                     Dim di As New IO.DirectoryInfo(tmpPath)
                     Dim settings As New System.Xml.XmlWriterSettings()
                     settings.Indent = True
-                    For Each fi As IO.FileInfo In di.GetFiles(startPath & ".*_nnn")
+                    For Each fi As IO.FileInfo In di.GetFiles(Fname & ".*_nnn")
                         Dim adId As Integer = 0
                         ' The page number comes from the extension. For example, "doc.3_nnn" gives
                         ' ".3_nnn", then "3", so adId is 3 and the page index is 2. A non-numeric
@@ -294,7 +294,7 @@ Partial Public Class frmAktar
 
                                         Case "Drarivan.NotateXpressSdk.ImageTool"
                                             maxid += 1
-                                            Dim imgDosyaAdi As String = tmpPath & startPath & "_" & adId & "_" & maxid & ".gif"
+                                            Dim imgDosyaAdi As String = tmpPath & Fname & "_" & adId & "_" & maxid & ".gif"
                                             writeXml.WriteStartElement("Annot")
                                             writeXml.WriteElementString("Type", "ImageTool")
                                             writeXml.WriteElementString("FileName", IO.Path.GetFileName(imgDosyaAdi))
@@ -358,7 +358,7 @@ Partial Public Class frmAktar
                     di = Nothing
                     settings = Nothing
 
-                    doc.Save(tmpPath & startPath & ".evr.tmp")
+                    doc.Save(tmpPath & Fname & ".evr.tmp")
                     doc.Dispose()
                     ' The annotated PDF takes the .evr's place and goes into the zip list.
                     IO.File.Delete(strOut & ".evr")
@@ -367,12 +367,12 @@ Partial Public Class frmAktar
                     ' The zip overwrites the decrypted .tmp. The encrypted result goes to a
                     ' separate .dat in tmpPath first.
                     If ZipFile(Aktar, strOut & ".tmp", "", XceedZipLib.xcdCompressionMethod.xcmBurrowsWheeler, "") Then
-                        If EncryptFile(strOut & ".tmp", tmpPath & startPath & ".dat") Then
+                        If EncryptFile(strOut & ".tmp", tmpPath & Fname & ".dat") Then
                             ' The original is renamed before the new file moves in, and the .sak
                             ' is deleted only after that move succeeds. If the move fails, the
                             ' original survives as .sak.
                             IO.File.Move(strFName, strFName & ".sak")
-                            IO.File.Move(tmpPath & startPath & ".dat", strFName)
+                            IO.File.Move(tmpPath & Fname & ".dat", strFName)
                             IO.File.Delete(strFName & ".sak")
                         End If
                     End If
