@@ -142,7 +142,7 @@ Module modAnnotAktar
                                             .WriteEndElement()
 
                                             Dim annot As PDFFreeTextAnnotation = New PDFFreeTextAnnotation()
-                                            annot.Rotation = CInt(pdfDoc.Pages(pg - 1).Rotation)
+                                            annot.Rotation = pdfDoc.Pages(pg - 1).Rotation
                                             annot.TextColor = New PDFRgbColor(Color)
                                             annot.BorderWidth = 0
                                             TxtTyp = ""
@@ -204,7 +204,7 @@ Module modAnnotAktar
                                             .WriteEndElement()
 
                                             Dim annot As PDFFreeTextAnnotation = New PDFFreeTextAnnotation()
-                                            annot.Rotation = CInt(pdfDoc.Pages(pg - 1).Rotation)
+                                            annot.Rotation = pdfDoc.Pages(pg - 1).Rotation
                                             annot.TextColor = New PDFRgbColor(Color)
                                             annot.BorderWidth = 0
                                             TxtTyp = ""
