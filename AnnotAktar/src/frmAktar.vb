@@ -147,8 +147,7 @@ Partial Public Class frmAktar
                 Dim OpGif As New Drarivan.ImagXpressSdk.SaveOptions
                 OpGif.Format = Drarivan.ImagXpressSdk.ImageXFormat.Gif
                 Dim bim As Bitmap = Me.imageXView1.Image.ToBitmap(False)
-                Dim c As Color = bim.GetPixel(0, 0)
-                OpGif.Gif.TransparencyColor = c
+                OpGif.Gif.TransparencyColor = bim.GetPixel(0, 0)
                 OpGif.Gif.TransparencyMatch = Drarivan.ImagXpressSdk.TransparencyMatch.SpecificColor
                 ' The GIF is saved over the same .tmp file, which is then encrypted in place of
                 ' the original.
