@@ -61,10 +61,10 @@ Partial Public Class frmAktar
             Else
                 ' In silent mode the log goes to log.txt in the temp folder and the form stays
                 ' open. tmpTemizle deletes it at the start of the next run that processes a file.
-                Dim writer2 As IO.TextWriter = New IO.StreamWriter(tmpPath & "log.txt")
-                writer2.Write(txtLog.Text)
-                writer2.Flush()
-                writer2.Close()
+                Dim writer As IO.TextWriter = New IO.StreamWriter(tmpPath & "log.txt")
+                writer.Write(txtLog.Text)
+                writer.Flush()
+                writer.Close()
             End If
         Else
             Me.Close()
@@ -138,8 +138,8 @@ Partial Public Class frmAktar
     ''' </summary>
     Private Sub ImzaAktar(ByVal strFName As String)
         tmpTemizle()
-        Dim startPath As String = IO.Path.GetFileNameWithoutExtension(strFName)
-        Dim strOut As String = tmpPath & startPath
+        Dim Fname As String = IO.Path.GetFileNameWithoutExtension(strFName)
+        Dim strOut As String = tmpPath & Fname
         If DecryptFile(strFName, strOut & ".tmp") Then
             Me.imageXView1.Image = Drarivan.ImagXpressSdk.ImageX.FromFile(Me.imagXpress1, strOut & ".tmp")
 
@@ -147,8 +147,7 @@ Partial Public Class frmAktar
                 Dim OpGif As New Drarivan.ImagXpressSdk.SaveOptions
                 OpGif.Format = Drarivan.ImagXpressSdk.ImageXFormat.Gif
                 Dim bim As Bitmap = Me.imageXView1.Image.ToBitmap(False)
-                Dim c As Color = bim.GetPixel(0, 0)
-                OpGif.Gif.TransparencyColor = c
+                OpGif.Gif.TransparencyColor = bim.GetPixel(0, 0)
                 OpGif.Gif.TransparencyMatch = Drarivan.ImagXpressSdk.TransparencyMatch.SpecificColor
                 ' The GIF is saved over the same .tmp file, which is then encrypted in place of
                 ' the original.
@@ -171,8 +170,8 @@ Partial Public Class frmAktar
         tmpTemizle()
 
         Dim Aktar As String = ""
-        Dim startPath As String = IO.Path.GetFileNameWithoutExtension(strFName)
-        Dim strOut As String = tmpPath & startPath
+        Dim Fname As String = IO.Path.GetFileNameWithoutExtension(strFName)
+        Dim strOut As String = tmpPath & Fname
         If DecryptFile(strFName, strOut & ".tmp") Then
             If Not ZipKontrol(strOut & ".tmp") Then
                 ' The two unzip patterns are separated by vbCr.
@@ -180,7 +179,7 @@ Partial Public Class frmAktar
                     Dim doc As New O2S.Components.PDFView4NET.PDFDocument()
                     doc.SerialNumber = "YOUR_PDFVIEW4NET_SERIAL"
                     ' The PDF is expected under the same base name as the .dat file.
-                    doc.Load(tmpPath & startPath & ".evr")
+                    doc.Load(tmpPath & Fname & ".evr")
                     ' Aktar is the newline-separated list of files passed to ZipFile. It always
                     ' starts with aktar.txt from the startup folder, and each new file is put in
                     ' front.
@@ -188,7 +187,7 @@ Partial Public Class frmAktar
                     Dim di As New IO.DirectoryInfo(tmpPath)
                     Dim settings As New System.Xml.XmlWriterSettings()
                     settings.Indent = True
-                    For Each fi As IO.FileInfo In di.GetFiles(startPath & ".*_nnn")
+                    For Each fi As IO.FileInfo In di.GetFiles(Fname & ".*_nnn")
                         Dim adId As Integer = 0
                         ' The page number comes from the extension. For example, "doc.3_nnn" gives
                         ' ".3_nnn", then "3", so adId is 3 and the page index is 2. A non-numeric
@@ -294,7 +293,7 @@ Partial Public Class frmAktar
 
                                         Case "Drarivan.NotateXpressSdk.ImageTool"
                                             maxid += 1
-                                            Dim imgDosyaAdi As String = tmpPath & startPath & "_" & adId & "_" & maxid & ".gif"
+                                            Dim imgDosyaAdi As String = tmpPath & Fname & "_" & adId & "_" & maxid & ".gif"
                                             writeXml.WriteStartElement("Annot")
                                             writeXml.WriteElementString("Type", "ImageTool")
                                             writeXml.WriteElementString("FileName", IO.Path.GetFileName(imgDosyaAdi))
@@ -303,8 +302,8 @@ Partial Public Class frmAktar
                                             writeXml.WriteElementString("UserLong", elem.GetType.GetProperty("UserLong").GetValue(elem, Nothing))
                                             Dim tColor As Color = elem.GetType.GetProperty("FillColor").GetValue(elem, Nothing)
                                             writeXml.WriteElementString("FillColor", tColor.ToString)
-                                            Dim tColor3 As Color = elem.GetType.GetProperty("TransparentColor").GetValue(elem, Nothing)
-                                            writeXml.WriteElementString("TransparentColor", tColor3.ToString)
+                                            Dim transColor As Color = elem.GetType.GetProperty("TransparentColor").GetValue(elem, Nothing)
+                                            writeXml.WriteElementString("TransparentColor", transColor.ToString)
 
                                             Dim rec As Rectangle = elem.GetType.GetProperty("BoundingRectangle").GetValue(elem, Nothing)
                                             writeXml.WriteElementString("BoundingRectangle", rec.ToString)
@@ -312,7 +311,7 @@ Partial Public Class frmAktar
                                             Dim hndl As IntPtr = elem.GetType.GetProperty("DibHandle").GetValue(elem, Nothing)
                                             Dim OpGif As New Drarivan.ImagXpressSdk.SaveOptions
                                             OpGif.Format = Drarivan.ImagXpressSdk.ImageXFormat.Gif
-                                            OpGif.Gif.TransparencyColor = tColor3
+                                            OpGif.Gif.TransparencyColor = transColor
                                             OpGif.Gif.TransparencyMatch = Drarivan.ImagXpressSdk.TransparencyMatch.SpecificColor
                                             ' The element's DIB is saved as a GIF using its own
                                             ' transparent colour, and the handle is released right
@@ -358,7 +357,7 @@ Partial Public Class frmAktar
                     di = Nothing
                     settings = Nothing
 
-                    doc.Save(tmpPath & startPath & ".evr.tmp")
+                    doc.Save(tmpPath & Fname & ".evr.tmp")
                     doc.Dispose()
                     ' The annotated PDF takes the .evr's place and goes into the zip list.
                     IO.File.Delete(strOut & ".evr")
@@ -367,12 +366,12 @@ Partial Public Class frmAktar
                     ' The zip overwrites the decrypted .tmp. The encrypted result goes to a
                     ' separate .dat in tmpPath first.
                     If ZipFile(Aktar, strOut & ".tmp", "", XceedZipLib.xcdCompressionMethod.xcmBurrowsWheeler, "") Then
-                        If EncryptFile(strOut & ".tmp", tmpPath & startPath & ".dat") Then
+                        If EncryptFile(strOut & ".tmp", tmpPath & Fname & ".dat") Then
                             ' The original is renamed before the new file moves in, and the .sak
                             ' is deleted only after that move succeeds. If the move fails, the
                             ' original survives as .sak.
                             IO.File.Move(strFName, strFName & ".sak")
-                            IO.File.Move(tmpPath & startPath & ".dat", strFName)
+                            IO.File.Move(tmpPath & Fname & ".dat", strFName)
                             IO.File.Delete(strFName & ".sak")
                         End If
                     End If

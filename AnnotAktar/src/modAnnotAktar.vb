@@ -142,7 +142,7 @@ Module modAnnotAktar
                                             .WriteEndElement()
 
                                             Dim annot As PDFFreeTextAnnotation = New PDFFreeTextAnnotation()
-                                            annot.Rotation = CInt(pdfDoc.Pages(pg - 1).Rotation)
+                                            annot.Rotation = pdfDoc.Pages(pg - 1).Rotation
                                             annot.TextColor = New PDFRgbColor(Color)
                                             annot.BorderWidth = 0
                                             TxtTyp = ""
@@ -172,15 +172,15 @@ Module modAnnotAktar
                                             ' The width is the measured text width plus 10. For
                                             ' example, a string measuring 60 gives a 70-wide
                                             ' rectangle at the original left and top.
-                                            Dim fuzzyness As Double = tmpFont.MeasureString(tmpText)
-                                            fuzzyness = fuzzyness + 10
+                                            Dim textWidth As Double = tmpFont.MeasureString(tmpText)
+                                            textWidth = textWidth + 10
                                             ' For the "o" and "5" kinds the stored box is kept and
                                             ' grown by 5 in each direction instead of using the
                                             ' measured width.
                                             If TxtTyp = "o" Or TxtTyp = "5" Then
                                                 annot.DisplayRectangle = New DisplayRectangle(rec.Left, rec.Top, rec.Width + 5, rec.Height + 5)
                                             Else
-                                                annot.DisplayRectangle = New DisplayRectangle(rec.Left, rec.Top, fuzzyness, rec.Height)
+                                                annot.DisplayRectangle = New DisplayRectangle(rec.Left, rec.Top, textWidth, rec.Height)
                                             End If
                                             '# Add the text annotation to the page
                                             pdfDoc.Pages(pg - 1).Annotations.Add(annot)
@@ -204,7 +204,7 @@ Module modAnnotAktar
                                             .WriteEndElement()
 
                                             Dim annot As PDFFreeTextAnnotation = New PDFFreeTextAnnotation()
-                                            annot.Rotation = CInt(pdfDoc.Pages(pg - 1).Rotation)
+                                            annot.Rotation = pdfDoc.Pages(pg - 1).Rotation
                                             annot.TextColor = New PDFRgbColor(Color)
                                             annot.BorderWidth = 0
                                             TxtTyp = ""
@@ -223,8 +223,8 @@ Module modAnnotAktar
                                             annot.Font = tmpFont
 
                                             annot.Contents = tmpText
-                                            Dim fuzzyness As Double = tmpFont.MeasureString(tmpText)
-                                            fuzzyness = fuzzyness + 10
+                                            Dim textWidth As Double = tmpFont.MeasureString(tmpText)
+                                            textWidth = textWidth + 10
                                             annot.DisplayRectangle = New DisplayRectangle(rec.Left, rec.Top, rec.Width + 5, rec.Height + 5)
 
                                             '# Add the text annotation to the page
@@ -244,8 +244,8 @@ Module modAnnotAktar
                                             .WriteElementString("UserLong", CStr(elem.GetType.GetProperty("UserLong").GetValue(elem, Nothing)))
                                             Dim Color As Color = CType(elem.GetType.GetProperty("FillColor").GetValue(elem, Nothing), System.Drawing.Color)
                                             .WriteElementString("FillColor", Color.ToString)
-                                            Dim Color1 As Color = CType(elem.GetType.GetProperty("TransparentColor").GetValue(elem, Nothing), System.Drawing.Color)
-                                            .WriteElementString("TransparentColor", Color1.ToString)
+                                            Dim TransColor As Color = CType(elem.GetType.GetProperty("TransparentColor").GetValue(elem, Nothing), System.Drawing.Color)
+                                            .WriteElementString("TransparentColor", TransColor.ToString)
                                             Dim rec As Rectangle = CType(elem.GetType.GetProperty("BoundingRectangle").GetValue(elem, Nothing), Rectangle)
                                             .WriteElementString("BoundingRectangle", rec.ToString)
                                             .WriteEndElement()
@@ -254,7 +254,7 @@ Module modAnnotAktar
                                             'Save the image via the DIB handle
                                             Dim Options As New Drarivan.ImagXpressSdk.SaveOptions()
                                             Options.Format = ImageXFormat.Gif
-                                            Options.Gif.TransparencyColor = Color1
+                                            Options.Gif.TransparencyColor = TransColor
                                             Options.Gif.TransparencyMatch = TransparencyMatch.Tolerance
                                             ' The image is written to disk first because the PDF
                                             ' stamp below is built from that file. The DIB handle
