@@ -23,7 +23,7 @@ namespace Drarivan.ImagXpressSdk
         {
             _touch = new Touch(_pView);
             _rubberband = new Rubberband(this);
-            SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.OptimizedDoubleBuffer | ControlStyles.ResizeRedraw | ControlStyles.UserPaint, true);
+            SetStyle(ControlStyles.AllPaintingInWmPaint | ControlStyles.ResizeRedraw | ControlStyles.UserPaint, true);
             AutoScroll = true;
             container.Add(this);
         }
